@@ -1,0 +1,4 @@
+Namespace IxdaRio
+Public Class Trading
+End Class
+End Namespace

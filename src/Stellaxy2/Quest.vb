@@ -1,0 +1,23 @@
+Option Explicit On
+Option Strict On
+Imports Microsoft.Xna.Framework
+
+Namespace Stellaxy2
+''' <summary>
+''' A plain data record: it has no logic and does no checking of its fields.
+''' </summary>
+Public Class Quest
+    Public Name As String
+    Public Description As String
+    Public Objective As Integer
+    Public Goal As Integer
+    Public GualQuantity As Integer
+    Public Destination As String
+    Public Destination2 As String
+    Public RewardType As Integer
+    Public RewardSubt As Integer
+    Public RewardNam As String
+    Public Reward As Single
+    Public galaxy As Integer
+End Class
+End Namespace

@@ -1,0 +1,5 @@
+Namespace Stellaxy2
+Public Class TextBook
+
+End Class
+End Namespace

@@ -1,7 +1,7 @@
 Imports Microsoft.Xna.Framework
 Imports Microsoft.Xna.Framework.Graphics
 Imports Microsoft.Xna.Framework.Input
-Namespace IxdaRio
+Namespace Stellaxy2
 Public Class Descend
     Inherits BaseScreen
     Dim AniTime As Double = 0

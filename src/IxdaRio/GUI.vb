@@ -2,7 +2,7 @@ Imports Microsoft.Xna.Framework
 Imports Microsoft.Xna.Framework.Graphics
 Imports Microsoft.Xna.Framework.Input
 
-Namespace IxdaRio
+Namespace Stellaxy2
 ''' <summary>
 ''' Bottom status bar screen. Format picks the layout: 0 to 3 are compact panels cut to the left 201
 ''' pixels, 4 to 7 are the matching full-width bars, 8 and 9 are the compact and wide galaxy views,
@@ -1166,7 +1166,7 @@ Public Class GUI
     ''' <summary>
     ''' VB bounds are inclusive: 51 sparks, indices 0 to 50.
     ''' </summary>
-    Private sparks(50) As QuestSparks
+    Public Shared sparks(50) As QuestSparks
     Public Shared LoadMe As Boolean = False
     ''' <summary>
     ''' Eleven notice slots, indices 0 to 10. They are shared, so building another GUI replaces
@@ -1178,7 +1178,7 @@ Public Class GUI
     ''' Starts at 1, so the first Format 7 step takes it to 0 and it resets to 100. The blink is on
     ''' for the half of the cycle below 50.
     ''' </summary>
-    Dim battlow As Integer = 1
+    Public Shared battlow As Integer = 1
     ''' <summary>
     ''' Per-ore highlight countdown, indexed like DataBase.OresINDEX. It is read by the ore grid in
     ''' Draw.

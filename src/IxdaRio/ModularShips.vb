@@ -1,6 +1,6 @@
 Imports Microsoft.Xna.Framework
 Imports Microsoft.Xna.Framework.Input
-Namespace IxdaRio
+Namespace Stellaxy2
 ''' <summary>
 ''' Ship picker screen, run as three steps held in CurrStep: 0 picks the hull, 1 the skin, 2 the
 ''' tint. Escape steps back one stage, and at step 0 it leaves the screen. Enter moves forward only
@@ -385,7 +385,7 @@ Public Class ModularShips : Inherits BaseScreen
         ' PointClamp keeps the pixel-art sprites sharp when they are scaled 3x and 10x. Calls are
         ' layered in the order issued, so base hull, then skin, then lock overlay must stay in
         ' that sequence.
-        Globals.SpriteBatch.Begin(Graphics.SpriteSortMode.Immediate, Graphics.BlendState.AlphaBlend, Graphics.SamplerState.PointClamp, Graphics.DepthStencilState.Default, Graphics.RasterizerState.CullNone)
+        Globals.SpriteBatch.Begin(Microsoft.Xna.Framework.Graphics.SpriteSortMode.Immediate, Microsoft.Xna.Framework.Graphics.BlendState.AlphaBlend, Microsoft.Xna.Framework.Graphics.SamplerState.PointClamp, Microsoft.Xna.Framework.Graphics.DepthStencilState.Default, Microsoft.Xna.Framework.Graphics.RasterizerState.CullNone)
         ' The backdrop is a 150x135 region of Textures.SS stretched to a fixed 1280x720,
         ' independent of Globals.GameSize.
         Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(0, 0, 1280, 720), New Rectangle(744, 287, 150, 135), Color.White)

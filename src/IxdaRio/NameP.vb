@@ -1,4 +1,4 @@
-Namespace IxdaRio
+Namespace Stellaxy2
 ''' <summary>
 ''' Builds pronounceable names from a seed. Random with a fixed seed repeats its sequence, so the
 ''' same PCInfo.Seed plus seed always gives the same text.

@@ -2,7 +2,8 @@ Imports Microsoft.Xna.Framework
 Imports Microsoft.Xna.Framework.Graphics
 
 
-Namespace IxdaRio
+Imports Stellaxy2.DataBase
+Namespace Stellaxy2
 ''' <summary>
 ''' Screen that shows the ship circling one body over a random starfield. The constructor tops up
 ''' fuel and builds the starfield once. Update moves the ship and Draw picks the body's sprite.

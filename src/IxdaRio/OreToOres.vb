@@ -1,4 +1,4 @@
-Namespace IxdaRio
+Namespace Stellaxy2
 Public Class OreToOres
     ''' <summary>
     ''' gives PC ores by merging letters + numbers with place name

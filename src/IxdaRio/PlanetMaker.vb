@@ -5,7 +5,7 @@ Imports Microsoft.Xna.Framework.Content
 Imports Microsoft.Xna.Framework.Graphics
 Imports Microsoft.Xna.Framework.Input
 Imports Microsoft.Xna.Framework.Media
-Namespace IxdaRio
+Namespace Stellaxy2
 Public Class PlanetMaker
 
     ''' <summary>

@@ -2,7 +2,7 @@ Imports Microsoft.Xna.Framework
 Imports Microsoft.Xna.Framework.Graphics
 Imports Microsoft.Xna.Framework.Input
 
-Namespace IxdaRio
+Namespace Stellaxy2
 ''' <summary>
 ''' Screen for choosing hull, skin and paint colour. Its choices live in Shared fields, so they
 ''' outlast the screen. Unlock state is read from PlayerSettings.Skins, and the result goes to

@@ -2,7 +2,7 @@ Imports System.Collections.Generic
 Imports Microsoft.Xna.Framework
 Imports Microsoft.Xna.Framework.Graphics
 Imports Microsoft.Xna.Framework.Input
-Namespace IxdaRio
+Namespace Stellaxy2
 ''' <summary>
 ''' Upgrade shop screen. Each category maps to a fixed slice of DataBase.Upgrades: menu 1 uses 0–3,
 ''' menu 2 uses 4–7, menu 3 uses 8–12, menu 4 uses 13–18 and menu 5 uses 19–23. HandleInput,

@@ -5,6 +5,7 @@ Imports Microsoft.Xna.Framework.Content
 Imports Microsoft.Xna.Framework.Media
 Imports Microsoft.Xna.Framework.Input
 
+Imports Stellaxy2.Randomz
 Namespace Stellaxy2
 Public Class Battle : Inherits BaseScreen
     Public Shared enemies(0 To 20) As Dortero_AI

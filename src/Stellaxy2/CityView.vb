@@ -2,6 +2,7 @@ Imports Microsoft.Xna.Framework
 Imports Microsoft.Xna.Framework.Graphics
 Imports Microsoft.Xna.Framework.Input
 
+Imports Stellaxy2.Fonts
 Namespace Stellaxy2
 ''' <summary>
 ''' City street screen. Movement, resident selection and the shop hitbox share one horizontal

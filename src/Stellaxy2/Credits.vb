@@ -2,6 +2,9 @@ Imports Microsoft.Xna.Framework
 Imports Microsoft.Xna.Framework.Graphics
 Imports Microsoft.Xna.Framework.Input
 
+Imports Stellaxy2.Engine_Version
+Imports Stellaxy2.Input
+Imports Stellaxy2.Randomz
 Namespace Stellaxy2
 ''' <summary>
 ''' Display-only credits screen: a fixed starfield and one centered column of text that scrolls

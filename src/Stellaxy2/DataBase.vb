@@ -1,6 +1,7 @@
 Imports Microsoft.Xna.Framework
 Imports Microsoft.Xna.Framework.Graphics
 
+Imports Stellaxy2.Randomz
 Namespace Stellaxy2
 ''' <summary>
 ''' Shared tables of built-in game data. Each loader re-sizes its table and rebuilds it from

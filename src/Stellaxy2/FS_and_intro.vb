@@ -1,6 +1,12 @@
 Imports Microsoft.Xna.Framework
 Imports Microsoft.Xna.Framework.Graphics
 
+Imports Stellaxy2.Constants
+Imports Stellaxy2.DrawLive
+Imports Stellaxy2.MusicKeeper
+Imports Stellaxy2.PCInfo
+Imports Stellaxy2.PlayerSettings
+Imports Stellaxy2.Textures
 Namespace Stellaxy2
 ''' <summary>
 ''' The Final Battle Screen - Moved here to properly
@@ -64,7 +70,7 @@ Public Class FSboom
         SpriteBatch.Begin(SpriteSortMode.Immediate, BlendState.AlphaBlend, SamplerState.PointClamp, DepthStencilState.Default, RasterizerState.CullNone, Nothing, Nothing)
         SpriteBatch.Draw(Starfield, New Rectangle(0, 0, 1280, 720), Color.White)
         ' The origin at half the ship's size centres it on pos.
-        If pos.Y > 200 Then SpriteBatch.Draw(Ship, New Rectangle(pos.X, pos.Y, Ship.Width, Ship.Height), Ship.Bounds, Color.White, 0, New Vector2(Ship.Width / 2, Ship.Height / 2), SpriteEffects.FlipVertically, 0)
+        If pos.Y > 200 Then SpriteBatch.Draw(PCInfo.Ship, New Rectangle(pos.X, pos.Y, PCInfo.Ship.Width, PCInfo.Ship.Height), PCInfo.Ship.Bounds, Color.White, 0, New Vector2(PCInfo.Ship.Width / 2, PCInfo.Ship.Height / 2), SpriteEffects.FlipVertically, 0)
 
         ' A 55 by 26 cell scaled eight times to 440 by 208, centred across the screen 10 pixels
         ' from the top. Explosion offsets use this same corner.
@@ -273,14 +279,14 @@ Public Class Intro
             If aminate > 10 Then
                 ' rot comes from Atan2(vel.X, vel.Y): (0, 1) gives 0 and (1, 0) gives a quarter
                 ' turn clockwise. A stopped ship gets Atan2(0, 0) = 0 and is drawn unrotated.
-                SpriteBatch.Draw(Ship, New Rectangle(Pos.X, Pos.Y, Ship.Width, Ship.Height), Ship.Bounds, Color.White, rot, New Vector2(Ship.Width / 2, Ship.Height / 2), SpriteEffects.None, 0)
+                SpriteBatch.Draw(PCInfo.Ship, New Rectangle(Pos.X, Pos.Y, PCInfo.Ship.Width, PCInfo.Ship.Height), PCInfo.Ship.Bounds, Color.White, rot, New Vector2(PCInfo.Ship.Width / 2, PCInfo.Ship.Height / 2), SpriteEffects.None, 0)
                 SpriteBatch.Draw(ShipF1, New Rectangle(Pos.X, Pos.Y, ShipF1.Width, ShipF1.Height), ShipF1.Bounds, Color.White, rot, New Vector2(ShipF1.Width / 2, ShipF1.Height / 2), SpriteEffects.None, 0)
             Else
-                SpriteBatch.Draw(Ship, New Rectangle(Pos.X, Pos.Y, Ship.Width, Ship.Height), Ship.Bounds, Color.White, rot, New Vector2(Ship.Width / 2, Ship.Height / 2), SpriteEffects.None, 0)
+                SpriteBatch.Draw(PCInfo.Ship, New Rectangle(Pos.X, Pos.Y, PCInfo.Ship.Width, PCInfo.Ship.Height), PCInfo.Ship.Bounds, Color.White, rot, New Vector2(PCInfo.Ship.Width / 2, PCInfo.Ship.Height / 2), SpriteEffects.None, 0)
                 SpriteBatch.Draw(ShipF2, New Rectangle(Pos.X, Pos.Y, ShipF2.Width, ShipF2.Height), ShipF2.Bounds, Color.White, rot, New Vector2(ShipF2.Width / 2, ShipF2.Height / 2), SpriteEffects.None, 0)
             End If
         Else
-            SpriteBatch.Draw(Ship, New Rectangle(Pos.X, Pos.Y, Ship.Width, Ship.Height), Ship.Bounds, Color.White, rot, New Vector2(Ship.Width / 2, Ship.Height / 2), SpriteEffects.None, 0)
+            SpriteBatch.Draw(PCInfo.Ship, New Rectangle(Pos.X, Pos.Y, PCInfo.Ship.Width, PCInfo.Ship.Height), PCInfo.Ship.Bounds, Color.White, rot, New Vector2(PCInfo.Ship.Width / 2, PCInfo.Ship.Height / 2), SpriteEffects.None, 0)
         End If
         SpriteBatch.End()
     End Sub

@@ -3,6 +3,8 @@ Imports Microsoft.Xna.Framework.Graphics
 Imports Microsoft.Xna.Framework.Input
 Imports Stellaxy2
 
+Imports Stellaxy2.MusicKeeper
+Imports Stellaxy2.Randomz
 Namespace Stellaxy2
 
 Public Class Fight_Drone

@@ -1,6 +1,9 @@
 Imports Microsoft.Xna.Framework
 Imports Microsoft.Xna.Framework.Graphics
 
+Imports Stellaxy2.EasterEggs
+Imports Stellaxy2.GlobalProcGen
+Imports Stellaxy2.PlanetMaker
 Namespace Stellaxy2
 Public Class GEN_SolarSystem
     ''' <summary>

@@ -3,6 +3,7 @@ Imports System.Windows.Forms
 Imports Microsoft.Xna
 Imports Microsoft.Xna.Framework.Input
 Imports Microsoft.Xna.Framework
+Imports Stellaxy2.DataBase
 Namespace Stellaxy2
 Partial Public Class GUIX : Inherits BaseScreen
 	''' <summary>
@@ -14,7 +15,7 @@ Partial Public Class GUIX : Inherits BaseScreen
 		' this method covers what was drawn before. Several blocks depend on that overlay order.
 		' PointClamp keeps small sprite-sheet cells hard-edged when they are scaled up, for
 		' example a 23 px cell stretched into the 81 px portrait box.
-		Globals.SpriteBatch.Begin(Graphics.SpriteSortMode.Immediate, Graphics.BlendState.AlphaBlend, Graphics.SamplerState.PointClamp, Nothing, Nothing, Nothing)
+		Globals.SpriteBatch.Begin(Microsoft.Xna.Framework.Graphics.SpriteSortMode.Immediate, Microsoft.Xna.Framework.Graphics.BlendState.AlphaBlend, Microsoft.Xna.Framework.Graphics.SamplerState.PointClamp, Nothing, Nothing, Nothing)
 		If USeME And ScreenManager.ShowGUI = True Then
 			' The backdrop is drawn first and stretched to GameSize so every later element lands
 			' on top of it.
@@ -312,7 +313,7 @@ Partial Public Class GUIX : Inherits BaseScreen
 					' division. With VelYX clamped to ±80, the angle runs from -0.5 at rest to 3.5
 					' at the clamp. Example: VelYX = 30 gives 1.0 radian. The origin (0, 0.5)
 					' pivots the 1 px high strip about its centre line.
-					Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(99, 660, -40, 1), New Rectangle(229, 449, 26, 1), Microsoft.Xna.Framework.Color.White, (Math.Abs(VelYX / 20) - 0.5), New Vector2(0, 0.5), Graphics.SpriteEffects.None, 0)
+					Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(99, 660, -40, 1), New Rectangle(229, 449, 26, 1), Microsoft.Xna.Framework.Color.White, (Math.Abs(VelYX / 20) - 0.5), New Vector2(0, 0.5), Microsoft.Xna.Framework.Graphics.SpriteEffects.None, 0)
 					Globals.SpriteBatch.DrawString(Fonts.OCRAEXT8, "Velocity: " + Chr(13) + Chr(10) + CStr(VelYI) + "mps", New Vector2(79, 631), Microsoft.Xna.Framework.Color.Red)
 					Select Case PCInfo.StarName
 						Case "Sun"
@@ -462,11 +463,11 @@ Partial Public Class GUIX : Inherits BaseScreen
 								' (15.5, 15.5). The destination point (50, 557) is therefore the
 								' centre, not the corner, and 62x62 is a 2x scale of the 31 px
 								' cell.
-								Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(50, 557, 62, 62), New Rectangle(247, 709, 31, 31), Galaxies.GA(Galaxy_View.selected).colours(0), Galaxies.GA(Galaxy_View.selected).rotate, New Vector2(15.5, 15.5), Graphics.SpriteEffects.None, 0)
+								Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(50, 557, 62, 62), New Rectangle(247, 709, 31, 31), Galaxies.GA(Galaxy_View.selected).colours(0), Galaxies.GA(Galaxy_View.selected).rotate, New Vector2(15.5, 15.5), Microsoft.Xna.Framework.Graphics.SpriteEffects.None, 0)
 							Case 60
-								Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(50, 557, 62, 62), New Rectangle(279, 709, 31, 31), Galaxies.GA(Galaxy_View.selected).colours(0), Galaxies.GA(Galaxy_View.selected).rotate, New Vector2(15.5, 15.5), Graphics.SpriteEffects.None, 0)
+								Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(50, 557, 62, 62), New Rectangle(279, 709, 31, 31), Galaxies.GA(Galaxy_View.selected).colours(0), Galaxies.GA(Galaxy_View.selected).rotate, New Vector2(15.5, 15.5), Microsoft.Xna.Framework.Graphics.SpriteEffects.None, 0)
 							Case 70
-								Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(50, 557, 62, 62), New Rectangle(311, 709, 31, 31), Galaxies.GA(Galaxy_View.selected).colours(0), Galaxies.GA(Galaxy_View.selected).rotate, New Vector2(15.5, 15.5), Graphics.SpriteEffects.None, 0)
+								Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(50, 557, 62, 62), New Rectangle(311, 709, 31, 31), Galaxies.GA(Galaxy_View.selected).colours(0), Galaxies.GA(Galaxy_View.selected).rotate, New Vector2(15.5, 15.5), Microsoft.Xna.Framework.Graphics.SpriteEffects.None, 0)
 							Case 80
 								Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(10, 515, 81, 81), New Rectangle(343, 709, 31, 31), Galaxies.GA(Galaxy_View.selected).colours(0))
 

@@ -6,21 +6,21 @@ Namespace Stellaxy2
 ''' <summary>
 ''' Shared state filled in by Game1; each field stays Nothing until Game1 sets it.
 ''' </summary>
-Public Class Globals
+Public Module Globals
 
 
-    Public Shared Content As ContentManager
+    Public Content As ContentManager
 
-    Public Shared Graphics As GraphicsDeviceManager
+    Public Graphics As GraphicsDeviceManager
 
-    Public Shared SpriteBatch As SpriteBatch
+    Public SpriteBatch As SpriteBatch
 
-    Public Shared GameTime As GameTime
+    Public GameTime As GameTime
 
-    Public Shared WindowFocused As Boolean
+    Public WindowFocused As Boolean
 
-    Public Shared GameSize As Vector2
+    Public GameSize As Vector2
 
-    Public Shared BackBuffer As RenderTarget2D
-End Class
+    Public BackBuffer As RenderTarget2D
+End Module
 End Namespace

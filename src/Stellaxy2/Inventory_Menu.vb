@@ -2,6 +2,10 @@ Imports Microsoft.Xna.Framework
 Imports Microsoft.Xna.Framework.Graphics
 Imports Microsoft.Xna.Framework.Input
 
+Imports Stellaxy2.Input
+Imports Stellaxy2.Inventory_Database
+Imports Stellaxy2.LanguageGen
+Imports Stellaxy2.ScreenManager
 Namespace Stellaxy2
 ''' <summary>
 ''' Popup offering Use and Toss for the shared invtiem, placed from the shared Pos grid cell.

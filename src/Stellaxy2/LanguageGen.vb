@@ -50,7 +50,7 @@ Public Class LanguageGen
                 For h = 0 To Word.Length - 1
                     If Word(h) = " " Then
                         For j = alpha To h
-                            RNGSeed += AscW(Word.Item(j))
+                            RNGSeed += AscW(Word.Chars(j))
                         Next
 
                         Call RNG.Fixed(0, 1, RNGSeed, True)
@@ -78,7 +78,7 @@ Public Class LanguageGen
                         LangProcedural += Word(h)
 
                         For j = alpha To h
-                            RNGSeed += AscW(Word.Item(j))
+                            RNGSeed += AscW(Word.Chars(j))
                         Next
 
                         Call RNG.Fixed(0, 1, RNGSeed, True)
@@ -142,7 +142,7 @@ Public Class LanguageGen
                     If Word(h) = " " Or Word(h) = "!" Then
                         If Word(h) = "!" Then LangProcedural += "99"
                         For j = alpha To h
-                            RNGSeed += AscW(Word.Item(j))
+                            RNGSeed += AscW(Word.Chars(j))
                         Next
 
                         Call RNG.Fixed(0, 1, RNGSeed, True)
@@ -166,7 +166,7 @@ Public Class LanguageGen
                 For h = 0 To Word.Length - 1
                     If Word(h) = " " Then
                         For j = alpha To h
-                            RNGSeed += AscW(Word.Item(j))
+                            RNGSeed += AscW(Word.Chars(j))
                         Next
 
                         Call RNG.Fixed(0, 1, RNGSeed, True)
@@ -197,7 +197,7 @@ Public Class LanguageGen
                 For h = 0 To Word.Length - 1
                     If Word(h) = " " Then
                         For j = alpha To h
-                            RNGSeed += AscW(Word.Item(j))
+                            RNGSeed += AscW(Word.Chars(j))
                         Next
 
                         Call RNG.Fixed(0, 1, RNGSeed, True)
@@ -221,7 +221,7 @@ Public Class LanguageGen
                 For h = 0 To Word.Length - 1
                     If Word(h) = " " Then
                         For j = alpha To h
-                            RNGSeed += AscW(Word.Item(j))
+                            RNGSeed += AscW(Word.Chars(j))
                         Next
 
                         Call RNG.Fixed(0, 1, RNGSeed, True)
@@ -245,7 +245,7 @@ Public Class LanguageGen
                 For h = 0 To Word.Length - 1
                     If Word(h) = " " Then
                         For j = alpha To h
-                            RNGSeed += AscW(Word.Item(j))
+                            RNGSeed += AscW(Word.Chars(j))
                         Next
 
                         Call RNG.Fixed(0, 1, RNGSeed, True)
@@ -272,7 +272,7 @@ Public Class LanguageGen
                 For h = 0 To Word.Length - 1
                     If Word(h) = " " Then
                         For j = alpha To h
-                            RNGSeed += AscW(Word.Item(j))
+                            RNGSeed += AscW(Word.Chars(j))
                         Next
 
                         Call RNG.Fixed(0, 1, RNGSeed, True)
@@ -297,7 +297,7 @@ Public Class LanguageGen
                 For h = 0 To Word.Length - 1
                     If Word(h) = " " Then
                         For j = alpha To h
-                            RNGSeed += AscW(Word.Item(j))
+                            RNGSeed += AscW(Word.Chars(j))
                         Next
 
                         Call RNG.Fixed(0, 1, RNGSeed, True)
@@ -321,7 +321,7 @@ Public Class LanguageGen
                 For h = 0 To Word.Length - 1
                     If Word(h) = " " Then
                         For j = alpha To h
-                            RNGSeed += AscW(Word.Item(j))
+                            RNGSeed += AscW(Word.Chars(j))
                         Next
 
                         Call RNG.Fixed(0, 1, RNGSeed, True)
@@ -345,7 +345,7 @@ Public Class LanguageGen
                 For h = 0 To Word.Length - 1
                     If Word(h) = " " Then
                         For j = alpha To h
-                            RNGSeed += AscW(Word.Item(j))
+                            RNGSeed += AscW(Word.Chars(j))
                         Next
 
                         Call RNG.Fixed(0, 1, RNGSeed, True)
@@ -369,7 +369,7 @@ Public Class LanguageGen
                 For h = 0 To Word.Length - 1
                     If Word(h) = " " Then
                         For j = alpha To h
-                            RNGSeed += AscW(Word.Item(j))
+                            RNGSeed += AscW(Word.Chars(j))
                         Next
 
                         Call RNG.Fixed(0, 1, RNGSeed, True)
@@ -393,7 +393,7 @@ Public Class LanguageGen
                 For h = 0 To Word.Length - 1
                     If Word(h) = " " Then
                         For j = alpha To h
-                            RNGSeed += AscW(Word.Item(j))
+                            RNGSeed += AscW(Word.Chars(j))
                         Next
 
                         Call RNG.Fixed(0, 1, RNGSeed, True)
@@ -417,7 +417,7 @@ Public Class LanguageGen
                 For h = 0 To Word.Length - 1
                     If Word(h) = " " Then
                         For j = alpha To h
-                            RNGSeed += AscW(Word.Item(j))
+                            RNGSeed += AscW(Word.Chars(j))
                         Next
 
                         Call RNG.Fixed(0, 1, RNGSeed, True)
@@ -441,7 +441,7 @@ Public Class LanguageGen
                 For h = 0 To Word.Length - 1
                     If Word(h) = " " Then
                         For j = alpha To h
-                            RNGSeed += AscW(Word.Item(j))
+                            RNGSeed += AscW(Word.Chars(j))
                         Next
 
                         Call RNG.Fixed(0, 1, RNGSeed, True)
@@ -465,7 +465,7 @@ Public Class LanguageGen
                 For h = 0 To Word.Length - 1
                     If Word(h) = " " Then
                         For j = alpha To h
-                            RNGSeed += AscW(Word.Item(j))
+                            RNGSeed += AscW(Word.Chars(j))
                         Next
 
                         Call RNG.Fixed(0, 1, RNGSeed, True)

@@ -2,6 +2,8 @@ Imports Microsoft.Xna.Framework
 Imports Microsoft.Xna.Framework.Graphics
 Imports Microsoft.Xna.Framework.Input
 
+Imports Stellaxy2.Input
+Imports Stellaxy2.ScreenManager
 Namespace Stellaxy2
 ''' <summary>
 ''' Popup with two entries: leave the current star, or close.

@@ -2,6 +2,7 @@ Imports Microsoft.Xna.Framework
 Imports Microsoft.Xna.Framework.Audio
 Imports Microsoft.Xna.Framework.Graphics
 Imports Microsoft.Xna.Framework.Input
+Imports Stellaxy2.DataBase
 Namespace Stellaxy2
 Public Class MPS2
     Inherits BaseScreen

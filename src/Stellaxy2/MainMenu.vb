@@ -2,6 +2,13 @@ Imports Microsoft.Xna.Framework
 Imports Microsoft.Xna.Framework.Input
 Imports Microsoft.Xna.Framework.Graphics
 
+Imports Stellaxy2.DataBase
+Imports Stellaxy2.Fonts
+Imports Stellaxy2.GameVersion
+Imports Stellaxy2.ModularShips
+Imports Stellaxy2.Moosiki
+Imports Stellaxy2.ScriptGrabber
+Imports Stellaxy2.Sounds
 Namespace Stellaxy2
 ''' <summary>
 ''' Start menu: entries are added in a fixed order, so MenuSelect 0 to 4 maps to new game, continue,

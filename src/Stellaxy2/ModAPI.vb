@@ -1,5 +1,7 @@
 Imports Microsoft.Xna.Framework
 
+Imports Stellaxy2.DataBase
+Imports Stellaxy2.PlanetMaker
 Namespace Stellaxy2
 Public Class ModAPI
     Public Shared ModList As List(Of String)

@@ -1,5 +1,9 @@
 Imports Microsoft.Xna.Framework
 
+Imports Stellaxy2.Battle
+Imports Stellaxy2.DataBase
+Imports Stellaxy2.PlayerSettings
+Imports Stellaxy2.Randomz
 Namespace Stellaxy2
 ''' <summary>
 ''' Values(640) declares upper bound 640, so the array holds 641 integers, indices 0 to 640.

@@ -154,7 +154,7 @@ Public Class Options
                         AddEntry("Business Email: business@studio.example", False)
                     End If
                 Case 4 'migrate
-                    Save_Migration_Tool.Show()
+                    Process.Start("mono", """" & My.Application.Info.DirectoryPath & "/Save_Migration_Tool.exe""")
                 Case 30 'Difficulty
                     Select Case Entries(3).Text
                         Case "Difficulty: Easy"

@@ -270,7 +270,7 @@ Public Class Orbit_Menu
                             ' deathtype is reset before the descent screen is created so a new
                             ' descent starts from 0. Both this menu and Orbit are unloaded, so
                             ' nothing here runs after this.
-                            GenerateTerrain.deathtype = 0
+                            MPS2.deathtype = 0
                             ScreenManager.AddScreen(New Descend())
                             GUI.Format = 6
                             ScreenManager.ShowGUI = False
@@ -449,7 +449,7 @@ Public Class Orbit_Menu
 
 
                     Case 1 'Probe sendy
-                        GenerateTerrain.deathtype = 0
+                        MPS2.deathtype = 0
                         ScreenManager.AddScreen(New Descend())
                         GUI.Format = 6
                         ScreenManager.ShowGUI = False

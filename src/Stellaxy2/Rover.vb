@@ -3,6 +3,8 @@ Imports Microsoft.Xna.Framework.Audio
 Imports Microsoft.Xna.Framework.Graphics
 Imports Microsoft.Xna.Framework.Input
 
+Imports Stellaxy2.GUI
+Imports Stellaxy2.MPS2
 Namespace Stellaxy2
 Public Class Rover
     Inherits BaseScreen

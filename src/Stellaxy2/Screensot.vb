@@ -2,6 +2,10 @@ Imports Microsoft.Xna.Framework
 Imports Microsoft.Xna.Framework.Graphics
 Imports Microsoft.Xna.Framework.Input
 
+Imports Stellaxy2.Fonts
+Imports Stellaxy2.Input
+Imports Stellaxy2.Randomz
+Imports Stellaxy2.Textures
 Namespace Stellaxy2
 Public Class Screensot : Inherits BaseScreen
     ''' <summary>

@@ -4,6 +4,9 @@ Imports Microsoft.Xna.Framework.Audio
 Imports Microsoft.Xna.Framework.Graphics
 Imports Microsoft.Xna.Framework.Input
 
+Imports Stellaxy2.DataBase
+Imports Stellaxy2.Fonts
+Imports Stellaxy2.PCInfo
 Namespace Stellaxy2
 ''' <summary>
 ''' Flight screen for one star system. The ship stays at screen centre and the world is shifted by
@@ -1031,13 +1034,13 @@ Public Class StarModule
             ' 0-10.
             If aminate > 10 Then
                 SpriteBatch.Draw(ShipF1, New Rectangle(GameSize.X / 2, GameSize.Y / 2, ShipF1.Width * 2, ShipF1.Height * 2), ShipF1.Bounds, Color.White, rot, New Vector2(ShipF1.Width / 2, ShipF1.Height / 2), SpriteEffects.None, 0)
-                SpriteBatch.Draw(Ship, New Rectangle(GameSize.X / 2, GameSize.Y / 2, Ship.Width * 2, Ship.Height * 2), Ship.Bounds, Color.White, rot, New Vector2(Ship.Width / 2, Ship.Height / 2), SpriteEffects.None, 0)
+                SpriteBatch.Draw(PCInfo.Ship, New Rectangle(GameSize.X / 2, GameSize.Y / 2, PCInfo.Ship.Width * 2, PCInfo.Ship.Height * 2), PCInfo.Ship.Bounds, Color.White, rot, New Vector2(PCInfo.Ship.Width / 2, PCInfo.Ship.Height / 2), SpriteEffects.None, 0)
             Else
                 SpriteBatch.Draw(ShipF2, New Rectangle(GameSize.X / 2, GameSize.Y / 2, ShipF2.Width * 2, ShipF2.Height * 2), ShipF2.Bounds, Color.White, rot, New Vector2(ShipF2.Width / 2, ShipF2.Height / 2), SpriteEffects.None, 0)
-                SpriteBatch.Draw(Ship, New Rectangle(GameSize.X / 2, GameSize.Y / 2, Ship.Width * 2, Ship.Height * 2), Ship.Bounds, Color.White, rot, New Vector2(Ship.Width / 2, Ship.Height / 2), SpriteEffects.None, 0)
+                SpriteBatch.Draw(PCInfo.Ship, New Rectangle(GameSize.X / 2, GameSize.Y / 2, PCInfo.Ship.Width * 2, PCInfo.Ship.Height * 2), PCInfo.Ship.Bounds, Color.White, rot, New Vector2(PCInfo.Ship.Width / 2, PCInfo.Ship.Height / 2), SpriteEffects.None, 0)
             End If
         Else
-            SpriteBatch.Draw(Ship, New Rectangle(GameSize.X / 2, GameSize.Y / 2, Ship.Width * 2, Ship.Height * 2), Ship.Bounds, Color.White, rot, New Vector2(Ship.Width / 2, Ship.Height / 2), SpriteEffects.None, 0)
+            SpriteBatch.Draw(PCInfo.Ship, New Rectangle(GameSize.X / 2, GameSize.Y / 2, PCInfo.Ship.Width * 2, PCInfo.Ship.Height * 2), PCInfo.Ship.Bounds, Color.White, rot, New Vector2(PCInfo.Ship.Width / 2, PCInfo.Ship.Height / 2), SpriteEffects.None, 0)
         End If
         ' Star pointer, using the same angle convention. Relative to the ship at screen centre the
         ' star sits at (offset.X, offset.Y), so −offset.Y turns screen-down into angle space. The

@@ -601,7 +601,7 @@ Public Class SunSS
     Public Overrides Sub Draw()
 #Region "BG"
         ' Immediate mode draws in call order, so everything below is painted back to front.
-        Globals.SpriteBatch.Begin(Graphics.SpriteSortMode.Immediate, Graphics.BlendState.AlphaBlend, Graphics.SamplerState.PointClamp, Nothing, Nothing, Nothing, Nothing)
+        Globals.SpriteBatch.Begin(SpriteSortMode.Immediate, BlendState.AlphaBlend, SamplerState.PointClamp, Nothing, Nothing, Nothing, Nothing)
         Globals.SpriteBatch.Draw(starfield, New Rectangle(0, 0, 1280, 720), Color.White)
         For c = 1 To Dust.Length - 1
             Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(Dust(c).Pos.X, Dust(c).Pos.Y, 1, 1), Color.Silver)

@@ -2,6 +2,9 @@ Imports Microsoft.Xna.Framework
 Imports Microsoft.Xna.Framework.Graphics
 Imports Microsoft.Xna.Framework.Input
 
+Imports Stellaxy2.DrawLive
+Imports Stellaxy2.Fonts
+Imports Stellaxy2.Input
 Namespace Stellaxy2
 Public Class TC_Main : Inherits BaseScreen
     Public Shared entering As Integer = 0
@@ -34,10 +37,10 @@ Public Class TC_Main : Inherits BaseScreen
         starfield = Retrieve()
 
         ' Arriving from a load skips the save once and clears Loading, so later arrivals save.
-        If Not Loading Then
-            Save.Save()
+        If Not Save.Loading Then
+            Save.n()
         Else
-            Loading = False
+            Save.Loading = False
         End If
 
         ' This check stops repeated visits from stacking more GlobalUpdate screens.

@@ -2,6 +2,8 @@ Imports Microsoft.Xna.Framework
 Imports Microsoft.Xna.Framework.Graphics
 Imports Microsoft.Xna.Framework.Input
 
+Imports Stellaxy2.Fonts
+Imports Stellaxy2.Textures
 Namespace Stellaxy2
 ''' <summary>
 ''' Flight screen for the Sun's system. The ship stays at the screen centre while the camera offset

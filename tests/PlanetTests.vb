@@ -158,6 +158,8 @@ Public Class PlanetTests
         NewGame()
         Descend(4)
         GameHost.Press(Keys.Enter)
+        ' Difficulty 0 brakes by itself (MPS2); the player alone thrusts here.
+        GameHost.Run(Sub() PlayerSettings.Difficulty = 1)
         GameHost.Run(Sub() PlayerSettings.fuel = 0)
         Dim v0 = State().v
         GameHost.Hold(Keys.W, 60)
@@ -176,6 +178,7 @@ Public Class PlanetTests
         Descend(4)
         GameHost.Press(Keys.Enter)
         GameHost.Run(Sub() PlayerSettings.Ores(105) = 9)
+        GameHost.Run(Sub() PlayerSettings.Difficulty = 1)
         For i = 0 To 100
             If State().dead > 0 Then Exit For
             GameHost.Frames(20)

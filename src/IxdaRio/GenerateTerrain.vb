@@ -1,8 +1,10 @@
+Imports Stellaxy2.DataBase
+Imports Stellaxy2.Randomz
 Imports System.Math
 Imports Microsoft.Xna.Framework
 Imports Microsoft.Xna.Framework.Audio
 Imports Microsoft.Xna.Framework.Graphics
-Namespace IxdaRio
+Namespace Stellaxy2
 ''' <summary>
 ''' This screen builds the whole surface on construction, then runs touchdown, rover, mining and
 ''' charging steps and draws the scene. Shared fields keep their values across instances.
@@ -54,7 +56,7 @@ Public Class GenerateTerrain
                 End If
         End Select
         ' The weather screen is added when the body has an atmosphere or any weather.
-        If Landing.atmosphere = True Or Landing.weather > 0 Then
+        If Landing.atmosphere = True Or Landing.weathert > 0 Then
             ScreenManager.AddScreen(New Weather)
         End If
         If hasocean = True Then

@@ -2,7 +2,7 @@ Imports Microsoft.Xna.Framework
 Imports Microsoft.Xna.Framework.Graphics
 Imports Microsoft.Xna.Framework.Input
 
-Namespace IxdaRio
+Namespace Stellaxy2
 ''' <summary>
 ''' Overview screen that slides in over the game. Constructing it pauses every other screen. Escape
 ''' resumes them at once and then slides the panels up until the screen unloads itself.

@@ -1,9 +1,9 @@
 Imports Microsoft.Xna.Framework
 Imports Microsoft.Xna.Framework.Input
 Imports Microsoft.Xna.Framework.Graphics
-Imports IxdaRio.RNG
+Imports Stellaxy2.RNG
 
-Namespace IxdaRio
+Namespace Stellaxy2
 ''' <summary>
 ''' Side-view planet screen. The terrain is painted once into chunk textures of 1280 by 2048, and
 ''' Draw only positions and scales them.

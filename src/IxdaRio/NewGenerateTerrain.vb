@@ -2,7 +2,7 @@ Imports Microsoft.Xna.Framework
 Imports Microsoft.Xna.Framework.Graphics
 Imports Microsoft.Xna.Framework.Input
 
-Namespace IxdaRio
+Namespace Stellaxy2
 ''' <summary>
 ''' Side-scrolling ground built from three chunks: world(1) is centred, world(0) sits to its left
 ''' and world(2) to its right. world(3) is never filled.

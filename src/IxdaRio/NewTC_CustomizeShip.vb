@@ -1,6 +1,6 @@
 Imports Microsoft.Xna.Framework, Microsoft.Xna.Framework.Graphics, Microsoft.Xna.Framework.Audio, Microsoft.Xna.Framework.Content, Microsoft.Xna.Framework.GamerServices, Microsoft.Xna.Framework.Input, Microsoft.Xna.Framework.Media
 
-Namespace IxdaRio
+Namespace Stellaxy2
 ''' <summary>
 ''' Ship customization screen with two steps. Step 0 picks one of six hulls (0 to 5) and one of
 ''' seventeen skins (0 to 16). Step 1 tints the skin with red, green and blue sliders. Confirming

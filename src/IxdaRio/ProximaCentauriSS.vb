@@ -2,7 +2,7 @@ Imports Microsoft.Xna.Framework
 Imports Microsoft.Xna.Framework.Graphics
 Imports Microsoft.Xna.Framework.Input
 
-Namespace IxdaRio
+Namespace Stellaxy2
 Public Class ProximaCentauriSS
     Inherits BaseScreen
     Public Shared scale As Integer = 1

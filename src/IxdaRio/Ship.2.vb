@@ -3,9 +3,6 @@ Imports Microsoft.Xna.Framework.Graphics
 Imports Microsoft.Xna.Framework.Input
 
 Namespace IxdaRio
-Public Class Docked
-
-End Class
 Public Class Shop
 
 End Class

@@ -1,0 +1,36 @@
+Imports System.Diagnostics
+Imports System.IO
+Imports Xunit
+
+''' <summary>
+''' Options "Migrate Old Save" runs the Save_Migration_Tool form under mono from the game's folder;
+''' here it runs from a copy of that folder and is clicked with xdotool, as a player would.
+''' </summary>
+Public Class MigrationTests
+    Private Shared Function Sh(cmd As String) As String
+        Dim p = Process.Start(New ProcessStartInfo("bash", "-c """ & cmd.Replace("""", "\""") & """") With {.RedirectStandardOutput = True})
+        Dim o = p.StandardOutput.ReadToEnd()
+        p.WaitForExit()
+        Return o.Trim()
+    End Function
+
+    <Fact>
+    Public Sub ScanListsTheOldSaveAndLoadCopiesItIntoSave()
+        Dim app = Path.Combine(Path.GetTempPath(), "migr" & Guid.NewGuid().ToString("N"), "game")
+        Directory.CreateDirectory(app)
+        File.Copy(Path.Combine(AppContext.BaseDirectory, "..", "..", "..", "..", "src", "bin", "Debug", "net10.0", "Save_Migration_Tool.exe"), Path.Combine(app, "Save_Migration_Tool.exe"))
+        ' The form builds its paths with "\", which Mono on Linux keeps as part of the name.
+        Directory.CreateDirectory(app & "\Content\Save")
+        File.WriteAllText(Path.Combine(app & "\Content\Save", "Sav.evraro"), "old")
+        Dim tool = Process.Start(New ProcessStartInfo("mono", "Save_Migration_Tool.exe") With {.WorkingDirectory = app})
+        Try
+            Dim w = Sh("xdotool search --sync --onlyvisible --name 'Save Migration Tool' | head -1; sleep 1")
+            Dim size = Sh("xdotool getwindowgeometry --shell " & w & " | grep HEIGHT | cut -d= -f2")
+            Sh("xdotool mousemove --window " & w & " 100 31 click 1; sleep 1; xdotool mousemove --window " & w & " 100 56 click 1; sleep 1")
+            Sh("xdotool mousemove --window " & w & " 100 " & (CInt(size) - 16) & " click 1; sleep 2")
+            Assert.Equal("old", File.ReadAllText(Path.Combine(app & "\Save", "Sav.evraro")))
+        Finally
+            tool.Kill()
+        End Try
+    End Sub
+End Class

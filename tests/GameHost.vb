@@ -176,13 +176,11 @@ Public Class GameHost
         Return Run(Function() ScreenList().Where(Function(s) s.State <> ScreenState.ShutDown).Select(Function(s) s.Name).ToArray())
     End Function
 
-    ''' <summary>Unloads every screen and adds these ones.</summary>
+    ''' <summary>Unloads every screen (ScreenManager.KillAll, as GameOver does) and adds these ones.</summary>
     Public Shared Sub Start(ParamArray screens As BaseScreen())
         Run(Sub()
                 ReleaseKeys()
-                For Each s In ScreenList().ToArray()
-                    s.Unload()
-                Next
+                ScreenManager.KillAll("")
                 For Each s In screens
                     ScreenManager.AddScreen(s)
                 Next
@@ -194,10 +192,14 @@ Public Class GameHost
         Run(Sub() Start(make()))
     End Sub
 
-    ''' <summary>ScreenManager's own list, found by its type so a renamed field still serves.</summary>
+    ''' <summary>
+    ''' ScreenManager's own list: the Shared field named Screens, else the first one of its type, so
+    ''' a renamed field still serves.
+    ''' </summary>
     Private Shared Function ScreenList() As List(Of BaseScreen)
         Dim f = GetType(ScreenManager).GetFields(BindingFlags.Static Or BindingFlags.NonPublic Or BindingFlags.Public).
-            First(Function(x) GetType(IEnumerable(Of BaseScreen)).IsAssignableFrom(x.FieldType))
+            Where(Function(x) GetType(IEnumerable(Of BaseScreen)).IsAssignableFrom(x.FieldType)).
+            OrderBy(Function(x) If(String.Equals(x.Name, "Screens", StringComparison.OrdinalIgnoreCase), 0, 1)).First()
         Return CType(f.GetValue(Nothing), IEnumerable(Of BaseScreen)).ToList()
     End Function
 

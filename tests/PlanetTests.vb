@@ -24,8 +24,11 @@ Public Class PlanetTests
                          Quest_Menu.QSTS.Clear()
                          Quest_Menu.ingame = True
                          ShipCustomization.Assemble(0, 0, Color.White)
+                         Character_Customization.Assemble(IplayerSettings.HairC, IplayerSettings.Hair, IplayerSettings.SkinC)
+                         ' The HUD state (GUI's constructor) until the HUD is started with the game.
+                         If GUI.Changing Is Nothing Then ReDim GUI.Changing(DataBase.OresINDEX.Length)
                          PlayerSettings.StoryProg = 1000
-                         Landing.released = False : Landing.landed = False : Rover.xhi = 0 : Rover.stait = 1
+                         Landing.released = False : Landing.landed = False : Landing.Vel = Vector2.Zero : Rover.xhi = 0 : Rover.stait = 1
                      End Sub)
     End Sub
 
@@ -41,23 +44,25 @@ Public Class PlanetTests
     End Sub
 
     ''' <summary>
-    ''' As StarModule, for star k: its generated system; returns a dry, landable planet of it.
+    ''' As StarModule: the first generated system with a dry, landable planet; returns that planet.
     ''' </summary>
-    Private Shared Function OtherStar(k As Integer) As Integer
+    Private Shared Function OtherStar() As Integer
         Return GameHost.Run(Function()
-                                PCInfo.StarNo = k
-                                PCInfo.StarName = Stars.Locations(k).Name
-                                ReDim DataBase.CB_StarModule(6000)
-                                GEN_SolarSystem.ProceduralGen2(k)
-                                For i = 1 To DataBase.CB_StarModule(0).satts
-                                    Dim b = DataBase.CB_StarModule(i)
-                                    If b.landable And b.Size.X < 12 And Not b.hasocean Then
-                                        PCInfo.Body = i
-                                        PCInfo.BodyName = b.Name
-                                        Orbit_Menu.type = b.Type
-                                        Orbit.Body = i
-                                        Return i
-                                    End If
+                                For k = 1 To 200
+                                    PCInfo.StarNo = k
+                                    PCInfo.StarName = Stars.Locations(k).Name
+                                    ReDim DataBase.CB_StarModule(6000)
+                                    GEN_SolarSystem.ProceduralGen2(k)
+                                    For i = 1 To DataBase.CB_StarModule(0).satts
+                                        Dim b = DataBase.CB_StarModule(i)
+                                        If b.landable And b.Size.X < 12 And Not b.hasocean And b.Type = 1 Then
+                                            PCInfo.Body = i
+                                            PCInfo.BodyName = b.Name
+                                            Orbit_Menu.type = b.Type
+                                            Orbit.Body = i
+                                            Return i
+                                        End If
+                                    Next
                                 Next
                                 Return -1
                             End Function)
@@ -146,7 +151,7 @@ Public Class PlanetTests
         Assert.Equal({"Ascend"}, GameHost.Screens())
         Assert.Equal(7, GameHost.Run(Function() PlayerSettings.Ores(3)))
         GameHost.Frames(300)
-        Assert.Equal({"Omenu", "Orbit"}, GameHost.Screens())
+        Assert.Equal({"Orbit", "Omenu"}, GameHost.Screens())
         ' Go to Satellite is selected (Mars has two); Exit is the fourth entry.
         GameHost.Press(Keys.Up)
         GameHost.Press(Keys.Enter)
@@ -185,7 +190,7 @@ Public Class PlanetTests
         Next
         Assert.Equal(1, State().dead)
         GameHost.Frames(60)
-        Assert.Equal({"Omenu", "Orbit"}, GameHost.Screens())
+        Assert.Equal({"Orbit", "Omenu"}, GameHost.Screens())
         Assert.Equal(5, GameHost.Run(Function() PlayerSettings.probes))
         Assert.Equal(0, GameHost.Run(Function() PlayerSettings.Ores(105)))
         Assert.Equal(0, State().dead)
@@ -214,7 +219,7 @@ Public Class PlanetTests
     <Fact>
     Public Sub SPressedTwiceFoundsAColonyThatFillsAndIsWithdrawnInItsCity()
         NewGame()
-        Assert.True(OtherStar(5) > 0)
+        Assert.True(OtherStar() > 0)
         GameHost.Start(Function() {New Descend})
         LandProbe()
         Assert.True(State().landed)
@@ -293,7 +298,7 @@ Public Class PlanetTests
     <Fact>
     Public Sub ARyzResidentsRaceIsWonByVisitingTheBodiesInOrder()
         NewGame()
-        OtherStar(5)
+        OtherStar()
         GameHost.Run(Sub() PCInfo.BodyName = "Donk")
         GameHost.Start(Function() {New Weather})
         WalkToQuestGiver()

@@ -104,6 +104,9 @@ Public Class GUI
         End If
     End Sub
     Overrides Sub Draw()
+        ' GUIX draws this version's bar from the state kept here; while it is in use this older
+        ' bar draws nothing.
+        If GUIX.USeME Then Exit Sub
         ' Immediate sorting draws in call order, so later calls cover earlier ones. Several blocks
         ' rely on this to replace an icon already drawn. PointClamp keeps small source sprites
         ' sharp when scaled up, such as 23 to 81 pixels.

@@ -600,7 +600,7 @@ Partial Public Class LoreBook
                             Else
                                 PlayerSettings.Hints = True
                             End If
-                            GUI.refresh()
+                            GUIX.refresh()
                         Case 1
                             ' Difficulty cycles 0, 1, 2, 3 and back to 0; any other value is left
                             ' as it is.

@@ -134,7 +134,7 @@ Public Class MainMenu
                 Quest_Menu.QSTS.Clear()
                 Volume()
                 Galaxies.Init()
-                GUI.refresh()
+                GUIX.refresh()
                 Stars.LoadDefaults()
                 PCInfo.StarName = "Sun"
                 SunSS.scene = True
@@ -146,7 +146,7 @@ Public Class MainMenu
 
 
                 Stories.Init()
-                GUI.refresh()
+                GUIX.refresh()
                 ' Substring(0, 1) throws if Skins is empty.
                 If PlayerSettings.Skins.Substring(0, 1) = "0" Then
                     PlayerSettings.Skins = "1" & PlayerSettings.Skins.Substring(1)

@@ -43,8 +43,9 @@ Public Class MainMenu
         AddEntry(GrabText(8), True)
 
         Dim S As String = "Rosalind"
-        ' Seed is added to, not reset, so every new MainMenu adds each character code cubed again,
-        ' e.g. code 82 adds 551368.
+        ' Seed starts again from 0, so every MainMenu gives the same seed: each character code
+        ' cubed, e.g. code 82 adds 551368.
+        PCInfo.Seed = 0
         For i As Integer = 0 To S.ToCharArray.Length - 1
             PCInfo.Seed += AscW(S.ToCharArray(i, 1)) ^ 3
         Next
@@ -90,6 +91,7 @@ Public Class MainMenu
                     ScreenManager.UnloadScreen("TitleScreen")
                     ScreenManager.UnloadScreen("MainMenu")
                     Save.Loading = False
+                    Character_Customization.Scrn = 0
                     ScreenManager.AddScreen(New Character_Customization)
                 Case 1
 

@@ -1004,7 +1004,7 @@ Public Class Quest_Menu : Inherits BaseScreen
             IO.File.Create(Save.loc & "\Quests.ecroso").Dispose()
             Dim line As String = ""
             For i = 0 To Items.Count - 1
-                line += "~" & Items(i).Name & "`" & Items(i).Description & "@" & Items(i).Objective & "#" & Items(i).Goal & "%" & Items(i).GualQuantity & "^" & Items(i).Destination & "{" & Items(i).Destination2 & "}" & Items(i).RewardType & "[" & Items(i).Reward & "]" & Items(i).RewardSubt & "|" & Items(i).RewardNam & "   " & "\" & Items(i).galaxy & vbNewLine
+                line += "~" & Items(i).Name & "`" & Items(i).Description & "@" & Items(i).Objective & "#" & Items(i).Goal & "%" & Items(i).GualQuantity & "^" & Items(i).Destination & "{" & Items(i).Destination2 & "}" & Items(i).RewardType & "[" & Items(i).Reward & "]" & Items(i).RewardSubt & "|" & Items(i).RewardNam & "\" & Items(i).galaxy & vbNewLine
             Next
             IO.File.WriteAllText(Save.loc & "\Quests.ecroso", line)
             IO.File.Create(Save.loc & "\Quests2.ecroso").Dispose()

@@ -233,8 +233,8 @@ Public Class Save
 
         ' Makes sure the quest file exists before LoadQ runs. This is outside the Try block, so it
         ' throws if the Save folder itself is missing.
-        If Not IO.File.Exists(loc + "\Quests2.evraro") Then
-            IO.File.Create(loc + "\Quests2.evraro").Dispose()
+        If Not IO.File.Exists(loc + "\Quests2.ecroso") Then
+            IO.File.Create(loc + "\Quests2.ecroso").Dispose()
         End If
 
         Try

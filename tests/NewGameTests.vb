@@ -64,7 +64,7 @@ Public Class NewGameTests
         Assert.Empty(Quest_Menu.Items)
     End Sub
 
-    <Fact(Skip:="SunSS needs the Debug, HUD, Quest Menu and Tutorial screens (ScreenManager issue)")>
+    <Fact>
     Public Sub TutorialUnlocksSteering()
         NewGame("AB")
         GameHost.Frames(120) ' the arrival zoom
@@ -108,7 +108,8 @@ Public Class NewGameTests
         Assert.Equal(4321, PlayerSettings.Moneys)
         Assert.Equal(17, PlayerSettings.Ores(2))
         Assert.Equal(3, PlayerSettings.Inventory.First(Function(i) i.Name = "Space Rock").value)
-        Assert.Equal(9, Quest_Menu.Items.Count)
+        ' The Trade Centre completed "Save your game!"; the quest log saves itself after that.
+        Assert.Equal(8, Quest_Menu.Items.Count)
     End Sub
 
     <Fact>

@@ -29,10 +29,9 @@ Public Class ScreenTests
         GameHost.Start(Function() {New TitleScreen, New MainMenu})
         GameHost.Frames(400)
         Dim menu = GameHost.Run(Function() ScreenManager.FindSc("MainMenu"))
-        Dim sel = CInt(GetType(MainMenu).GetField("MenuSelect", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(menu))
-        For i = sel To 1
+        Do Until CInt(GetType(MainMenu).GetField("MenuSelect", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(menu)) = 2
             GameHost.Press(Keys.Down)
-        Next
+        Loop
         GameHost.Press(Keys.Enter)
         Assert.Equal({"Options"}, GameHost.Screens())
         GameHost.Press(Keys.Enter)
@@ -40,30 +39,17 @@ Public Class ScreenTests
     End Sub
 
     <Fact>
-    Public Sub NewGameQuestLogOpensWithQAndTheTutorialPagesRunWithEnterUntilTheShipSteers()
+    Public Sub QOpensTheQuestLogOverTheFrozenSystemAndQClosesIt()
         GameHost.Start(Function() {New Naming})
         GameHost.Press(Keys.Enter)
-        GameHost.Frames(150)
-        Assert.Equal({"SunSS"}, GameHost.Screens())
-        Dim fuel = Function() GameHost.Run(Function() PlayerSettings.ShipFuel)
-        Dim full = fuel()
-        GameHost.Hold(Keys.W, 5)
-        Assert.Equal(full, fuel())
+        GameHost.Frames(20)
+        Dim states = Function() GameHost.Run(Function() {ScreenManager.FindSc("Quest Menu").State, ScreenManager.FindSc("SunSS").State, ScreenManager.FindSc("GUIX").State})
+        Assert.Equal({ScreenState.Special, ScreenState.Active, ScreenState.Active}, states())
         GameHost.Press(Keys.Q)
-        Assert.Equal(ScreenState.Active, GameHost.Run(Function() ScreenManager.FindSc("Quest Menu").State))
-        Assert.Equal(ScreenState.Frozen, GameHost.Run(Function() ScreenManager.FindSc("SunSS").State))
+        Assert.Equal({ScreenState.Active, ScreenState.Frozen, ScreenState.Frozen}, states())
+        Assert.True(GameHost.Run(Function() GUI.openedq))
         GameHost.Press(Keys.Q)
-        Assert.Equal(ScreenState.Special, GameHost.Run(Function() ScreenManager.FindSc("Quest Menu").State))
-        GameHost.Frames(210)
-        Assert.Equal(2, GameHost.Run(Function() Tutorial.TaskStep))
-        For page = 3 To 12
-            GameHost.Press(Keys.Enter)
-            Assert.Equal(page, GameHost.Run(Function() Tutorial.TaskStep))
-        Next
-        GameHost.Frames(60)
-        Assert.Equal(13, GameHost.Run(Function() Tutorial.TaskStep))
-        GameHost.Hold(Keys.W, 5)
-        Assert.True(fuel() < full)
+        Assert.Equal({ScreenState.Special, ScreenState.Active, ScreenState.Active}, states())
     End Sub
 
     <Fact>
@@ -131,6 +117,7 @@ Public Class ScreenTests
         Dim back As New Probe("Back")
         GameHost.Start(back)
         GameHost.Run(Sub()
+                         DataBase.ORESLOAD()
                          Shop_Menu.menunum = 0
                          ScreenManager.AddScreen(New Shop_Menu)
                      End Sub)

@@ -100,11 +100,13 @@ Public Class ScreenManager
     End Sub
 
     ''' <summary>
-    ''' A screen runs only if it was Active or Special when the pass began and still is, so one
-    ''' added, resumed or frozen by another screen's input starts on the next frame and the same
-    ''' key press is not handled twice.
+    ''' Nothing runs while the window is not focused (Game1 sets WindowFocused for this). A screen
+    ''' runs only if it was Active or Special when the pass began and still is, so one added,
+    ''' resumed or frozen by another screen's input starts on the next frame and the same key
+    ''' press is not handled twice.
     ''' </summary>
     Public Sub Update()
+        If Not Globals.WindowFocused Then Return
         Dim running = All()
         Dim was = running.Select(Function(s) s.State).ToArray()
         Dim top As BaseScreen = Nothing

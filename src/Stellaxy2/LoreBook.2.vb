@@ -395,6 +395,146 @@ Partial Public Class LoreBook
             End If
         End If
     End Sub
+    ''' <summary>
+    ''' Tab names in menuselect order (left column 0 to 4, right column 5 to 9), and the menu each
+    ''' one opens, as the Enter handling in HandleInput maps them.
+    ''' </summary>
+    Shared ReadOnly Tabs As String() = {"Lore Book", "Inventory", "Help", "Guide", "Studies", "Settings", "Communicator", "Colonies", "Constellation", "Scanner"}
+    Shared ReadOnly TabMenus As Integer() = {1, 2, 3, 4, 9, 5, 6, 12, 8, 13}
+    ''' <summary>
+    ''' Draws the tablet over the dimmed screen: the tab grid, or the open tab with its list and the
+    ''' selection in gold, in the style of the shop and option menus.
+    ''' </summary>
+    Public Overrides Sub Draw()
+        Dim sb = Globals.SpriteBatch
+        sb.Begin(SpriteSortMode.Immediate, BlendState.AlphaBlend, SamplerState.PointClamp, DepthStencilState.Default, RasterizerState.CullNone)
+        sb.Draw(Textures.Null, New Rectangle(0, 0, 1280, 720), Color.Black * 0.8)
+        sb.Draw(Textures.Null, New Rectangle(190, 70, 900, 580), Color.Gray)
+        sb.Draw(Textures.Null, New Rectangle(200, 80, 880, 560), New Color(20, 20, 30))
+        If Array.IndexOf(TabMenus, menu) > -1 Then
+            sb.DrawString(Fonts.OCRAEXT, Tabs(Array.IndexOf(TabMenus, menu)), New Vector2(210, 85), Color.Gold)
+        End If
+        Select Case menu
+            Case 0
+                For i = 0 To 9
+                    Dim c As Color = Color.White
+                    If i = 9 And ScannerApp = False Then c = Color.Gray
+                    If i = menuselect Then c = Color.Gold
+                    sb.DrawString(Fonts.OCRAEXT, Tabs(i), New Vector2(300 + (i \ 5) * 400, 160 + (i Mod 5) * 90), c)
+                Next
+            Case 1 'Lore: the alien list, and the selected entry's bio and artifact pages
+                For i = LBscroll To Math.Min(LBscroll + 24, DataBase.Aliens.Length - 1)
+                    Dim c As Color = Color.Gray
+                    If DataBase.Aliens(i).Interacted Then c = Color.White
+                    If i = lbsel.X Then c = Color.Gold
+                    sb.DrawString(Fonts.Arial_14, i & " " & DataBase.Aliens(i).Name, New Vector2(210, 120 + (i - LBscroll) * 20), c)
+                Next
+                Dim al As Alien = DataBase.Aliens(lbsel.X)
+                If al.Interacted Then
+                    sb.DrawString(Fonts.OCRAEXT, al.Name, New Vector2(450, 120), Color.White)
+                    sb.DrawString(Fonts.Arial_14, al.HomePlanet & vbNewLine & al.bio, New Vector2(450, 150), Color.LightGray)
+                    If lbsel.Y > -1 Then
+                        sb.DrawString(Fonts.Arial_14, "< " & (lbsel.Y + 1) & " >", New Vector2(450, 330), Color.Gold)
+                        If lbsel.Y < al.Artifacts.Length AndAlso al.Artifacts(lbsel.Y) IsNot Nothing Then
+                            sb.Draw(Textures.SS, New Rectangle(450, 360, 58, 58), al.Artifacts(lbsel.Y).texture, Color.White)
+                            sb.DrawString(Fonts.Arial_14, al.Artifacts(lbsel.Y).name, New Vector2(520, 360), Color.White)
+                            sb.DrawString(Fonts.Arial_14, al.Artifacts(lbsel.Y).loretext, New Vector2(450, 430), Color.LightGray)
+                        End If
+                    End If
+                End If
+            Case 2 'Inventory: 21 by 11 slots, invsel picks slot Y * 21 + X
+                For y = 0 To 10
+                    For x = 0 To 20
+                        Dim it As InventoryItem = PlayerSettings.Inventory(y * 21 + x)
+                        Dim r As New Rectangle(210 + x * 41, 120 + y * 41, 40, 40)
+                        If x = invsel.X And y = invsel.Y Then sb.Draw(Textures.Null, New Rectangle(r.X - 1, r.Y - 1, 42, 42), Color.Red)
+                        sb.Draw(Textures.Null, r, Color.White)
+                        If it.Name <> "" Then
+                            sb.Draw(Textures.SS, r, ItemImages.Inentory(it.Name), Color.White)
+                            sb.DrawString(Fonts.Arial_8, it.value, New Vector2(r.X + 1, r.Y + 28), Color.Black)
+                        End If
+                    Next
+                Next
+                Dim sel As InventoryItem = PlayerSettings.Inventory(invsel.Y * 21 + invsel.X)
+                If sel.Name <> "" Then
+                    sb.DrawString(Fonts.Arial_14, sel.Name & " x" & sel.value, New Vector2(210, 575), Color.Gold)
+                    sb.DrawString(Fonts.Arial_8, Inventory_Database.GrabInvInfo(sel.Name), New Vector2(210, 595), Color.LightGray)
+                End If
+            Case 4 'Guide: overall progress and one box per objective FindPorgress counted
+                sb.DrawString(Fonts.OCRAEXT, progrs & "%", New Vector2(210, 130), Color.White)
+                sb.Draw(Textures.Null, New Rectangle(210, 170, 860, 20), Color.Gray)
+                sb.Draw(Textures.Null, New Rectangle(210, 170, 860 * Math.Min(progrs, 100) / 100, 20), Color.Lime)
+                For i = 0 To Objectives.Length - 1
+                    sb.Draw(Textures.Null, New Rectangle(210 + i * 50, 210, 40, 40), If(Objectives(i) = "1", Color.Lime, Color.DimGray))
+                Next
+            Case 5 'Settings: hints, difficulty, music, sounds and vocal tracks
+                Dim rows As String() = {"Hints: " & If(PlayerSettings.Hints, "On", "Off"), "Difficulty: " & PlayerSettings.Difficulty, "Music: " & PlayerSettings.Music, "Sounds: " & PlayerSettings.Sounds, "Vocal Tracks: " & PlayerSettings.VocalTracks}
+                Dim vols As Integer() = {-1, -1, PlayerSettings.Music, PlayerSettings.Sounds, PlayerSettings.VocalTracks}
+                For i = 0 To 4
+                    sb.DrawString(Fonts.OCRAEXT, rows(i), New Vector2(260, 150 + i * 80), If(i = optsel, Color.Gold, Color.White))
+                    If vols(i) > -1 Then
+                        sb.Draw(Textures.Null, New Rectangle(650, 155 + i * 80, 300, 16), Color.Gray)
+                        sb.Draw(Textures.Null, New Rectangle(650, 155 + i * 80, vols(i) * 3, 16), If(i = optsel, Color.Gold, Color.White))
+                    End If
+                Next
+            Case 6 'Communicator
+                If Comsc = 0 Then
+                    ' The 13-wide grid of 78 aliens; only the ones met can be called.
+                    For i = 0 To 77
+                        Dim r As New Rectangle(230 + (i Mod 13) * 64, 120 + (i \ 13) * 74, 60, 70)
+                        If i = ComAl Then sb.Draw(Textures.Null, New Rectangle(r.X - 2, r.Y - 2, 64, 74), Color.Red)
+                        sb.Draw(Textures.SS, r, DataBase.Aliens(i).CommsImg, Color.White)
+                        If Not DataBase.Aliens(i).Interacted Then sb.Draw(Textures.Null, r, Color.Black * 0.7)
+                    Next
+                    If DataBase.Aliens(ComAl).Interacted Then sb.DrawString(Fonts.OCRAEXT, DataBase.Aliens(ComAl).Name, New Vector2(230, 580), Color.Gold)
+                Else
+                    ' The player on the left and the alien on the right, as TradeView draws them;
+                    ' talkingsides.Y is 1 while the alien speaks.
+                    Dim al As Alien = DataBase.Aliens(ComAl)
+                    sb.Draw(IplayerSettings.PlayerTexComms, New Rectangle(210, 120, 215, 265), New Rectangle(0, 0, 43, 53), Color.White)
+                    If al.Idle(0) Is Nothing Then
+                        sb.Draw(Textures.SS, New Rectangle(855, 120, 215, 265), al.CommsImg, Color.White)
+                    ElseIf talkingsides.Y = 1 Then
+                        sb.Draw(al.Talk(talkanim \ 20), New Rectangle(855, 120, 215, 265), New Rectangle(0, 0, 43, 53), Color.White)
+                    Else
+                        sb.Draw(al.Idle(idleanim \ 20), New Rectangle(855, 120, 215, 265), New Rectangle(0, 0, 43, 53), Color.White)
+                    End If
+                    sb.DrawString(Fonts.OCRAEXT, al.Name, New Vector2(855, 390), Color.White)
+                    sb.Draw(Textures.Null, New Rectangle(210, 430, 860, 200), Color.White)
+                    Dim lines As String() = {"Tell me a little bit about your species.", "Do you have any quests for me?", "Nevermind."}
+                    Select Case Comsc
+                        Case 2, 5
+                            If GUI.IncomingCall And Comsc = 5 Then
+                                sb.DrawString(Fonts.Arial_14, CommsNotif.Dialogue, New Vector2(220, 440), Color.Black)
+                            ElseIf ComAl > 0 Then
+                                sb.Draw(speech, New Rectangle(220, 440, speech.Width, speech.Height), Color.White)
+                            End If
+                        Case 3
+                            For i = 0 To 2
+                                sb.DrawString(Fonts.Arial_14, lines(i), New Vector2(220, 440 + i * 30), If(i = ComDiOp, Color.DarkRed, Color.Black))
+                            Next
+                        Case 4
+                            sb.DrawString(Fonts.Arial_14, lines(ComDiOp), New Vector2(220, 440), Color.Black)
+                    End Select
+                End If
+            Case 12 'Colonies: four bases from Colosel, each with its place, ore and storage
+                For i = Colosel To Math.Min(Colosel + 3, PlayerSettings.Bases.Length - 1)
+                    Dim b As PlanetBase = PlayerSettings.Bases(i)
+                    If b.Location.X <> -1 Then
+                        sb.Draw(Textures.Null, New Rectangle(210, 130 + (i - Colosel) * 120, 860, 110), New Color(60, 60, 70))
+                        sb.DrawString(Fonts.Arial_14, b.Location.X & ", " & b.Location.Y & ", " & b.Location.Z, New Vector2(220, 135 + (i - Colosel) * 120), Color.White)
+                        sb.Draw(Textures.Null, New Rectangle(220, 165 + (i - Colosel) * 120, 30, 30), DataBase.OresINDEX(b.Production).Colour)
+                        sb.DrawString(Fonts.Arial_14, DataBase.OresINDEX(b.Production).Name & " x" & b.Storage.value, New Vector2(260, 170 + (i - Colosel) * 120), Color.White)
+                    End If
+                Next
+            Case 13 'Scanner: the inventory list, and the value read by Enter
+                For i = Math.Max(0, scansel - 10) To Math.Min(scansel + 10, PlayerSettings.Inventory.Length - 1)
+                    sb.DrawString(Fonts.Arial_14, PlayerSettings.Inventory(i).Name, New Vector2(210, 330 + (i - scansel) * 20), If(i = scansel, Color.Gold, Color.White))
+                Next
+                If scanval <> 0 Then sb.DrawString(Fonts.OCRAEXT, "$" & Math.Round(scanval, 2), New Vector2(700, 330), Color.Lime)
+        End Select
+        sb.End()
+    End Sub
     'Talking
 End Class
 End Namespace

@@ -410,7 +410,7 @@ Public Class Shop_Menu
                                 tempprice.X = Items(selecteditem).Price.X 'to buy 1
                                 staite = 2
                                 tempprice.Y = tempprice.X * BSamt
-                            ElseIf BSamt <= PlayerSettings.Ores(selecteditem) Then 'sell
+                            ElseIf Not yesno And BSamt <= PlayerSettings.Ores(selecteditem) Then 'sell
                                 tempprice.X = Items(selecteditem).Price.Y 'to sell 1
                                 staite = 3
                                 tempprice.Y = tempprice.X * BSamt
@@ -776,7 +776,7 @@ Public Class Shop_Menu
                         Case "Rover Flotation Device"
                             PlayerSettings.AddToInv("Rover Flotation Device", 1)
                             PlayerSettings.HasFloatie = True
-                        Case "Ourti Easter Egg Finder"
+                        Case "Ourti Easter Egg Detector"
                             PlayerSettings.AddToInv("Ourti Easter Egg Finder", 1)
                         Case "Value-o-metre"
                             PlayerSettings.AddToInv("Value-o-metre", 1)
@@ -898,9 +898,9 @@ Public Class Shop_Menu
                     Items(selecteditem).Price.X = -1
 
                     Dim ski As Char() = PlayerSettings.Skins.ToCharArray()
-                    ' This sets character selecteditem + 2 to "1". Draw reads the same position at
-                    ' i + 2.
-                    ski(selecteditem + 2) = "1"
+                    ' This sets character selecteditem + 2 in the current ship type's block to "1",
+                    ' the position New, Draw and the shipyard read.
+                    ski(selecteditem + 2 + (PlayerSettings.ShipType * 16)) = "1"
                     ' .NET strings cannot be changed in place, so Skins is rebuilt character by
                     ' character from the edited array.
                     PlayerSettings.Skins = ""
@@ -1452,9 +1452,9 @@ Public Class Shop_Menu
                         Else
                             SpriteBatch.DrawString(Fonts.Arial_14, "Buy: $" & Math.Round(Items(i).Price.X, 2), New Vector2(460, 280 + (i * 51) + offset), Color.Green)
                         End If
-                        ' CDbl parses the single character at i + 2. That character must be a
+                        ' CDbl parses the single character at i + 2 in the ship type's block. It must be a
                         ' digit, or the conversion throws during Draw.
-                        If CDbl(PlayerSettings.Skins.Substring(i + 2, 1)) = 1 Then
+                        If CDbl(PlayerSettings.Skins.Substring(i + 2 + (PlayerSettings.ShipType * 16), 1)) = 1 Then
                             SpriteBatch.Draw(Textures.Null, New Rectangle(460, 250 + (i * 51) + offset, 350, 50), Color.Black * 0.3)
                             SpriteBatch.DrawString(Fonts.Arial_14, "You have this Item", New Vector2(590, 280 + (i * 51) + offset), Color.DarkRed)
                         End If

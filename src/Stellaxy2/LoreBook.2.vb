@@ -442,10 +442,10 @@ Partial Public Class LoreBook
                         End If
                     End If
                 End If
-            Case 2 'Inventory: 21 by 11 slots, invsel picks slot Y * 21 + X
+            Case 2 'Inventory: invsel moves over 21 by 11 cells; slot i sits at its Loc (i Mod 20, i \ 20)
                 For y = 0 To 10
                     For x = 0 To 20
-                        Dim it As InventoryItem = PlayerSettings.Inventory(y * 21 + x)
+                        Dim it As InventoryItem = If(x < 20, PlayerSettings.Inventory(y * 20 + x), New InventoryItem With {.Name = ""})
                         Dim r As New Rectangle(210 + x * 41, 120 + y * 41, 40, 40)
                         If x = invsel.X And y = invsel.Y Then sb.Draw(Textures.Null, New Rectangle(r.X - 1, r.Y - 1, 42, 42), Color.Red)
                         sb.Draw(Textures.Null, r, Color.White)
@@ -455,8 +455,8 @@ Partial Public Class LoreBook
                         End If
                     Next
                 Next
-                Dim sel As InventoryItem = PlayerSettings.Inventory(invsel.Y * 21 + invsel.X)
-                If sel.Name <> "" Then
+                Dim sel As InventoryItem = PlayerSettings.Inventory(invsel.Y * 20 + invsel.X)
+                If invsel.X < 20 AndAlso sel.Name <> "" Then
                     sb.DrawString(Fonts.Arial_14, sel.Name & " x" & sel.value, New Vector2(210, 575), Color.Gold)
                     sb.DrawString(Fonts.Arial_8, Inventory_Database.GrabInvInfo(sel.Name), New Vector2(210, 595), Color.LightGray)
                 End If

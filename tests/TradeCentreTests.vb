@@ -8,22 +8,38 @@ Imports Xunit
 ''' the shipyard, the tablet and the quest log.
 ''' </summary>
 Public Class TradeCentreTests
+    Implements IDisposable
+
     ''' <summary>Databases, default player and textures, as Continue leaves them; every walker back at the left edge.</summary>
     Private Shared Sub NewPlayer()
         GameHost.Run(Sub()
-                         DataBase.ORESLOAD() : DataBase.UPGRADELOAD() : DataBase.ALIENSLOAD()
+                         DataBase.ORESLOAD() : DataBase.UPGRADELOAD() : DataBase.ALIENSLOAD() : Galaxies.Init()
                          PlayerSettings.Reset(True)
                          Quest_Menu.Items.Clear() : Quest_Menu.QSTS.Clear()
                          Character_Customization.Assemble(IplayerSettings.HairC, IplayerSettings.Hair, IplayerSettings.SkinC)
                          Character_Customization.AssembleComms(IplayerSettings.HairC, IplayerSettings.Hair, IplayerSettings.SkinC)
                          ModularShips.Assemble(0, 0, Color.White)
                          ModularShips.ShipSel = 0 : ModularShips.SkinSel = 0
-                         LoreBook.menu = 0
-                         Dim start As New Rectangle(0, 440, 44, 116)
-                         TC_Main.player = start : NewTC_Shop.player = start : NewTC_Upgrades.player = start
-                         NewTC_Repair.player = start : NewTC_Market.player = start : NewTC_AlienShop.player = start
-                         TC_Main.entering = 0 : NewTC_Market.entering = 0
+                         LoreBook.menu = 0 : GUI.IncomingCall = False
                      End Sub)
+        ResetWalkers()
+    End Sub
+
+    ''' <summary>
+    ''' The rooms keep their walker in a Shared field that only walking out resets; a test that ends
+    ''' inside a room puts them back for the next test, and undoes the barber's Scrn.
+    ''' </summary>
+    Private Shared Sub ResetWalkers()
+        Dim start As New Rectangle(0, 440, 44, 116)
+        TC_Main.player = start : NewTC_Shop.player = start : NewTC_Upgrades.player = start
+        NewTC_Repair.player = start : NewTC_Market.player = start : NewTC_AlienShop.player = start
+        TC_Main.entering = 0 : NewTC_Market.entering = 0
+        Character_Customization.Scrn = 0
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        GameHost.Run(Sub() ScreenManager.KillAll(""))
+        ResetWalkers()
     End Sub
 
     ''' <summary>From TC_Main's left edge, walks into door n's zone (9 px a frame) and goes in.</summary>
@@ -75,7 +91,7 @@ Public Class TradeCentreTests
         PlayerSettings.AddToInv("Quick-Sell Card", 1)
         PlayerSettings.Ores(0) = 10
         PlayerSettings.Ores(1) = 3
-        GameHost.Start(Function() {New NewTC_Shop})
+        EnterDoor(2)
         Keys_(Keys.S)
         Assert.Equal(100 + 10 * 0.9 + 3 * 14.4, PlayerSettings.Moneys, 6)
         Assert.Equal(0, PlayerSettings.Ores.Sum())
@@ -146,19 +162,15 @@ Public Class TradeCentreTests
     <Fact>
     Public Sub BarberBehindMarketDoorFiveRestylesAndReturnsToTheMarket()
         NewPlayer()
-        Try
-            EnterDoor(3)
-            GameHost.Hold(Keys.D, 100)
-            Keys_(Keys.W)
-            GameHost.Frames(100)
-            Assert.Contains("CharCustom", GameHost.Screens())
-            Dim before = IplayerSettings.PlayerTex
-            Keys_(Keys.Enter, Keys.Enter, Keys.Enter)
-            Assert.Contains("NTC_Market", GameHost.Screens())
-            Assert.NotSame(before, IplayerSettings.PlayerTex)
-        Finally
-            Character_Customization.Scrn = 0
-        End Try
+        EnterDoor(3)
+        GameHost.Hold(Keys.D, 100)
+        Keys_(Keys.W)
+        GameHost.Frames(100)
+        Assert.Contains("CharCustom", GameHost.Screens())
+        Dim before = IplayerSettings.PlayerTex
+        Keys_(Keys.Enter, Keys.Enter, Keys.Enter)
+        Assert.Contains("NTC_Market", GameHost.Screens())
+        Assert.NotSame(before, IplayerSettings.PlayerTex)
     End Sub
 
     <Fact>

@@ -18,7 +18,7 @@ Public Class DrawLive
         Canvas = New RenderTarget2D(device, target.Width, target.Height, False, SurfaceFormat.Color, DepthFormat.None, 0, RenderTargetUsage.PreserveContents)
         device.SetRenderTarget(Canvas)
         device.Clear(Color.Transparent)
-        Batch.Begin(SpriteSortMode.Immediate, BlendState.NonPremultiplied, SamplerState.PointClamp)
+        Batch.Begin(SpriteSortMode.Immediate, BlendState.AlphaBlend, SamplerState.PointClamp)
         Batch.Draw(target, New Rectangle(0, 0, target.Width, target.Height), Color.White)
     End Sub
 

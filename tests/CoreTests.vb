@@ -42,10 +42,9 @@ Public Class CoreTests
 
     <Fact>
     Public Sub MainMenuSelectionMovesWithWSAndArrowsSkippingDisabledContinue()
+        GameHost.Run(Sub() IO.File.Delete(Save.loc & "\Sav.evraro")) ' no save: Continue is greyed out
         GameHost.Start(Function() {New TitleScreen, New MainMenu})
         Dim selected = Function() GameHost.Run(Function() CInt(GetType(MainMenu).GetField("MenuSelect", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(ScreenManager.FindSc("MainMenu"))))
-        Dim continueOn = GameHost.Run(Function() CType(GetType(MainMenu).GetField("Entries", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(ScreenManager.FindSc("MainMenu")), List(Of MenuEntry))(1).Enabled)
-        Assert.False(continueOn) ' no save in the test's program folder
         GameHost.Frames(200) ' the ship fades in, then the menu slides up
         Assert.Equal(0, selected())
         GameHost.Press(Keys.Down)

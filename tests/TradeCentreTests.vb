@@ -10,7 +10,7 @@ Imports Xunit
 Public Class TradeCentreTests
     Implements IDisposable
 
-    ''' <summary>Databases, default player and textures, as Continue leaves them; every walker back at the left edge.</summary>
+    ''' <summary>Databases, default player and textures, HUD off, as Continue leaves them; every walker back at the left edge.</summary>
     Private Shared Sub NewPlayer()
         GameHost.Run(Sub()
                          DataBase.ORESLOAD() : DataBase.UPGRADELOAD() : DataBase.ALIENSLOAD() : Galaxies.Init()
@@ -20,7 +20,7 @@ Public Class TradeCentreTests
                          Character_Customization.AssembleComms(IplayerSettings.HairC, IplayerSettings.Hair, IplayerSettings.SkinC)
                          ModularShips.Assemble(0, 0, Color.White)
                          ModularShips.ShipSel = 0 : ModularShips.SkinSel = 0
-                         LoreBook.menu = 0 : GUI.IncomingCall = False
+                         LoreBook.menu = 0 : GUI.IncomingCall = False : ScreenManager.ShowGUI = False
                      End Sub)
         ResetWalkers()
     End Sub
@@ -218,7 +218,7 @@ Public Class TradeCentreTests
         For Each n In {"A", "B", "C"}
             Quest_Menu.QSTS.Add(Quest_Menu.QSTcreate(n, "", 4, 0, New Vector4(-1), New Vector4(-1), 0, 0, 0, "", Vector4.Zero, 0, "", "", 0, 0))
         Next
-        GameHost.Start(Function() {New TC_Main, New Quest_Menu})
+        GameHost.Start(Function() {New TC_Main}) ' the Quest Menu is one of the screens ScreenManager keeps
         Keys_(Keys.Q, Keys.S, Keys.S, Keys.Enter)
         Assert.Equal({"C", "B", "A"}, Quest_Menu.QSTS.Select(Function(q) q.Name).ToArray())
         Keys_(Keys.Q)
@@ -231,7 +231,7 @@ Public Class TradeCentreTests
         PlayerSettings.StoryProg = 1
         PCInfo.BodyName = "Octopopoulos" : PCInfo.StarName = "Kalamari"
         Quest_Menu.Items.Add(Quest_Menu.SLcreate("Investigate an Oceanic Planet", "A large ocean planet spotted, signs of possible life detected.", 5, -1, 0, "Octopopoulos, Kalamari", "N/a", 0, 10000, 0, "StQ"))
-        GameHost.Start(Function() {New Quest_Menu})
+        GameHost.Start()
         GameHost.Frames(2)
         Assert.Equal(2, PlayerSettings.StoryProg)
         Assert.Equal(10100.0, PlayerSettings.Moneys)
@@ -244,5 +244,13 @@ Public Class TradeCentreTests
         GameHost.Start(Function() {New TC_Main})
         GameHost.Hold(Keys.D, 150)
         Assert.Equal({"TitleScreen", "MainMenu"}, GameHost.Screens().Where(Function(s) s <> "GlobalUpdate").ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub DoorSixUndocks()
+        NewPlayer()
+        EnterDoor(6)
+        Assert.Contains("Exitin", GameHost.Screens())
+        Assert.DoesNotContain("TC_Main", GameHost.Screens())
     End Sub
 End Class

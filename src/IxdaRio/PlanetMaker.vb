@@ -66,7 +66,6 @@ Public Class PlanetMaker
             DrawLive.Modify(Textures.SS, New Rectangle(0, 0, 31, 31),
                                          New Rectangle(129, 486, 31, 31),
                                          alph)
-            FinSurface = DrawLive.Retrieve
 
             If RNG.Fixed(0, 100, seed, False) > 1000 Then
                 Dim msize As Integer = RNG.Fixed(32, 80, seed, False)

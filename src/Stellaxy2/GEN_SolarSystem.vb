@@ -14,12 +14,14 @@ Public Class GEN_SolarSystem
     ''' <summary>
     ''' Fills DataBase.CB_StarModule for one system. Entry 0 is the star, entries 1 to the planet
     ''' count are planets, the other low entries are asteroids, and moon copies go from the planet
-    ''' count plus 100 upward. It always returns 0.
+    ''' count plus 100 upward. sys is the system's star, Stars.Locations(seed) unless one is
+    ''' given. It always returns 0.
     ''' </summary>
-    Public Shared Function ProceduralGen2(seed As Integer)
+    Public Shared Function ProceduralGen2(seed As Integer, Optional sys As Star = Nothing)
         ' The seed goes to RNG before any other draw in this function.
         RNG.Fixed(0, 0, seed, True)
-        Dim aliens As Integer = Stars.Locations(seed).Planets
+        If sys Is Nothing Then sys = Stars.Locations(seed)
+        Dim aliens As Integer = sys.Planets
         Dim distance As Integer = RNG.Fixed(50, 80)
         ' This index is drawn before aliens can be cleared below. The entry at this index gets the
         ' extra 120 gap, and later asteroids are placed relative to its Dist.
@@ -30,7 +32,7 @@ Public Class GEN_SolarSystem
         Dim PLL As Integer = 0
         ' A star of size 50 gets no planets, so every entry from 1 up stays an asteroid and no
         ' moons are made.
-        If Stars.Locations(PCInfo.StarNo).Size = 50 Then aliens = 0
+        If sys.Size = 50 Then aliens = 0
         For i = 0 To DataBase.CB_StarModule.Length - 1
             DataBase.CB_StarModule(i) = New SolarBody
             DataBase.CB_StarModule(i).Parent = New Point(640, 360)
@@ -100,8 +102,8 @@ Public Class GEN_SolarSystem
                 DataBase.CB_StarModule(i).Speed = (1000 - distance) / ((distance ^ 2) * 10)
                 DataBase.CB_StarModule(i).Size.X = RNG.Fixed(4, 15)
                 DataBase.CB_StarModule(i).Size.Y = DataBase.CB_StarModule(i).Size.X
-                DataBase.CB_StarModule(i).Colour = Stars.Locations(seed).PlanetData(i)
-                DataBase.CB_StarModule(i).Life = Stars.Locations(seed).PlanetDataL(i)
+                DataBase.CB_StarModule(i).Colour = sys.PlanetData(i)
+                DataBase.CB_StarModule(i).Life = sys.PlanetDataL(i)
                 ' Life planets are capped at 11 so they stay below the gas giant size of 12 and
                 ' remain landable.
                 If DataBase.CB_StarModule(i).Life > 0 And DataBase.CB_StarModule(i).Size.X >= 12 Then DataBase.CB_StarModule(i).Size = New Point(11, 11)
@@ -317,14 +319,14 @@ Public Class GEN_SolarSystem
             End If
         Next
         ' This can scatter every body between 100 and 10000. The next block can still override it.
-        If Stars.Locations(PCInfo.StarNo).Handmade = False Then 'ability for planets to possibly spread across the centre
+        If sys.Handmade = False Then 'ability for planets to possibly spread across the centre
             If RNG.Fixed(1, 100) < 10 Then
                 For i = 0 To DataBase.CB_StarModule.Length - 1
                     DataBase.CB_StarModule(i).Dist = RNG.Free(100, 10000)
                 Next
             End If
         End If
-        If Stars.Locations(PCInfo.StarNo).Handmade = False Then 'ability for planets to possibly spread across the centre
+        If sys.Handmade = False Then 'ability for planets to possibly spread across the centre
             If RNG.Fixed(1, 100) < 10 Then
                 For i = 0 To DataBase.CB_StarModule.Length - 1
                     ' This lays bodies out in rings. With a modulus of 3, Dist runs 100, 200, 300,
@@ -334,16 +336,16 @@ Public Class GEN_SolarSystem
             End If
         End If
         ' This must stay after the layout blocks because it overrides every Dist they set.
-        If Stars.Locations(PCInfo.StarNo).Type <> 0 Then 'Additional launch point.
+        If sys.Type <> 0 Then 'Additional launch point.
             For i = 0 To DataBase.CB_StarModule.Length - 1
                 DataBase.CB_StarModule(i).Dist = 1000000
             Next
-            Console.WriteLine(Stars.Locations(PCInfo.StarNo).Type)
+            Console.WriteLine(sys.Type)
         End If
         ' The star's satts holds the planet count.
         DataBase.CB_StarModule(0).satts = aliens
-        If Stars.Locations(PCInfo.StarNo).Handmade = False Then
-            DataBase.CB_StarModule(0).Colour = Stars.Locations(PCInfo.StarNo).colour
+        If sys.Handmade = False Then
+            DataBase.CB_StarModule(0).Colour = sys.colour
             DataBase.CB_StarModule(0).StartPOS = New Point(640, 360)
             Dim Size As Integer = RNG.Fixed(25, 100)
             DataBase.CB_StarModule(0).Size = New Point(Size, Size)
@@ -353,24 +355,24 @@ Public Class GEN_SolarSystem
             DataBase.CB_StarModule(0).Dist = 1
             DataBase.CB_StarModule(0).Name = PCInfo.StarName
             DataBase.CB_StarModule(0).Type = 0
-            DataBase.CB_StarModule(0).Stype = Stars.Locations(PCInfo.StarNo).Type
+            DataBase.CB_StarModule(0).Stype = sys.Type
             DataBase.CB_StarModule(0).showme = True
             ' The star's AirFriction carries PLL, the life planet's distance before its gap. For
             ' example, starting at 60 with the life planet at index 0, this is 60.
             DataBase.CB_StarModule(0).AirFriction = PLL
         Else
-            DataBase.CB_StarModule(0).Colour = Stars.Locations(PCInfo.StarNo).colour
+            DataBase.CB_StarModule(0).Colour = sys.colour
             DataBase.CB_StarModule(0).StartPOS = New Point(640, 360)
             Dim Size As Integer = RNG.Fixed(25, 100)
             ' Handmade stars take their stored size instead of the drawn one.
-            DataBase.CB_StarModule(0).Size = New Point(Stars.Locations(PCInfo.StarNo).Size, Stars.Locations(PCInfo.StarNo).Size)
+            DataBase.CB_StarModule(0).Size = New Point(sys.Size, sys.Size)
             DataBase.CB_StarModule(0).Speed = 0
             DataBase.CB_StarModule(0).RotationSpeed = 1000
             DataBase.CB_StarModule(0).Parent = New Point(640, 360)
             DataBase.CB_StarModule(0).Dist = 1
-            DataBase.CB_StarModule(0).Name = Stars.Locations(PCInfo.StarNo).Name
+            DataBase.CB_StarModule(0).Name = sys.Name
             DataBase.CB_StarModule(0).Type = 0
-            DataBase.CB_StarModule(0).Stype = Stars.Locations(PCInfo.StarNo).Type
+            DataBase.CB_StarModule(0).Stype = sys.Type
             DataBase.CB_StarModule(0).showme = True
             DataBase.CB_StarModule(0).AirFriction = PLL
         End If
@@ -381,8 +383,28 @@ Public Class GEN_SolarSystem
 
         Return 0
     End Function
+    ''' <summary>
+    ''' Fills DataBase.CB_StarModule for the system behind a warp gate. That system has no entry
+    ''' in Stars.Locations, so its star is rolled here from the seed and ProceduralGen2 lays the
+    ''' bodies out around it under the star's name, which PCInfo.StarName takes. It always
+    ''' returns 0.
+    ''' </summary>
     Public Shared Function ProceduralGen3(seed As Integer)
-
+        ' DarkStarModule counts the seed down from Integer.MaxValue. ProceduralGen2 adds the save
+        ' seed and the body index to it for the planet textures, so it is brought below 10^9 first.
+        seed = seed Mod 1000000000
+        RNG.Fixed(0, 0, seed, True)
+        Dim dark As New Star
+        ' At least one planet, with no life on any of them, around a dim star.
+        dark.Planets = RNG.Fixed(1, 13)
+        For P = 0 To dark.Planets
+            dark.PlanetData(P) = New Color(RNG.Fixed(0, 255), RNG.Fixed(0, 255), RNG.Fixed(0, 255))
+        Next
+        dark.colour = New Color(RNG.Fixed(0, 80), RNG.Fixed(0, 80), RNG.Fixed(0, 80))
+        dark.Name = NameP.Create(seed, 1)
+        PCInfo.StarName = dark.Name
+        ProceduralGen2(seed, dark)
+        Return 0
     End Function
 End Class
 End Namespace

@@ -109,6 +109,7 @@ Public Class CelestialBodyMenu
             Sounds.MenuBeep.Play(PlayerSettings.Sounds / 100, 0.0, 0.0)
             SunSS.freeze = False
             StarModule.freeze = False
+            DarkStarModule.freeze = False
             ScreenManager.UnloadScreen("CBMenu")
         End If
         ' Cont triggers the current selection without a key press.
@@ -125,7 +126,10 @@ Public Class CelestialBodyMenu
                         GUI.Format = 4
                         StarModule.Thrust.Stop()
                         ScreenManager.UnloadScreen("StarModule")
+                        ScreenManager.UnloadScreen("DarkStarModule")
                         ScreenManager.UnloadScreen("CBMenu")
+                        DarkStarModule.scene = True
+                        DarkStarModule.scale = 1
                         If DataBase.CB_StarModule(PCInfo.Body).Name = "Warp Gate" Then
                             ScreenManager.AddScreen(New DarkStarModule)
                         ElseIf DataBase.CB_StarModule(PCInfo.Body).Name = "Qwarp Gate" Then
@@ -161,6 +165,7 @@ Public Class CelestialBodyMenu
                                         GUI.Format = 4
                                         StarModule.Thrust.Stop()
                                         ScreenManager.UnloadScreen("StarModule")
+                                        ScreenManager.UnloadScreen("DarkStarModule")
                                     End If
                             End Select
                             ScreenManager.UnloadScreen("CBMenu")
@@ -183,6 +188,7 @@ Public Class CelestialBodyMenu
                                 StarModule.freeze = False
                                 StarModule.scale = 1
                                 ScreenManager.UnloadScreen("StarModule")
+                                ScreenManager.UnloadScreen("DarkStarModule")
                         End Select
                         Orbit.Body = PCInfo.Body
                         ScreenManager.UnloadScreen("CBMenu")
@@ -198,6 +204,7 @@ Public Class CelestialBodyMenu
                 Case 2
                     SunSS.freeze = False
                     StarModule.freeze = False
+                    DarkStarModule.freeze = False
                     Supernova.freeze = False
                     ScreenManager.UnloadScreen("CBMenu")
             End Select

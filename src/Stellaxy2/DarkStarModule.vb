@@ -396,7 +396,7 @@ Public Class DarkStarModule
         If AniTime > 50 And scene Then
             AniTime = 0
             For q As Integer = 0 To DataBase.CB_StarModule.Length - 1
-                Call DataBase.CB_StarModule(q).LOGIC_StarModule()
+                Call DataBase.CB_StarModule(q).LOGIC_StarModule(True)
                 If q > 0 Then
                     ' A child body's Parent is its parent's StartPOS moved into screen space by
                     ' offset. parint must point to a valid slot, and 0 means no parent.
@@ -474,7 +474,7 @@ Public Class DarkStarModule
             Next
 
             For q As Integer = 0 To DataBase.CB_StarModule.Length - 1
-                Call DataBase.CB_StarModule(q).LOGIC_StarModule()
+                Call DataBase.CB_StarModule(q).LOGIC_StarModule(True)
                 If q > 0 Then
                     If DataBase.CB_StarModule(q).parint > 0 Then
                         DataBase.CB_StarModule(q).Parent = New Point(DataBase.CB_StarModule(DataBase.CB_StarModule(q).parint).StartPOS.X - offset.X, DataBase.CB_StarModule(DataBase.CB_StarModule(q).parint).StartPOS.Y - offset.Y)

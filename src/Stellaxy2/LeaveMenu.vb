@@ -80,6 +80,7 @@ Public Class LeaveMenu
                                 StarModule.scale = 1
                                 StarModule.Thrust.Stop()
                                 UnloadScreen("StarModule")
+                                UnloadScreen("DarkStarModule")
                             End If
                     End Select
                     UnloadScreen("LeaveMenu")

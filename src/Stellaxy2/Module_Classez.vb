@@ -413,15 +413,18 @@ Public Class SolarBody
             End If
         End If
     End Sub
-    Sub LOGIC_StarModule()
+    Sub LOGIC_StarModule(Optional dark As Boolean = False)
+        ' DarkStarModule moves and zooms a view of its own.
+        Dim scale As Integer = StarModule.scale, offset As Point = StarModule.offset
+        If dark Then scale = DarkStarModule.scale : offset = DarkStarModule.offset
         If destroyed = True Then
             Drawable = False
         Else
 
             Rotation += RotationSpeed
-            orbit += Speed / StarModule.scale
+            orbit += Speed / scale
 
-            Dim distt As Integer = Dist * StarModule.scale
+            Dim distt As Integer = Dist * scale
 
 
             Dim posx As Integer = Math.Floor(distt * Math.Sin(orbit))
@@ -433,7 +436,7 @@ Public Class SolarBody
                 posy = (CInt(Math.Floor(distt * Math.Cos(orbit))) / veri.Y)
 
             End If
-            MiniMap = New Point(((StarModule.offset.X + posx) / 600) * vari, ((StarModule.offset.Y + posy) / 700) * vari)
+            MiniMap = New Point(((offset.X + posx) / 600) * vari, ((offset.Y + posy) / 700) * vari)
 
             If MiniMap.X > -100 And MiniMap.X < 100 And MiniMap.Y > -50 And MiniMap.Y < 50 Then
                 Showing = True
@@ -441,9 +444,9 @@ Public Class SolarBody
                 Showing = False
 
             End If
-            StartPOS = New Point(StarModule.offset.X + Parent.X + posx, StarModule.offset.Y + Parent.Y + posy)
-            Drawpt = New Point(StartPOS.X - Size.X / 2 * StarModule.scale / 2, StartPOS.Y - Size.Y / 2 * StarModule.scale / 2)
-            DrawSz = New Point(Size.X * StarModule.scale, Size.Y * StarModule.scale)
+            StartPOS = New Point(offset.X + Parent.X + posx, offset.Y + Parent.Y + posy)
+            Drawpt = New Point(StartPOS.X - Size.X / 2 * scale / 2, StartPOS.Y - Size.Y / 2 * scale / 2)
+            DrawSz = New Point(Size.X * scale, Size.Y * scale)
             RotDr = New Vector2(15.5, 15.5)
             Dim Ratio As Single = Size.X / Size.Y
             Dim extra As Single

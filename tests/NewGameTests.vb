@@ -122,9 +122,11 @@ Public Class NewGameTests
                          DataBase.Aliens(2).StoryProg = 5
                          IplayerSettings.Hair = 2
                          IplayerSettings.HairC = New Color(10, 20, 30)
+                         DataBase.Upgrades(20).Uses = 0 ' the Basic Gun bought
                          Save.n()
                          PlayerSettings.Reset(True)
                          DataBase.ALIENSLOAD()
+                         DataBase.UPGRADELOAD()
                          Quest_Menu.Items.Clear()
                          Quest_Menu.QSTS.Clear()
                          Save.Load()
@@ -137,6 +139,7 @@ Public Class NewGameTests
         Assert.Equal(5, DataBase.Aliens(2).StoryProg)
         Assert.Equal(2, IplayerSettings.Hair)
         Assert.Equal(New Color(10, 20, 30), IplayerSettings.HairC)
+        Assert.Equal({1, 0, 1, 1}, {DataBase.Upgrades(18).Uses, DataBase.Upgrades(20).Uses, DataBase.Upgrades(21).Uses, DataBase.Upgrades(25).Uses})
         Assert.Equal(65 ^ 3 + 66 ^ 3, PCInfo.Seed)
 
         ' A save from before the second quest file: Load makes it, so LoadQ finds it.

@@ -280,11 +280,11 @@ Public Class Save
             PCInfo.StarNo = ugh(56)
             PCInfo.StarName = ugh(57)
             PCInfo.BodyName = ugh(58)
-            ' Each character at position b goes to Upgrades(b). Position 19 is skipped to match
-            ' the index n leaves out when saving.
+            ' n leaves Upgrades(19) out, so Upgrades(b) after it is at position b - 1; the
+            ' closing "1" is not read.
             For b = 0 To ugh(59).Length - 1
                 If Not b = 19 Then
-                    DataBase.Upgrades(b).Uses = ugh(59).Substring(b, 1)
+                    DataBase.Upgrades(b).Uses = ugh(59).Substring(If(b > 19, b - 1, b), 1)
                 End If
             Next
             For b = 0 To PlayerSettings.Achievements.Length - 1

@@ -40,6 +40,7 @@ Public Class NewGameTests
 
     <Fact>
     Public Sub NewGameReachesSunSS()
+        GameHost.Run(Sub() Character_Customization.Scrn = 1) ' as the barber leaves it
         NewGame("AB")
         Dim screens = GameHost.Screens()
         Assert.Contains("SunSS", screens)

@@ -126,8 +126,8 @@ Public Class FlightTests
         GameHost.Frames(150)
         Assert.Equal(Stars.Locations(star).Planets, DataBase.CB_StarModule(0).satts)
         GameHost.Run(Sub()
-                         DataBase.CB_StarModule(300).Name = "Warp Gate"
-                         Over(DataBase.CB_StarModule(300), StarModule.offset)
+                         DataBase.CB_StarModule(6000).Name = "Warp Gate"
+                         Over(DataBase.CB_StarModule(6000), StarModule.offset)
                      End Sub)
         GameHost.Frames(3)
         Assert.Equal("Warp Gate", PCInfo.BodyName)

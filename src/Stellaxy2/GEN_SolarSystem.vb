@@ -226,7 +226,7 @@ Public Class GEN_SolarSystem
                 ' and the index.
                 DataBase.Photigropho(i) = createplanet(i, seed + PCInfo.Seed + i, DataBase.CB_StarModule(i).Size.X)
 
-                DataBase.CB_StarModule(i).Name = NameP.Create(i + PCInfo.StarNo + PCInfo.Seed, 1)
+                DataBase.CB_StarModule(i).Name = NameP.Create(i + seed + PCInfo.Seed, 1)
                 If DataBase.CB_StarModule(i).atmosphere = True Then DataBase.CB_StarModule(i).AirFriction = RNG.Fixed(1, 1000) / 100
                 ' At size 10 this gives 0.03 + 0.04 = 0.07, replacing the 100 set for gas giants.
                 DataBase.CB_StarModule(i).Gravity = 0.03 + 0.004 * DataBase.CB_StarModule(i).Size.X

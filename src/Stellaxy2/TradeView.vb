@@ -12,13 +12,14 @@ Public Class TradeView : Inherits BaseScreen
     Dim value As Integer
     Dim Alvalue As Integer
     ''' <summary>
-    ''' Shared, so the Enter step carries over between TradeView instances, and New does not reset
-    ''' it. 0 shows the help text, 1 is picking and pricing, and 2 acts on the verdict.
+    ''' Shared; New puts it back to 0. 0 shows the help text, 1 is picking and pricing, and 2 acts
+    ''' on the verdict.
     ''' </summary>
     Public Shared statei As Integer = 0
     Public Sub New()
         Name = "TradeView"
         State = ScreenState.Active
+        statei = 0
 
         scren = New Texture2D(Graphics.GraphicsDevice, 1280, 720)
         DrawLive.Send(scren)

@@ -8,11 +8,20 @@ Imports Xunit
 ''' made by Naming, then opens the screen the player would be on.
 ''' </summary>
 Public Class GalaxyTests
+    ''' <summary>Title menu → New Game → Character_Customization (Enter ×3) → Naming (Enter) → SunSS.</summary>
     Private Shared Sub NewGame()
-        GameHost.Start(Function() {New Naming})
-        GameHost.Press(Keys.Enter)
-        GameHost.Frames(12)
+        GameHost.Run(Sub() IO.File.Delete(Save.loc & "\Sav.evraro"))
+        GameHost.Start(Function() {New TitleScreen, New MainMenu})
+        Do While GameHost.Run(Function() MainMenu.slide) < 0
+            GameHost.Frames(10)
+        Loop
+        For i = 1 To 5
+            GameHost.Press(Keys.Enter)
+        Next
+        GameHost.Frames(15)
         Assert.Contains("SunSS", GameHost.Screens())
+        ' A new game keeps the galaxy of the last one (PCInfo.Reset leaves it): start in the Milky Way.
+        GameHost.Run(Sub() PCInfo.Galaxy = 0)
     End Sub
 
     ''' <summary>Opens the galaxy map with the pan position at loc and lets it pick its target.</summary>
@@ -37,7 +46,7 @@ Public Class GalaxyTests
         Dim fuel = GameHost.Run(Function() PlayerSettings.ShipFuel)
         GameHost.Press(Keys.Enter)
         Assert.Equal({"HyperDrive"}, GameHost.Screens())
-        Assert.Equal(fuel - cost, GameHost.Run(Function() PlayerSettings.ShipFuel), 2)
+        Assert.Equal(fuel - cost, GameHost.Run(Function() PlayerSettings.ShipFuel), 0.01)
         Assert.True(IO.File.Exists(crash))
         GameHost.Press(Keys.Enter)
         Assert.Equal({"StarModule"}, GameHost.Screens())
@@ -52,11 +61,11 @@ Public Class GalaxyTests
         GameHost.Run(Sub() PlayerSettings.ShipFuel = CSng(cost - 0.5))
         GameHost.Press(Keys.Enter)
         Assert.Equal({"Galaxy Map"}, GameHost.Screens())
-        Assert.Equal(cost - 0.5, GameHost.Run(Function() PlayerSettings.ShipFuel), 2)
+        Assert.Equal(cost - 0.5, GameHost.Run(Function() PlayerSettings.ShipFuel), 0.01)
         GameHost.Run(Sub() PlayerSettings.ShipFuel = CSng(cost + 0.5))
         GameHost.Press(Keys.Enter)
         Assert.Equal({"HyperDrive"}, GameHost.Screens())
-        Assert.Equal(0.5, GameHost.Run(Function() PlayerSettings.ShipFuel), 2)
+        Assert.Equal(0.5, GameHost.Run(Function() PlayerSettings.ShipFuel), 0.01)
     End Sub
 
     <Fact>
@@ -133,6 +142,7 @@ Public Class GalaxyTests
         GameHost.Frames(3)
         GameHost.Press(Keys.Enter)
         Assert.Equal({"Station"}, GameHost.Screens())
+        Assert.Equal(2, GameHost.Run(Function() Station.Species))
         GameHost.Frames(60)
         GameHost.Press(Keys.Enter)
         GameHost.Press(Keys.S)

@@ -8,6 +8,13 @@ Imports Xunit
 ''' made by Naming, then opens the screen the player would be on.
 ''' </summary>
 Public Class GalaxyTests
+    Implements IDisposable
+
+    ''' <summary>The map turns the HUD on; hand the next test the game as the title menu leaves it.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        GameHost.Run(Sub() ScreenManager.ShowGUI = False)
+    End Sub
+
     ''' <summary>Title menu → New Game → Character_Customization (Enter ×3) → Naming (Enter) → SunSS.</summary>
     Private Shared Sub NewGame()
         GameHost.Run(Sub() IO.File.Delete(Save.loc & "\Sav.evraro"))
@@ -87,6 +94,7 @@ Public Class GalaxyTests
     <Fact>
     Public Sub DockingShowsTheTradeCentreAndUndockingReturnsToTheSameMapSpot()
         NewGame()
+        GameHost.Run(Sub() TC_Main.player = New Rectangle(0, 440, 44, 116))
         OpenMap(New Point(688, 288))
         Assert.Equal("TradeCentre*", GameHost.Run(Function() PCInfo.StarName))
         GameHost.Press(Keys.Enter)

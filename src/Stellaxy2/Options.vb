@@ -91,33 +91,33 @@ Public Class Options
                         Try
                             ' File.Delete does not throw for a missing file. Any other exception
                             ' stops the rest of the deletes and skips the "Deleted!" label.
-                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "Content\Save\Sav.evraro")
-                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "Content\Save\Quests.evraro")
-                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "Content\Save\Quests2.evraro")
+                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "\Save\Sav.evraro")
+                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "\Save\Quests.ecroso")
+                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "\Save\Quests2.ecroso")
                             'New Save System
-                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "Content\Save\Sav920A.evraro")
-                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "Content\Save\Sav921A.evraro")
-                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "Content\Save\Sav922A.evraro")
-                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "Content\Save\Sav923A.evraro")
+                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "\Save\Sav920A.evraro")
+                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "\Save\Sav921A.evraro")
+                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "\Save\Sav922A.evraro")
+                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "\Save\Sav923A.evraro")
                             'Quests
-                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "Content\Save\Sav924A.evraro")
+                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "\Save\Sav924A.evraro")
                             'Universe
-                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "Content\Save\Sav932A.evraro")
+                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "\Save\Sav932A.evraro")
                             'PlanetGen
-                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "Content\Save\Sav935A.evraro")
+                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "\Save\Sav935A.evraro")
                             'Story
-                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "Content\Save\Sav999A.evraro")
+                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "\Save\Sav999A.evraro")
                             'Tutorial1
-                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "Content\Save\Sav1014A.evraro")
+                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "\Save\Sav1014A.evraro")
                             'MainPlayer
-                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "Content\Save\Sav1015A.evraro")
+                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "\Save\Sav1015A.evraro")
                             'OLD
                             'backup
-                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "Content\Save\Sav1029O.evraro")
-                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "Content\Save\Sav1030O.evraro")
-                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "Content\Save\Sav1031O.evraro")
-                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "Content\Save\Sav1032O.evraro")
-                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "Content\Save\Crash.txt")
+                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "\Save\Sav1029O.evraro")
+                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "\Save\Sav1030O.evraro")
+                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "\Save\Sav1031O.evraro")
+                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "\Save\Sav1032O.evraro")
+                            System.IO.File.Delete(My.Application.Info.DirectoryPath & "\Save\Crash.txt")
                             ' This check keeps the suffix from being appended again on repeated
                             ' deletes.
                             If Entries(1).Text.Contains("Deleted") = False Then

@@ -1,0 +1,161 @@
+Imports System.Diagnostics
+Imports System.IO
+Imports System.Reflection
+Imports Microsoft.Xna.Framework.Input
+Imports Stellaxy2
+Imports Xunit
+
+''' <summary>
+''' Options, Credits, Quit, the crash report and mods, each from where the player meets it.
+''' </summary>
+Public Class OptionsTests
+    Private Shared Function MenuEntries(screen As String) As List(Of MenuEntry)
+        Return GameHost.Run(Function()
+                                Dim s = ScreenManager.FindSc(screen)
+                                Return CType(s.GetType().GetField("Entries", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(s), List(Of MenuEntry))
+                            End Function)
+    End Function
+
+    <Fact>
+    Public Sub DeleteSaveRemovesTheSavedGameAndDisablesContinue()
+        GameHost.Run(Sub() Save.CreateFiles())
+        For Each f In {"Sav.evraro", "Sav920A.evraro", "Sav1032O.evraro", "Quests.ecroso", "Quests2.ecroso"}
+            File.WriteAllText(Save.loc & "\" & f, "1")
+        Next
+        GameHost.Start(Function() {New Options})
+        GameHost.Press(Keys.S)
+        GameHost.Press(Keys.Enter)
+        Assert.True(File.Exists(Save.loc & "\Sav.evraro"))
+        GameHost.Press(Keys.Enter)
+        Assert.Empty(Directory.GetFiles(Save.loc).Where(Function(f) f.EndsWith(".evraro") Or f.EndsWith(".ecroso")))
+        GameHost.Press(Keys.W)
+        GameHost.Press(Keys.Enter)
+        Assert.False(MenuEntries("MainMenu")(1).Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub FullScreenTogglesTheWindow()
+        GameHost.Start(Function() {New Options})
+        GameHost.Press(Keys.S)
+        GameHost.Press(Keys.S)
+        GameHost.Press(Keys.Enter)
+        Assert.True(GameHost.Run(Function() Globals.Graphics.IsFullScreen))
+        GameHost.Press(Keys.Enter)
+        Assert.False(GameHost.Run(Function() Globals.Graphics.IsFullScreen))
+    End Sub
+
+    <Fact>
+    Public Sub CreditsEscapeReturnsToTheTitle()
+        GameHost.Start(Function() {New Credits})
+        GameHost.Frames(30)
+        GameHost.Press(Keys.Escape)
+        Assert.Equal({"TitleScreen", "MainMenu"}, GameHost.Screens())
+    End Sub
+
+    ' Mods: each file kind is applied at its stage by the screens and loaders that call ApplyMods.
+    Private Shared Sub WithMod(fileName As String, lines As String(), check As Action)
+        Dim dir = Path.Combine(Save.loc & "\Mods", "test")
+        Directory.CreateDirectory(dir)
+        File.WriteAllLines(Path.Combine(dir, fileName), lines)
+        Try
+            GameHost.Start(Function() {New TitleScreen, New MainMenu})
+            GameHost.Run(Sub() ModAPI.LoadMods())
+            check()
+        Finally
+            Directory.Delete(dir, True)
+            GameHost.Run(Sub() ModAPI.LoadMods())
+            ModAPI.Hasmods = False
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SystemFileRenamesItsStarOnTheMapAndItsPlanetInFlight()
+        WithMod("test_SS.SGM", {"Gx:0", "#:7", "N:Modded Star", "p01 Na:Modworld"},
+                Sub()
+                    PCInfo.Galaxy = 0
+                    GameHost.Run(Sub()
+                                     PlayerSettings.Reset()
+                                     DataBase.ALIENSLOAD()
+                                 End Sub)
+                    GameHost.Start(Function() {New Galaxy_Map})
+                    Assert.Equal("Modded Star", Stars.Locations(7).Name)
+                    Assert.True(Stars.Locations(7).Handmade)
+                    PCInfo.StarNo = 7
+                    GameHost.Start(Function() {New StarModule})
+                    Assert.Equal("Modworld", DataBase.CB_StarModule(1).Name)
+                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RaceFileSetsTheRaceItNumbers()
+        WithMod("test_AL.SGM", {"##:30", "Nm:Modders", "He:2.5", "TC:  255  128  064", "IN:Y"},
+                Sub()
+                    GameHost.Run(Sub() DataBase.ALIENSLOAD())
+                    Dim al = DataBase.Aliens(30)
+                    Assert.Equal("Modders", al.Name)
+                    Assert.Equal(2.5F, al.height)
+                    Assert.Equal(New Microsoft.Xna.Framework.Color(255, 128, 64), al.TextColour)
+                    Assert.True(al.Interacted)
+                End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub QuestFileAddsItsQuestToTheStory()
+        WithMod("test_QU.SGM", {"~Mod Quest`Find it@1#2%0^0{3}0[-1]0|0\0ы0п250л0+Money=1й2ц3г0ш0щHelloзByeя0ф0"},
+                Sub()
+                    GameHost.Run(Sub() Stories.Init())
+                    Dim q = Stories.STQ.Single(Function(x) x.Name = "Mod Quest")
+                    Assert.Equal("Find it", q.Description)
+                    Assert.Equal(250.0F, q.RewardAmt)
+                    Assert.Equal("Hello", q.CallNotifMSG)
+                End Sub)
+    End Sub
+
+    ' The built game run as its own process from a copy of its folder, as a player starts it.
+    Private Shared Function StartGame(dir As String) As Process
+        Dim src = Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "..", "..", "..", "..", "src", "bin", "Debug", "net10.0"))
+        For Each f In Directory.GetFiles(src)
+            File.Copy(f, Path.Combine(dir, Path.GetFileName(f)))
+        Next
+        Directory.CreateSymbolicLink(Path.Combine(dir, "runtimes"), Path.Combine(src, "runtimes"))
+        Return Process.Start(New ProcessStartInfo("dotnet", "Stellaxy2.dll") With {.WorkingDirectory = dir})
+    End Function
+
+    Private Shared Sub TypeKeys(game As Process, keys As String)
+        Process.Start("bash", "-c ""w=$(xdotool search --sync --onlyvisible --pid " & game.Id & " | head -1); sleep 3; xdotool mousemove --window $w 100 100; xdotool key --delay 500 " & keys & """").WaitForExit()
+    End Sub
+
+    <Fact>
+    Public Sub QuitEndsTheProgram()
+        Dim dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "quit" & Guid.NewGuid().ToString("N"))).FullName
+        Dim game = StartGame(dir)
+        TypeKeys(game, "Return Return Up Return")
+        Assert.True(game.WaitForExit(20000))
+    End Sub
+
+    <Fact>
+    Public Sub ACrashWritesCrashTxtAndTellsThePlayer()
+        Dim dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "crash" & Guid.NewGuid().ToString("N"), "game")).FullName
+        ' A race file with a number that is no number makes Continue's alien loading throw.
+        Directory.CreateDirectory(Path.Combine(dir & "\Save\Mods", "bad"))
+        File.WriteAllText(dir & "\Save\Sav.evraro", "")
+        File.WriteAllText(Path.Combine(dir & "\Save\Mods", "bad", "bad_AL.SGM"), "##:x")
+        Dim game = StartGame(dir)
+        Try
+            TypeKeys(game, "Return Return Return")
+            Dim crash = dir & "\Save\Crash.txt"
+            For i = 1 To 40
+                If File.Exists(crash) AndAlso File.ReadAllText(crash).Length > 0 Then Exit For
+                Threading.Thread.Sleep(250)
+            Next
+            Dim text = File.ReadAllText(crash)
+            Assert.Contains("**Advanced Info**", text)
+            Assert.Contains("InvalidCastException", text)
+            ' The message box is a window of the game's name with no class, unlike the game windows.
+            Dim box = Process.Start(New ProcessStartInfo("bash", "-c ""sleep 2; xwininfo -root -children""") With {.RedirectStandardOutput = True})
+            Assert.Contains("""" & GameVersion.GameName & """: ()", box.StandardOutput.ReadToEnd())
+        Finally
+            game.Kill()
+        End Try
+    End Sub
+End Class

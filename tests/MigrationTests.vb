@@ -7,11 +7,15 @@ Imports Xunit
 ''' here it runs from a copy of that folder and is clicked with xdotool, as a player would.
 ''' </summary>
 Public Class MigrationTests
-    Private Shared Function Sh(cmd As String) As String
-        Dim p = Process.Start(New ProcessStartInfo("bash", "-c """ & cmd.Replace("""", "\""") & """") With {.RedirectStandardOutput = True})
+    ''' <summary>
+    ''' Runs a bash script on a display of its own, so that its windows take no focus from the
+    ''' game the other tests drive; returns what it prints.
+    ''' </summary>
+    Public Shared Function OnOwnDisplay(script As String) As String
+        Dim p = Process.Start(New ProcessStartInfo("xvfb-run", "-a -s ""-screen 0 1280x800x24"" bash -c """ & script.Replace("""", "\""") & """") With {.RedirectStandardOutput = True})
         Dim o = p.StandardOutput.ReadToEnd()
         p.WaitForExit()
-        Return o.Trim()
+        Return o
     End Function
 
     <Fact>
@@ -22,15 +26,10 @@ Public Class MigrationTests
         ' The form builds its paths with "\", which Mono on Linux keeps as part of the name.
         Directory.CreateDirectory(app & "\Content\Save")
         File.WriteAllText(Path.Combine(app & "\Content\Save", "Sav.evraro"), "old")
-        Dim tool = Process.Start(New ProcessStartInfo("mono", "Save_Migration_Tool.exe") With {.WorkingDirectory = app})
-        Try
-            Dim w = Sh("xdotool search --sync --onlyvisible --name 'Save Migration Tool' | head -1; sleep 1")
-            Dim size = Sh("xdotool getwindowgeometry --shell " & w & " | grep HEIGHT | cut -d= -f2")
-            Sh("xdotool mousemove --window " & w & " 100 31 click 1; sleep 1; xdotool mousemove --window " & w & " 100 56 click 1; sleep 1")
-            Sh("xdotool mousemove --window " & w & " 100 " & (CInt(size) - 16) & " click 1; sleep 2")
-            Assert.Equal("old", File.ReadAllText(Path.Combine(app & "\Save", "Sav.evraro")))
-        Finally
-            tool.Kill()
-        End Try
+        OnOwnDisplay("cd '" & app & "'; mono Save_Migration_Tool.exe & t=$!; w=$(xdotool search --sync --onlyvisible --name 'Save Migration Tool' | head -1); sleep 1; " &
+                     "h=$(xdotool getwindowgeometry --shell $w | grep HEIGHT | cut -d= -f2); " &
+                     "xdotool mousemove --window $w 100 31 click 1; sleep 1; xdotool mousemove --window $w 100 56 click 1; sleep 1; " &
+                     "xdotool mousemove --window $w 100 $((h - 16)) click 1; sleep 2; kill $t")
+        Assert.Equal("old", File.ReadAllText(Path.Combine(app & "\Save", "Sav.evraro")))
     End Sub
 End Class

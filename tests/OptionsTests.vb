@@ -111,26 +111,23 @@ Public Class OptionsTests
                 End Sub)
     End Sub
 
-    ' The built game run as its own process from a copy of its folder, as a player starts it.
-    Private Shared Function StartGame(dir As String) As Process
+    ' The built game run as its own process from a copy of its folder, as a player starts it, on a
+    ' display of its own: the keys go to it after the splash and the notice are skipped.
+    Private Shared Function PlayGame(dir As String, keys As String, after As String) As String
         Dim src = Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "..", "..", "..", "..", "src", "bin", "Debug", "net10.0"))
         For Each f In Directory.GetFiles(src)
             File.Copy(f, Path.Combine(dir, Path.GetFileName(f)))
         Next
         Directory.CreateSymbolicLink(Path.Combine(dir, "runtimes"), Path.Combine(src, "runtimes"))
-        Return Process.Start(New ProcessStartInfo("dotnet", "Stellaxy2.dll") With {.WorkingDirectory = dir})
+        Return MigrationTests.OnOwnDisplay("cd '" & dir & "'; dotnet Stellaxy2.dll & g=$!; w=$(xdotool search --sync --onlyvisible --pid $g | head -1); sleep 3; " &
+                                           "xdotool mousemove --window $w 100 100 key --delay 500 " & keys & "; " & after & "; kill $g 2>/dev/null")
     End Function
-
-    Private Shared Sub TypeKeys(game As Process, keys As String)
-        Process.Start("bash", "-c ""w=$(xdotool search --sync --onlyvisible --pid " & game.Id & " | head -1); sleep 3; xdotool mousemove --window $w 100 100; xdotool key --delay 500 " & keys & """").WaitForExit()
-    End Sub
 
     <Fact>
     Public Sub QuitEndsTheProgram()
         Dim dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "quit" & Guid.NewGuid().ToString("N"))).FullName
-        Dim game = StartGame(dir)
-        TypeKeys(game, "Return Return Up Return")
-        Assert.True(game.WaitForExit(20000))
+        Dim said = PlayGame(dir, "Return Return Up Return", "for i in $(seq 40); do kill -0 $g 2>/dev/null || break; sleep 0.5; done; kill -0 $g 2>/dev/null || echo ended")
+        Assert.Contains("ended", said)
     End Sub
 
     <Fact>
@@ -140,22 +137,11 @@ Public Class OptionsTests
         Directory.CreateDirectory(Path.Combine(dir & "\Save\Mods", "bad"))
         File.WriteAllText(dir & "\Save\Sav.evraro", "")
         File.WriteAllText(Path.Combine(dir & "\Save\Mods", "bad", "bad_AL.SGM"), "##:x")
-        Dim game = StartGame(dir)
-        Try
-            TypeKeys(game, "Return Return Return")
-            Dim crash = dir & "\Save\Crash.txt"
-            For i = 1 To 40
-                If File.Exists(crash) AndAlso File.ReadAllText(crash).Length > 0 Then Exit For
-                Threading.Thread.Sleep(250)
-            Next
-            Dim text = File.ReadAllText(crash)
-            Assert.Contains("**Advanced Info**", text)
-            Assert.Contains("InvalidCastException", text)
-            ' The message box is a window of the game's name with no class, unlike the game windows.
-            Dim box = Process.Start(New ProcessStartInfo("bash", "-c ""sleep 2; xwininfo -root -children""") With {.RedirectStandardOutput = True})
-            Assert.Contains("""" & GameVersion.GameName & """: ()", box.StandardOutput.ReadToEnd())
-        Finally
-            game.Kill()
-        End Try
+        ' The message box is a window of the game's name with no class, unlike the game window.
+        Dim said = PlayGame(dir, "Return Return Return", "for i in $(seq 60); do xwininfo -root -children | grep -q '"": ()' && break; sleep 0.25; done; xwininfo -root -children")
+        Dim text = File.ReadAllText(dir & "\Save\Crash.txt")
+        Assert.Contains("**Advanced Info**", text)
+        Assert.Contains("InvalidCastException", text)
+        Assert.Contains("""" & GameVersion.GameName & """: ()", said)
     End Sub
 End Class

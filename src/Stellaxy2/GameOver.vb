@@ -47,8 +47,8 @@ Public Class GameOver
                 ScreenManager.KillAll("Game Over")
                 Tutorial.fighting = False
                 ' 0 only reopens trade. 1 clears money. 2 also empties the inventory to 301 blank
-                ' slots. 3 resets the player, deletes the save and returns to the title. 1, 2 and
-                ' other values add no screen here.
+                ' slots; both then reopen trade too. 3 resets the player, deletes the save and
+                ' returns to the title. Other values add no screen here.
                 Select Case PlayerSettings.Difficulty
                     Case 0
 
@@ -56,9 +56,11 @@ Public Class GameOver
 
                     Case 1
                         PlayerSettings.Moneys = 0
+                        ScreenManager.AddScreen(New TC_Main)
                     Case 2
                         PlayerSettings.Moneys = 0
                         PlayerSettings.Inventory = New InventoryItem(300) {}
+                        ScreenManager.AddScreen(New TC_Main)
                     Case 3
 
 

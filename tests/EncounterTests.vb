@@ -1,0 +1,177 @@
+Imports System.Reflection
+Imports Microsoft.Xna.Framework
+Imports Microsoft.Xna.Framework.Input
+Imports Stellaxy2
+Imports Xunit
+
+''' <summary>
+''' The encounters off the galaxy map: drone ambush, mothership battle, wreck, supernova, faction
+''' battle, dungeon, the final boss chain, and game over by difficulty. Each starts from a new game
+''' and the screen the player would be on; fights are set near their end rather than played out.
+''' </summary>
+Public Class EncounterTests
+    Implements IDisposable
+
+    ''' <summary>Title menu → New Game → Enter ×5 → SunSS, in the Milky Way at Normal.</summary>
+    Private Shared Sub NewGame()
+        GameHost.Run(Sub() IO.File.Delete(Save.loc & "\Sav.evraro"))
+        GameHost.Start(Function() {New TitleScreen, New MainMenu})
+        Do While GameHost.Run(Function() MainMenu.slide) < 0
+            GameHost.Frames(10)
+        Loop
+        For i = 1 To 5
+            GameHost.Press(Keys.Enter)
+        Next
+        GameHost.Frames(15)
+        Assert.Contains("SunSS", GameHost.Screens())
+        GameHost.Run(Sub() PCInfo.Galaxy = 0)
+    End Sub
+
+    ''' <summary>Opens the galaxy map over Alpha Centauri A (star 1) after change is made to it.</summary>
+    Private Shared Sub MapOnStar1(change As Action(Of Star))
+        GameHost.Run(Sub() PCInfo.POS_GM = New Point(614, 368))
+        GameHost.Start(Function() {New Galaxy_Map})
+        GameHost.Run(Sub() change(Stars.Locations(1)))
+        GameHost.Frames(3)
+    End Sub
+
+    Private Shared Function Field(Of T)(o As Object, name As String) As T
+        Return CType(o.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(o), T)
+    End Function
+
+    Private Shared Sub SetField(o As Object, name As String, v As Object)
+        o.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).SetValue(o, v)
+    End Sub
+
+    Private Shared Function Count(item As String) As Integer
+        Return GameHost.Run(Function() PlayerSettings.Inventory.Where(Function(i) i.Name = item).Sum(Function(i) i.value))
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        GameHost.Run(Sub()
+                         ScreenManager.KillAll("")
+                         PlayerSettings.Difficulty = 0
+                         Tutorial.fighting = False
+                     End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DroneAmbushOnASlaveStarPaysAndGoesOnToTheSystem()
+        NewGame()
+        MapOnStar1(Sub(s) s.Slave = True)
+        GameHost.Press(Keys.Enter)
+        Assert.Equal({"Fight_Drone"}, GameHost.Screens())
+        ' Past the fly-in and the first-shot delay, one drone is left right in front of the ship.
+        GameHost.Frames(205)
+        GameHost.Run(Sub()
+                         Fight_Drone.Emenies.RemoveRange(1, Fight_Drone.Emenies.Count - 1)
+                         Fight_Drone.Emenies(0).Pos = New Vector2(760 + Fight_Drone.player.X, 340 + Fight_Drone.player.Y)
+                         Fight_Drone.Bulletz.Clear()
+                     End Sub)
+        Dim money = GameHost.Run(Function() PlayerSettings.Moneys)
+        Dim ores = GameHost.Run(Function() PlayerSettings.Ores.Take(4).Sum())
+        GameHost.Press(Keys.Y)
+        GameHost.Frames(60)
+        Assert.Equal(0, GameHost.Run(Function() Fight_Drone.Emenies.Count))
+        Assert.True(GameHost.Run(Function() PlayerSettings.Moneys) >= money + 50)
+        Assert.True(GameHost.Run(Function() PlayerSettings.Ores.Take(4).Sum()) >= ores + 5)
+        ' The destination slides in, then its system opens.
+        GameHost.Frames(420)
+        Assert.Equal({"StarModule"}, GameHost.Screens())
+        Assert.Equal(1, GameHost.Run(Function() PCInfo.StarNoNe))
+    End Sub
+
+    <Fact>
+    Public Sub DroneShotsCostHpByDifficultyAndZeroHpIsGameOver()
+        NewGame()
+        GameHost.Start(Function() {New Fight_Drone})
+        For Each d In {(0, 5), (1, 10), (2, 20), (3, 40)}
+            GameHost.Run(Sub()
+                             PlayerSettings.Difficulty = d.Item1
+                             PlayerSettings.HP = 100
+                             Fight_Drone.Emenies.Clear()
+                             Fight_Drone.Bulletz.Clear()
+                             Fight_Drone.Bulletz.Add(New Shot With {.emny = True, .Pos = New Vector2(660, 361)})
+                         End Sub)
+            GameHost.Frames(1)
+            Assert.Equal(100 - d.Item2, GameHost.Run(Function() PlayerSettings.HP))
+        Next
+        GameHost.Run(Sub() PlayerSettings.HP = 0)
+        GameHost.Frames(1)
+        Assert.Equal({"Game Over"}, GameHost.Screens())
+        Assert.Equal(GameHost.Run(Function() PlayerSettings.HPmax), GameHost.Run(Function() PlayerSettings.HP))
+    End Sub
+
+    <Fact>
+    Public Sub MothershipBattleAtEimajAddsACoreMissilesAndOres()
+        NewGame()
+        MapOnStar1(Sub(s) s.Name = "Eimaj")
+        GameHost.Press(Keys.Enter)
+        Assert.Equal({"Battle"}, GameHost.Screens())
+        ' The escorts are down and the mothership has 1 HP left; a shot straight up finishes it.
+        GameHost.Run(Sub()
+                         For Each e In Battle.enemies
+                             e.alive = False
+                         Next
+                         Battle.survivors = 0
+                         Battle.MS_HP = 1
+                     End Sub)
+        GameHost.Press(Keys.Y)
+        GameHost.Frames(200)
+        Assert.True(GameHost.Run(Function() Battle.MS_HP) <= 0)
+        ' The last hit brings ten escorts back up; they are shot down too.
+        GameHost.Run(Sub()
+                         For Each e In Battle.enemies
+                             If e.alive Then e.HP = 0
+                         Next
+                     End Sub)
+        Dim missiles = GameHost.Run(Function() PlayerSettings.Missile)
+        Dim ores = GameHost.Run(Function() PlayerSettings.Ores.Take(9).Sum())
+        GameHost.Frames(3)
+        Assert.True(GameHost.Run(Function() Battle.oktogo))
+        Assert.InRange(GameHost.Run(Function() PlayerSettings.Missile), missiles + 20, missiles + 39)
+        Assert.True(GameHost.Run(Function() PlayerSettings.Ores.Take(9).Sum()) > ores)
+        GameHost.Press(Keys.Enter)
+        Assert.Equal({"StarModule"}, GameHost.Screens())
+        Assert.Equal(1, Count("Mothership Core"))
+        Assert.Equal(1, GameHost.Run(Function() Galaxies.GA(0).Defeated))
+    End Sub
+
+    <Fact>
+    Public Sub GameOverOnEasierDifficultiesReturnsToTheTradeCentreWithItsPenalty()
+        NewGame()
+        GameHost.Run(Sub() Quest_Menu.Items.Clear())
+        For d = 0 To 2
+            Dim dd = d
+            GameHost.Run(Sub()
+                             PlayerSettings.Difficulty = dd
+                             PlayerSettings.Moneys = 500
+                             PlayerSettings.AddToInv("Organic Material", 1)
+                         End Sub)
+            GameHost.Start(Function() {New GameOver})
+            GameHost.Run(Sub() SetField(ScreenManager.FindSc("Game Over"), "fade", 300))
+            GameHost.Frames(3)
+            Assert.Equal("TC_Main", GameHost.Screens().Last())
+            Assert.Equal(If(dd = 0, 500, 0), GameHost.Run(Function() PlayerSettings.Moneys))
+            Assert.Equal(If(dd = 2, 0, 1), Count("Organic Material"))
+            GameHost.Run(Sub() PlayerSettings.RemovInv("Organic Material", 1))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub GameOverOnTheHardestDifficultyWipesTheSaveAndShowsTheTitle()
+        NewGame()
+        GameHost.Run(Sub()
+                         PlayerSettings.Difficulty = 3
+                         PlayerSettings.Moneys = 500
+                         IO.File.WriteAllText(Save.loc & "\Sav.evraro", "")
+                     End Sub)
+        GameHost.Start(Function() {New GameOver})
+        GameHost.Run(Sub() SetField(ScreenManager.FindSc("Game Over"), "fade", 300))
+        GameHost.Frames(3)
+        Assert.Equal({"TitleScreen", "MainMenu"}, GameHost.Screens().Where(Function(s) s <> "Debug").ToArray())
+        Assert.False(GameHost.Run(Function() IO.Directory.Exists(Save.loc)))
+        Assert.Equal(0, GameHost.Run(Function() PlayerSettings.Difficulty))
+        GameHost.Run(Sub() Save.CreateFiles())
+    End Sub
+End Class

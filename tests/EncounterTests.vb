@@ -150,6 +150,7 @@ Public Class EncounterTests
                          End Sub)
             GameHost.Start(Function() {New GameOver})
             GameHost.Run(Sub() SetField(ScreenManager.FindSc("Game Over"), "fade", 300))
+            TC_Main.player = New Rectangle(0, 440, 44, 116)
             GameHost.Frames(3)
             Assert.Equal("TC_Main", GameHost.Screens().Last())
             Assert.Equal(If(dd = 0, 500, 0), GameHost.Run(Function() PlayerSettings.Moneys))
@@ -173,5 +174,51 @@ Public Class EncounterTests
         Assert.False(GameHost.Run(Function() IO.Directory.Exists(Save.loc)))
         Assert.Equal(0, GameHost.Run(Function() PlayerSettings.Difficulty))
         GameHost.Run(Sub() Save.CreateFiles())
+    End Sub
+    ''' <summary>
+    ''' Each stage of the final chain, brought near its end the way a won fight leaves it: escorts
+    ''' down, the mothership or turret at 0 HP, the cutscene past its wait.
+    ''' </summary>
+    Private Shared Sub NearEnd(sc As BaseScreen)
+        Select Case sc.Name
+            Case "Intro" : SetField(sc, "movingout", 201) : SetField(sc, "Camera", New Vector2(640, -149))
+            Case "Drone Chase" : For Each d In Field(Of Array)(sc, "Drones") : d.Dead = True : Next
+            Case "MS_Standoff", "FS_PhaseII"
+                For Each d In Field(Of Array)(sc, "Drones") : d.Dead = True : Next
+                SetField(sc, "MSHP", 0)
+                If Field(Of Integer)(sc, "alive") = -4 Then SetField(sc, "Explode", 1)
+                If sc.Name = "FS_PhaseII" Then SetField(sc, "Pos", New Vector2(640, 52))
+            Case "InsideArm" : InsideArm.Emenies.Clear() : SetField(sc, "holdback", 0)
+            Case "FSturret" : SetField(sc, "TurretHP", 0)
+            Case "FlyingThroughFS" : SetField(sc, "leaving", True) : SetField(sc, "outdist", 501)
+            Case "FSboom" : SetField(sc, "pos", New Vector2(640, 1049))
+        End Select
+    End Sub
+
+    <Fact>
+    Public Sub FinalBossChainFromTheMothershipEndsAtStory999()
+        NewGame()
+        GameHost.Run(Sub()
+                         PlayerSettings.AddToInv("Mothership Core", 30)
+                         PCInfo.POS_GX = New Point(-1100, -360)
+                         Constants.Arms = 1
+                     End Sub)
+        GameHost.Start(Function() {New Galaxy_View})
+        GameHost.Frames(5)
+        GameHost.Press(Keys.Enter)
+        Dim seen As New List(Of String)
+        For i = 1 To 150
+            Dim top = GameHost.Screens().Last()
+            If seen.Count = 0 OrElse seen.Last() <> top Then seen.Add(top)
+            If top = "Galaxy View" Then Exit For
+            GameHost.Run(Sub()
+                             PlayerSettings.HP = PlayerSettings.HPmax
+                             NearEnd(ScreenManager.FindSc(top))
+                         End Sub)
+            GameHost.Frames(5)
+        Next
+        Assert.Equal({"Intro", "Drone Chase", "MS_Standoff", "FlyingIntoArm", "InsideArm", "FSturret", "FlyingOutArm",
+                      "FS_PhaseII", "FlyingThroughFS", "FSboom", "Galaxy View"}, seen)
+        Assert.Equal(999, GameHost.Run(Function() PlayerSettings.StoryProg))
     End Sub
 End Class

@@ -140,7 +140,7 @@ Public Class Drone_Chase : Inherits BaseScreen
             If PlayerSettings.HP <= 0 Then
                 PlayerSettings.HP = 0
                 ScreenManager.AddScreen(New GameOver)
-                ScreenManager.UnloadScreen("Battle")
+                ScreenManager.UnloadScreen("Drone Chase")
             End If
         End If
     End Sub

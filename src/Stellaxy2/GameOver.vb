@@ -59,7 +59,7 @@ Public Class GameOver
                         ScreenManager.AddScreen(New TC_Main)
                     Case 2
                         PlayerSettings.Moneys = 0
-                        PlayerSettings.Inventory = New InventoryItem(300) {}
+                        For Each it In PlayerSettings.Inventory : it.Name = "" : it.value = 0 : Next
                         ScreenManager.AddScreen(New TC_Main)
                     Case 3
 

@@ -100,16 +100,17 @@ Public Class ScreenTests
     End Sub
 
     <Fact>
-    Public Sub KillAllEndsTheStackButKeepsDebugHudQuestMenuAndTutorial()
+    Public Sub KillAllEndsTheStackAndRebuildsTheKeptScreens()
         GameHost.Start(New Probe("A"))
-        GameHost.Run(Sub() ScreenManager.FreezeAll("A"))
-        GameHost.Run(Sub() ScreenManager.KillAll(""))
+        GameHost.Run(Sub()
+                         ScreenManager.FreezeAll("A")
+                         ScreenManager.FindSc("Quest Menu").State = ScreenState.Active
+                         ScreenManager.KillAll("")
+                     End Sub)
         GameHost.Frames(1)
         Assert.Empty(GameHost.Screens())
-        Assert.Equal(ScreenState.Special, GameHost.Run(Function() ScreenManager.FindSc("Debug").State))
-        Assert.Equal(ScreenState.Active, GameHost.Run(Function() ScreenManager.FindSc("GUI").State))
-        Assert.Equal(ScreenState.Active, GameHost.Run(Function() ScreenManager.FindSc("GUIX").State))
-        Assert.True(GameHost.Run(Function() ScreenManager.Find("Quest Menu") And ScreenManager.Find("Tutorial")))
+        Dim states = GameHost.Run(Function() {"Debug", "GUI", "GUIX", "Quest Menu", "Tutorial"}.Select(Function(n) ScreenManager.FindSc(n).State).ToArray())
+        Assert.Equal({ScreenState.Special, ScreenState.Active, ScreenState.Active, ScreenState.Special, ScreenState.Active}, states)
     End Sub
 
     <Fact>

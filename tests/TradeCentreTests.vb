@@ -218,7 +218,7 @@ Public Class TradeCentreTests
         For Each n In {"A", "B", "C"}
             Quest_Menu.QSTS.Add(Quest_Menu.QSTcreate(n, "", 4, 0, New Vector4(-1), New Vector4(-1), 0, 0, 0, "", Vector4.Zero, 0, "", "", 0, 0))
         Next
-        GameHost.Start(Function() {New TC_Main, New Quest_Menu})
+        GameHost.Start(Function() {New TC_Main})
         Keys_(Keys.Q, Keys.S, Keys.S, Keys.Enter)
         Assert.Equal({"C", "B", "A"}, Quest_Menu.QSTS.Select(Function(q) q.Name).ToArray())
         Keys_(Keys.Q)

@@ -13,12 +13,24 @@ Public Class ScreenManager
     Public Shared ShowGUI As Boolean = False
 
     Public Sub New()
+        Keep()
+    End Sub
+
+    ''' <summary>
+    ''' Builds the kept screens afresh (GUI's New adds the Quest Menu) in place of any before.
+    ''' </summary>
+    Private Shared Sub Keep()
+        Dim n = Screens.Count
         AddScreen(New Debug())
         AddScreen(New GUIX())
         AddScreen(New GUI())
         AddScreen(New Tutorial())
-        Kept.AddRange(Screens)
-        Screens.Clear()
+        For Each s In Kept
+            s.Unload()
+        Next
+        Kept.Clear()
+        Kept.AddRange(Screens.Skip(n))
+        Screens.RemoveRange(n, Screens.Count - n)
     End Sub
 
     Public Shared Sub AddScreen(ByVal screen As BaseScreen)
@@ -87,16 +99,16 @@ Public Class ScreenManager
     End Sub
 
     ''' <summary>
-    ''' Ends the whole stack but the named screen. The kept screens stay, woken from any freeze or
-    ''' pause the ended screens left on them.
+    ''' Ends the whole stack but the named screen, and rebuilds the kept screens, so none is left
+    ''' frozen, paused or open by the screens ended. The HUD is hidden, as at the start: what comes
+    ''' next (the Trade Centre or the title after GameOver) does not show it.
     ''' </summary>
     Public Shared Sub KillAll(ByVal except As String)
         For Each s In Screens.ToArray()
             If s.Name <> except Then s.Unload()
         Next
-        For Each s In Kept
-            Wake(s)
-        Next
+        Keep()
+        ShowGUI = False
     End Sub
 
     ''' <summary>

@@ -100,15 +100,13 @@ Public Class ScreenManager
 
     ''' <summary>
     ''' Ends the whole stack but the named screen, and rebuilds the kept screens, so none is left
-    ''' frozen, paused or open by the screens ended. The HUD is hidden, as at the start: what comes
-    ''' next (the Trade Centre or the title after GameOver) does not show it.
+    ''' frozen, paused or open by the screens ended.
     ''' </summary>
     Public Shared Sub KillAll(ByVal except As String)
         For Each s In Screens.ToArray()
             If s.Name <> except Then s.Unload()
         Next
         Keep()
-        ShowGUI = False
     End Sub
 
     ''' <summary>

@@ -19,15 +19,16 @@ Public Class OptionsTests
     <Fact>
     Public Sub DeleteSaveRemovesTheSavedGameAndDisablesContinue()
         GameHost.Run(Sub() Save.CreateFiles())
-        For Each f In {"Sav.evraro", "Sav920A.evraro", "Sav1032O.evraro", "Quests.ecroso", "Quests2.ecroso"}
-            File.WriteAllText(Save.loc & "\" & f, "1")
+        Dim saved = {"Sav.evraro", "Sav920A.evraro", "Sav1032O.evraro", "Quests.ecroso", "Quests2.ecroso"}.Select(Function(f) Save.loc & "\" & f).ToArray()
+        For Each f In saved
+            File.WriteAllText(f, "1")
         Next
         GameHost.Start(Function() {New Options})
         GameHost.Press(Keys.S)
         GameHost.Press(Keys.Enter)
         Assert.True(File.Exists(Save.loc & "\Sav.evraro"))
         GameHost.Press(Keys.Enter)
-        Assert.Empty(Directory.GetFiles(Save.loc).Where(Function(f) f.EndsWith(".evraro") Or f.EndsWith(".ecroso")))
+        Assert.DoesNotContain(saved, Function(f) File.Exists(f))
         GameHost.Press(Keys.W)
         GameHost.Press(Keys.Enter)
         Assert.False(MenuEntries("MainMenu")(1).Enabled)

@@ -100,11 +100,10 @@ Public Class ScreenTests
     End Sub
 
     <Fact>
-    Public Sub KillAllEndsTheStackAndRebuildsTheKeptScreens()
+    Public Sub KillAllEndsTheStackButKeepsAndWakesTheKeptScreens()
         GameHost.Start(New Probe("A"))
         GameHost.Run(Sub()
                          ScreenManager.FreezeAll("A")
-                         ScreenManager.FindSc("Quest Menu").State = ScreenState.Active
                          ScreenManager.KillAll("")
                      End Sub)
         GameHost.Frames(1)

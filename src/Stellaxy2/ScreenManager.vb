@@ -13,24 +13,12 @@ Public Class ScreenManager
     Public Shared ShowGUI As Boolean = False
 
     Public Sub New()
-        Keep()
-    End Sub
-
-    ''' <summary>
-    ''' Builds the kept screens afresh (GUI's New adds the Quest Menu) in place of any before.
-    ''' </summary>
-    Private Shared Sub Keep()
-        Dim n = Screens.Count
         AddScreen(New Debug())
         AddScreen(New GUIX())
         AddScreen(New GUI())
         AddScreen(New Tutorial())
-        For Each s In Kept
-            s.Unload()
-        Next
-        Kept.Clear()
-        Kept.AddRange(Screens.Skip(n))
-        Screens.RemoveRange(n, Screens.Count - n)
+        Kept.AddRange(Screens)
+        Screens.Clear()
     End Sub
 
     Public Shared Sub AddScreen(ByVal screen As BaseScreen)
@@ -99,14 +87,16 @@ Public Class ScreenManager
     End Sub
 
     ''' <summary>
-    ''' Ends the whole stack but the named screen, and rebuilds the kept screens, so none is left
-    ''' frozen, paused or open by the screens ended.
+    ''' Ends the whole stack but the named screen. The kept screens stay, woken from any freeze or
+    ''' pause the ended screens left on them.
     ''' </summary>
     Public Shared Sub KillAll(ByVal except As String)
         For Each s In Screens.ToArray()
             If s.Name <> except Then s.Unload()
         Next
-        Keep()
+        For Each s In Kept
+            Wake(s)
+        Next
     End Sub
 
     ''' <summary>

@@ -14,7 +14,11 @@ Public Class FlightTests
     ''' Sun with steering unlocked; this waits out the arrival zoom.
     ''' </summary>
     Private Shared Sub FlySun()
-        GameHost.Run(Sub() IO.File.Delete(Save.loc & "\Sav.evraro"))
+        ' The zoom starts from scale 1 as in a fresh program (SunSS's shared fields outlive a game).
+        GameHost.Run(Sub()
+                         IO.File.Delete(Save.loc & "\Sav.evraro")
+                         SunSS.scale = 1
+                     End Sub)
         GameHost.Start(Function() {New TitleScreen, New MainMenu})
         GameHost.Run(Sub() If Not ScreenManager.Find("Debug") Then ScreenManager.AddScreen(New Debug))
         Do While GameHost.Run(Function() MainMenu.slide) < 0
@@ -52,6 +56,10 @@ Public Class FlightTests
         ' A thrusts sideways and costs the same.
         GameHost.Hold(Keys.A, 4)
         Assert.Equal(fuel - 14 * 0.05, PlayerSettings.ShipFuel, 2)
+        ' Y fires one missile from the stock.
+        Dim missiles = PlayerSettings.Missile
+        GameHost.Press(Keys.Y)
+        Assert.Equal(missiles - 1, PlayerSettings.Missile)
     End Sub
 
     <Fact>
@@ -88,8 +96,12 @@ Public Class FlightTests
                          c.Config = New Point(5, 5) : c.Sizeme()
                          c.tail = New Color(0, 0, 250, 128)
                      End Sub)
+        ' Tab arms the auto-stop, which halts the ship over the comet.
+        GameHost.Press(Keys.Tab)
         GameHost.Frames(3)
         Assert.Equal("Comet*", PCInfo.BodyName)
+        Assert.True(SunSS.paused)
+        Assert.False(SunSS.letstop)
         GameHost.Press(Keys.Enter)
         Assert.True(PlayerSettings.InInv("Comet Ice"))
         Assert.Equal("None", PCInfo.BodyName)
@@ -140,11 +152,41 @@ Public Class FlightTests
         Assert.NotEqual(Stars.Locations(star).Name, PCInfo.StarName)
         Assert.Equal(PCInfo.StarName, DataBase.CB_StarModule(0).Name)
         Assert.True(DataBase.CB_StarModule(0).satts >= 1)
-        ' The bodies follow the dark system's own view: thrust moves them on the screen.
+        ' The star's menu closes again with Exit and the ship flies on; the bodies follow the dark
+        ' system's own view, so thrust moves them on the screen.
+        Assert.Equal(PCInfo.StarName, PCInfo.BodyName)
+        GameHost.Press(Keys.Enter)
+        GameHost.Press(Keys.Down) : GameHost.Press(Keys.Down)
+        GameHost.Press(Keys.Enter)
+        Assert.DoesNotContain("CBMenu", GameHost.Screens())
         Dim p = DataBase.CB_StarModule(1).StartPOS
         GameHost.Hold(Keys.D, 10)
         GameHost.Frames(5)
         Assert.True(DataBase.CB_StarModule(1).StartPOS.X < p.X)
+        ' Warp To from the dark star leaves for the galaxy map and ends the dark system.
+        GameHost.Run(Sub() DarkStarModule.offset = Point.Zero)
+        GameHost.Frames(60)
+        GameHost.Press(Keys.Enter)
+        GameHost.Press(Keys.Enter)
+        screens = GameHost.Screens()
+        Assert.Contains("Galaxy Map", screens)
+        Assert.DoesNotContain("DarkStarModule", screens)
+    End Sub
+
+    <Fact>
+    Public Sub WarpToIsRefusedWhileADeliveryQuestIsOpen()
+        FlySun()
+        Assert.Equal("Sun", PCInfo.BodyName)
+        GameHost.Run(Sub() Quest_Menu.Items.Add(New Quest With {.Name = "Deliver", .Destination = "", .RewardNam = "DQ"}))
+        GameHost.Press(Keys.Enter)
+        GameHost.Press(Keys.Enter)
+        Assert.False(CelestialBodyMenu.leaving)
+        Assert.Contains("CBMenu", GameHost.Screens())
+        Assert.DoesNotContain("Galaxy Map", GameHost.Screens())
+        GameHost.Run(Sub() Quest_Menu.Items.RemoveAll(Function(q) q.RewardNam = "DQ"))
+        GameHost.Press(Keys.Enter)
+        Assert.Contains("Galaxy Map", GameHost.Screens())
+        Assert.DoesNotContain("SunSS", GameHost.Screens())
     End Sub
 
     ''' <summary>

@@ -63,6 +63,20 @@ Public Class FlightTests
     End Sub
 
     <Fact>
+    Public Sub AMissileChipsAnAsteroidIntoOres()
+        FlySun()
+        Dim rock = DataBase.CB_SunSS(4000)
+        Dim sizes = DataBase.CB_SunSS.Select(Function(b) b.Size.X).ToArray(), ores = PlayerSettings.Ores.Sum()
+        ' The rock sits just above the ship, where a shot from a ship at rest goes.
+        GameHost.Run(Sub() SunSS.offset += New Point(640 - rock.Drawpt.X, 300 - rock.Drawpt.Y))
+        GameHost.Press(Keys.Y)
+        GameHost.Frames(20)
+        ' One rock (the first the shot meets) loses a size step or breaks up.
+        Assert.Single(Enumerable.Range(101, 4900).Where(Function(i) DataBase.CB_SunSS(i).destroyed Or DataBase.CB_SunSS(i).Size.X < sizes(i)))
+        Assert.True(PlayerSettings.Ores.Sum() > ores)
+    End Sub
+
+    <Fact>
     Public Sub EnterOnAPlanetOpensItsMenuAndInfo()
         FlySun()
         Dim earth = Array.FindIndex(DataBase.CB_SunSS, Function(b) b IsNot Nothing AndAlso b.Name = "Earth")

@@ -191,7 +191,7 @@ Public Class FlightTests
     Public Sub WarpToIsRefusedWhileADeliveryQuestIsOpen()
         FlySun()
         Assert.Equal("Sun", PCInfo.BodyName)
-        GameHost.Run(Sub() Quest_Menu.Items.Add(New Quest With {.Name = "Deliver", .Destination = "", .RewardNam = "DQ"}))
+        GameHost.Run(Sub() Quest_Menu.Items.Add(New Quest With {.Name = "Deliver", .Description = "", .Destination = "", .RewardNam = "DQ"}))
         GameHost.Press(Keys.Enter)
         GameHost.Press(Keys.Enter)
         Assert.False(CelestialBodyMenu.leaving)

@@ -181,6 +181,9 @@ Public Class GameHost
         Run(Sub()
                 ReleaseKeys()
                 ScreenManager.KillAll("")
+                ' A quest log a test left open is closed (Special), as Q would close it.
+                Dim log = ScreenManager.FindSc("Quest Menu")
+                If log IsNot Nothing Then log.State = ScreenState.Special
                 For Each s In screens
                     ScreenManager.AddScreen(s)
                 Next

@@ -35,6 +35,30 @@ Public Class EncounterTests
         GameHost.Frames(3)
     End Sub
 
+    ''' <summary>Opens the galaxy map with one of its events of this type under the crosshair.</summary>
+    Private Shared Sub MapOnEvent(type As Integer)
+        GameHost.Start(Function() {New Galaxy_Map})
+        GameHost.Run(Sub()
+                         Dim ev = Field(Of Array)(ScreenManager.FindSc("Galaxy Map"), "Cevents")(0)
+                         ev.Type = type
+                         ev.Pos = New Vector2(635 - Galaxy_Map.loc.X, 355 - Galaxy_Map.loc.Y)
+                     End Sub)
+        GameHost.Frames(3)
+    End Sub
+
+    ''' <summary>Puts rock or item 0 of the open Supernova field under the ship.</summary>
+    Private Shared Sub UnderShip(arr As String)
+        GameHost.Run(Sub()
+                         Dim o = Field(Of Array)(ScreenManager.FindSc("Supernova"), arr)(0)
+                         If arr = "Rokz" Then
+                             o.Vel = Vector2.Zero
+                             o.Loc = New Vector2(640 - Supernova.offset.X, 340 - Supernova.offset.Y)
+                         Else
+                             o.Loc = New Point(640 - Supernova.offset.X, 340 - Supernova.offset.Y)
+                         End If
+                     End Sub)
+    End Sub
+
     Private Shared Function Field(Of T)(o As Object, name As String) As T
         Return CType(o.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(o), T)
     End Function
@@ -220,5 +244,119 @@ Public Class EncounterTests
         Assert.Equal({"Intro", "Drone Chase", "MS_Standoff", "FlyingIntoArm", "InsideArm", "FSturret", "FlyingOutArm",
                       "FS_PhaseII", "FlyingThroughFS", "FSboom", "Galaxy View"}, seen)
         Assert.Equal(999, GameHost.Run(Function() PlayerSettings.StoryProg))
+    End Sub
+    <Fact>
+    Public Sub WreckOnTheSosMarkerGivesOneFindAndTheStoryStep()
+        NewGame()
+        GameHost.Run(Sub()
+                         PlayerSettings.StoryProg = 5
+                         Quest_Menu.Items.Clear()
+                         Quest_Menu.Items.Add(New Quest With {.Name = "We require any assistance available to save us!", .Description = "An SOS recieved from (100,200)",
+                                              .Objective = 0, .Goal = 24, .Destination = "A Ship", .Destination2 = "N/a", .RewardNam = "StQ", .galaxy = 0})
+                         PCInfo.POS_GM = New Point(535, 155)
+                     End Sub)
+        GameHost.Start(Function() {New Galaxy_Map})
+        GameHost.Frames(3)
+        Assert.Equal("Wrecked Ship!", GameHost.Run(Function() PCInfo.StarName))
+        GameHost.Press(Keys.Enter)
+        Assert.Equal("WreckedShip", GameHost.Screens().Last())
+        Assert.Equal(4, GameHost.Run(Function() WreckedShip.alientype))
+        GameHost.Frames(3)
+        Assert.Equal(6, GameHost.Run(Function() PlayerSettings.StoryProg))
+        ' Through the second door, the find is taken once.
+        GameHost.Hold(Keys.D, 63)
+        GameHost.Press(Keys.W)
+        GameHost.Run(Sub() SetField(ScreenManager.FindSc("WreckedShip"), "itemname", "Advanced Diode"))
+        Dim diodes = Count("Advanced Diode")
+        GameHost.Press(Keys.Enter)
+        GameHost.Press(Keys.Enter)
+        GameHost.Press(Keys.Enter)
+        Assert.Equal(diodes + 1, Count("Advanced Diode"))
+        ' Out of the room, and off the hall's left end back to the map.
+        GameHost.Hold(Keys.A, 20)
+        GameHost.Hold(Keys.A, 70)
+        Assert.Equal("Galaxy Map", GameHost.Screens().Last())
+    End Sub
+
+    <Fact>
+    Public Sub QuasarRadiatesScienceItemsGivesOresAndIsLeftByWarpTo()
+        NewGame()
+        GameHost.Run(Sub() PlayerSettings.AddToInv("Science Sheets", 1))
+        MapOnStar1(Sub(s) s.Name &= " Quasar")
+        GameHost.Press(Keys.Enter)
+        Assert.Equal("Supernova", GameHost.Screens().Last())
+        Assert.Equal(1, GameHost.Run(Function() Supernova.Type))
+        Assert.Equal(1, Count("Dusty Radiated Science Sheets"))
+        GameHost.Frames(130)
+        Dim ores = GameHost.Run(Function() PlayerSettings.Ores.Sum())
+        UnderShip("Rokz")
+        GameHost.Frames(3)
+        Assert.True(GameHost.Run(Function() PlayerSettings.Ores.Sum()) > ores)
+        GameHost.Press(Keys.Enter)
+        Assert.Equal("CBMenu", GameHost.Screens().Last())
+        GameHost.Press(Keys.Enter)
+        Assert.Equal("Galaxy Map", GameHost.Screens().Last())
+        Assert.DoesNotContain("Supernova", GameHost.Screens())
+    End Sub
+
+    <Fact>
+    Public Sub GasCloudItemsArePickedUp()
+        NewGame()
+        MapOnEvent(0)
+        Assert.Equal("Gas Cloud*", GameHost.Run(Function() PCInfo.StarName))
+        GameHost.Press(Keys.Enter)
+        Assert.Equal("Supernova", GameHost.Screens().Last())
+        GameHost.Frames(130)
+        Dim name = GameHost.Run(Function() Field(Of Array)(ScreenManager.FindSc("Supernova"), "Itemz")(0).Name)
+        Dim had = Count(name)
+        UnderShip("Itemz")
+        GameHost.Frames(3)
+        Assert.Equal(had + 1, Count(name))
+    End Sub
+
+    <Fact>
+    Public Sub FactionBattleWonPaysACoreAnd10000()
+        NewGame()
+        MapOnEvent(1)
+        GameHost.Press(Keys.Enter)
+        Assert.Equal("FactionBattle", GameHost.Screens().Last())
+        GameHost.Run(Sub() Faction_Battle.Ships.RemoveAll(Function(sh) Not sh.IsAlly))
+        GameHost.Frames(2)
+        Dim money = GameHost.Run(Function() PlayerSettings.Moneys)
+        GameHost.Press(Keys.Enter)
+        Assert.Equal("Galaxy Map", GameHost.Screens().Last())
+        Assert.Equal(money + 10000, GameHost.Run(Function() PlayerSettings.Moneys))
+        Assert.Equal(1, Count("Mothership Core"))
+    End Sub
+
+    <Fact>
+    Public Sub DungeonLootAndExitDoor()
+        NewGame()
+        MapOnEvent(2)
+        GameHost.Press(Keys.Enter)
+        Assert.Equal("Dungeons", GameHost.Screens().Last())
+        Dim dg = GameHost.Run(Function() ScreenManager.FindSc("Dungeons"))
+        Dim floors = GameHost.Run(Function() Field(Of Array)(dg, "Floors"))
+        ' Loot: stand on a floor's chest and press Enter.
+        Dim lf = Enumerable.Range(0, 9).FirstOrDefault(Function(i) floors(i).Loot)
+        If Not floors(lf).Loot Then floors(lf).Loot = True : floors(lf).LootItem = New InventoryItem With {.Name = "Vladle", .value = 3}
+        Dim item As String = floors(lf).LootItem.Name
+        Dim had = Count(item)
+        GameHost.Run(Sub()
+                         SetField(dg, "Floor", lf)
+                         SetField(dg, "camera", New Vector2(-floors(lf).LootBounds.X, 0))
+                     End Sub)
+        GameHost.Press(Keys.Enter)
+        Assert.True(Count(item) > had)
+        ' Last floor: walking into the exit door at the right end leads back to the map.
+        Dim level = GameHost.Run(Function() PlayerSettings.DungeonLevel)
+        GameHost.Run(Sub()
+                         SetField(dg, "Floor", 8)
+                         SetField(dg, "camera", New Vector2(-1280, 0))
+                         SetField(dg, "PlayerBounds", New Rectangle(1180, 504, 44, 116))
+                     End Sub)
+        GameHost.Frames(2)
+        Assert.Equal("Galaxy Map", GameHost.Screens().Last())
+        Assert.Equal(level + 1, GameHost.Run(Function() PlayerSettings.DungeonLevel))
     End Sub
 End Class

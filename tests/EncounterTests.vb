@@ -330,7 +330,7 @@ Public Class EncounterTests
     End Sub
 
     <Fact>
-    Public Sub DungeonLootAndExitDoor()
+    Public Sub DungeonLootWeaponShopAndExitDoor()
         NewGame()
         MapOnEvent(2)
         GameHost.Press(Keys.Enter)
@@ -340,6 +340,7 @@ Public Class EncounterTests
         ' Loot: stand on a floor's chest and press Enter.
         Dim lf = Enumerable.Range(0, 9).FirstOrDefault(Function(i) floors(i).Loot)
         If Not floors(lf).Loot Then floors(lf).Loot = True : floors(lf).LootItem = New InventoryItem With {.Name = "Vladle", .value = 3}
+        floors(lf).Shop = False
         Dim item As String = floors(lf).LootItem.Name
         Dim had = Count(item)
         GameHost.Run(Sub()
@@ -348,6 +349,17 @@ Public Class EncounterTests
                      End Sub)
         GameHost.Press(Keys.Enter)
         Assert.True(Count(item) > had)
+        ' The weapon shop: Enter at the counter opens shop 14.
+        GameHost.Run(Sub()
+                         floors(0).Shop = True
+                         SetField(dg, "Floor", 0)
+                         SetField(dg, "camera", New Vector2(-floors(0).ShopBounds.X, 0))
+                     End Sub)
+        GameHost.Press(Keys.Enter)
+        Assert.Equal("Shop Menu", GameHost.Screens().Last())
+        Assert.Equal(14, GameHost.Run(Function() Shop_Menu.menunum))
+        GameHost.Press(Keys.Escape)
+        Assert.Equal("Dungeons", GameHost.Screens().Last())
         ' Last floor: walking into the exit door at the right end leads back to the map.
         Dim level = GameHost.Run(Function() PlayerSettings.DungeonLevel)
         GameHost.Run(Sub()
@@ -358,5 +370,30 @@ Public Class EncounterTests
         GameHost.Frames(2)
         Assert.Equal("Galaxy Map", GameHost.Screens().Last())
         Assert.Equal(level + 1, GameHost.Run(Function() PlayerSettings.DungeonLevel))
+    End Sub
+    <Fact>
+    Public Sub MothershipEscortShotsCost1To2TimesDifficultyPlus1AndZeroHpIsGameOver()
+        NewGame()
+        GameHost.Start(Function() {New Battle})
+        For d = 0 To 3
+            Dim dd = d
+            GameHost.Run(Sub()
+                             PlayerSettings.Difficulty = dd
+                             PlayerSettings.HP = 100
+                             For Each e In Battle.enemies
+                                 e.alive = False
+                             Next
+                             Battle.survivors = 99
+                             Dim b = Battle.enemies(0).Bullets(0)
+                             Battle.enemies(0).alive = True
+                             Battle.enemies(0).HP = 5
+                             b.Inuse = True : b.loc = Battle.pos : b.vel = Vector2.Zero
+                         End Sub)
+            GameHost.Frames(1)
+            Assert.InRange(100 - GameHost.Run(Function() PlayerSettings.HP), dd + 1, 2 * (dd + 1))
+        Next
+        GameHost.Run(Sub() PlayerSettings.HP = 0)
+        GameHost.Frames(1)
+        Assert.Equal({"Game Over"}, GameHost.Screens())
     End Sub
 End Class

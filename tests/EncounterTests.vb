@@ -186,6 +186,9 @@ Public Class EncounterTests
     <Fact>
     Public Sub GameOverOnTheHardestDifficultyWipesTheSaveAndShowsTheTitle()
         NewGame()
+        ' The save folder is kept aside for the tests that follow.
+        Dim keep = IO.Path.Combine(IO.Path.GetTempPath(), "encounters-save")
+        FileIO.FileSystem.CopyDirectory(Save.loc, keep, True)
         GameHost.Run(Sub()
                          PlayerSettings.Difficulty = 3
                          PlayerSettings.Moneys = 500
@@ -197,7 +200,7 @@ Public Class EncounterTests
         Assert.Equal({"TitleScreen", "MainMenu"}, GameHost.Screens().Where(Function(s) s <> "Debug").ToArray())
         Assert.False(GameHost.Run(Function() IO.Directory.Exists(Save.loc)))
         Assert.Equal(0, GameHost.Run(Function() PlayerSettings.Difficulty))
-        GameHost.Run(Sub() Save.CreateFiles())
+        FileIO.FileSystem.CopyDirectory(keep, Save.loc, True)
     End Sub
     ''' <summary>
     ''' Each stage of the final chain, brought near its end the way a won fight leaves it: escorts

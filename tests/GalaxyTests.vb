@@ -176,6 +176,10 @@ Public Class GalaxyTests
         Assert.Equal(0, Count("Value-o-metre"))
         Assert.Equal(1, Count("Comet Ice"))
         Assert.True(Count("Vladle") > 0)
+        ' "Nevermind" leaves the station for the galaxy view.
+        GameHost.Press(Keys.S)
+        GameHost.Press(Keys.Enter)
+        Assert.Equal({"Galaxy View"}, GameHost.Screens())
     End Sub
 
     <Fact>

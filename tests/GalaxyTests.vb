@@ -145,8 +145,13 @@ Public Class GalaxyTests
                          PCInfo.POS_GX = New Point(0, 0)
                      End Sub)
         GameHost.Start(Function() {New Galaxy_View})
-        ' The Djelv station (species 2) is moved under the centre of the view.
-        GameHost.Run(Sub() Galaxy_View.Stations(0).Pos = New Vector2(625, 345))
+        ' The Djelv station (species 2) is moved under the centre of the view, the others away.
+        GameHost.Run(Sub()
+                         For i = 1 To Galaxy_View.Stations.Length - 1
+                             Galaxy_View.Stations(i).Pos = New Vector2(-5000, -5000)
+                         Next
+                         Galaxy_View.Stations(0).Pos = New Vector2(625, 345)
+                     End Sub)
         GameHost.Frames(3)
         GameHost.Press(Keys.Enter)
         Assert.Equal({"Station"}, GameHost.Screens())

@@ -12,21 +12,6 @@ Imports Xunit
 Public Class EncounterTests
     Implements IDisposable
 
-    ''' <summary>Title menu → New Game → Enter ×5 → SunSS, in the Milky Way at Normal.</summary>
-    Private Shared Sub NewGame()
-        GameHost.Run(Sub() IO.File.Delete(Save.loc & "\Sav.evraro"))
-        GameHost.Start(Function() {New TitleScreen, New MainMenu})
-        Do While GameHost.Run(Function() MainMenu.slide) < 0
-            GameHost.Frames(10)
-        Loop
-        For i = 1 To 5
-            GameHost.Press(Keys.Enter)
-        Next
-        GameHost.Frames(15)
-        Assert.Contains("SunSS", GameHost.Screens())
-        GameHost.Run(Sub() PCInfo.Galaxy = 0)
-    End Sub
-
     ''' <summary>Opens the galaxy map over Alpha Centauri A (star 1) after change is made to it.</summary>
     Private Shared Sub MapOnStar1(change As Action(Of Star))
         GameHost.Run(Sub() PCInfo.POS_GM = New Point(614, 368))
@@ -81,7 +66,7 @@ Public Class EncounterTests
 
     <Fact>
     Public Sub DroneAmbushOnASlaveStarPaysAndGoesOnToTheSystem()
-        NewGame()
+        GalaxyTests.NewGame()
         MapOnStar1(Sub(s) s.Slave = True)
         GameHost.Press(Keys.Enter)
         Assert.Equal({"Fight_Drone"}, GameHost.Screens())
@@ -107,7 +92,7 @@ Public Class EncounterTests
 
     <Fact>
     Public Sub DroneShotsCostHpByDifficultyAndZeroHpIsGameOver()
-        NewGame()
+        GalaxyTests.NewGame()
         GameHost.Start(Function() {New Fight_Drone})
         For Each d In {(0, 5), (1, 10), (2, 20), (3, 40)}
             GameHost.Run(Sub()
@@ -128,7 +113,7 @@ Public Class EncounterTests
 
     <Fact>
     Public Sub MothershipBattleAtEimajAddsACoreMissilesAndOres()
-        NewGame()
+        GalaxyTests.NewGame()
         MapOnStar1(Sub(s) s.Name = "Eimaj")
         GameHost.Press(Keys.Enter)
         Assert.Equal({"Battle"}, GameHost.Screens())
@@ -163,7 +148,7 @@ Public Class EncounterTests
 
     <Fact>
     Public Sub GameOverOnEasierDifficultiesReturnsToTheTradeCentreWithItsPenalty()
-        NewGame()
+        GalaxyTests.NewGame()
         GameHost.Run(Sub() Quest_Menu.Items.Clear())
         For d = 0 To 2
             Dim dd = d
@@ -185,7 +170,7 @@ Public Class EncounterTests
 
     <Fact>
     Public Sub GameOverOnTheHardestDifficultyWipesTheSaveAndShowsTheTitle()
-        NewGame()
+        GalaxyTests.NewGame()
         ' The save folder is kept aside for the tests that follow.
         Dim keep = IO.Path.Combine(IO.Path.GetTempPath(), "encounters-save")
         FileIO.FileSystem.CopyDirectory(Save.loc, keep, True)
@@ -224,7 +209,7 @@ Public Class EncounterTests
 
     <Fact>
     Public Sub FinalBossChainFromTheMothershipEndsAtStory999()
-        NewGame()
+        GalaxyTests.NewGame()
         GameHost.Run(Sub()
                          PlayerSettings.AddToInv("Mothership Core", 30)
                          PCInfo.POS_GX = New Point(-1100, -360)
@@ -250,7 +235,7 @@ Public Class EncounterTests
     End Sub
     <Fact>
     Public Sub WreckOnTheSosMarkerGivesOneFindAndTheStoryStep()
-        NewGame()
+        GalaxyTests.NewGame()
         GameHost.Run(Sub()
                          PlayerSettings.StoryProg = 5
                          Quest_Menu.Items.Clear()
@@ -283,7 +268,7 @@ Public Class EncounterTests
 
     <Fact>
     Public Sub QuasarRadiatesScienceItemsGivesOresAndIsLeftByWarpTo()
-        NewGame()
+        GalaxyTests.NewGame()
         GameHost.Run(Sub() PlayerSettings.AddToInv("Science Sheets", 1))
         MapOnStar1(Sub(s) s.Name &= " Quasar")
         GameHost.Press(Keys.Enter)
@@ -304,7 +289,7 @@ Public Class EncounterTests
 
     <Fact>
     Public Sub GasCloudItemsArePickedUp()
-        NewGame()
+        GalaxyTests.NewGame()
         MapOnEvent(0)
         Assert.Equal("Gas Cloud*", GameHost.Run(Function() PCInfo.StarName))
         GameHost.Press(Keys.Enter)
@@ -319,7 +304,7 @@ Public Class EncounterTests
 
     <Fact>
     Public Sub FactionBattleWonPaysACoreAnd10000()
-        NewGame()
+        GalaxyTests.NewGame()
         MapOnEvent(1)
         GameHost.Press(Keys.Enter)
         Assert.Equal("FactionBattle", GameHost.Screens().Last())
@@ -334,7 +319,7 @@ Public Class EncounterTests
 
     <Fact>
     Public Sub DungeonLootWeaponShopAndExitDoor()
-        NewGame()
+        GalaxyTests.NewGame()
         MapOnEvent(2)
         GameHost.Press(Keys.Enter)
         Assert.Equal("Dungeons", GameHost.Screens().Last())
@@ -376,7 +361,7 @@ Public Class EncounterTests
     End Sub
     <Fact>
     Public Sub MothershipEscortShotsCost1To2TimesDifficultyPlus1AndZeroHpIsGameOver()
-        NewGame()
+        GalaxyTests.NewGame()
         GameHost.Start(Function() {New Battle})
         For d = 0 To 3
             Dim dd = d

@@ -16,7 +16,7 @@ Public Class GalaxyTests
     End Sub
 
     ''' <summary>Title menu → New Game → Character_Customization (Enter ×3) → Naming (Enter) → SunSS.</summary>
-    Private Shared Sub NewGame()
+    Friend Shared Sub NewGame()
         GameHost.Run(Sub() IO.File.Delete(Save.loc & "\Sav.evraro"))
         GameHost.Start(Function() {New TitleScreen, New MainMenu})
         Do While GameHost.Run(Function() MainMenu.slide) < 0

@@ -132,6 +132,8 @@ Public Class FlightTests
         Assert.Contains("Galaxy Map", screens)
         Assert.DoesNotContain("SunSS", screens)
         Assert.DoesNotContain("LeaveMenu", screens)
+        ' As after Warp To, the map's panel is format 4: the star's name and the fuel panel.
+        Assert.Equal(4, GameHost.Run(Function() GUI.Format))
     End Sub
 
     ''' <summary>A generated star with planets whose system is laid out around its star.</summary>

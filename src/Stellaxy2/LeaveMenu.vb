@@ -59,9 +59,6 @@ Public Class LeaveMenu
                     MusicKeeper.SS.Pitch = 0.2F
                     ' The galaxy map is added before the star screen is unloaded.
                     AddScreen(New Galaxy_Map)
-                    ' This decrement is overwritten with 4 for Supernova, Quasar and Gas Cloud
-                    ' stars.
-                    GUI.Format -= 1
                     Select Case PCInfo.StarName
                         Case "Sun"
                             SunSS.freeze = False

@@ -19,7 +19,7 @@ Public Class TradeCentreTests
                          Character_Customization.Assemble(IplayerSettings.HairC, IplayerSettings.Hair, IplayerSettings.SkinC)
                          Character_Customization.AssembleComms(IplayerSettings.HairC, IplayerSettings.Hair, IplayerSettings.SkinC)
                          ModularShips.Assemble(0, 0, Color.White)
-                         ModularShips.ShipSel = 0 : ModularShips.SkinSel = 0
+                         ModularShips.ShipSel = 0 : ModularShips.SkinSel = 0 : ModularShips.rgb = Color.White : ModularShips.rigib = 0
                          LoreBook.menu = 0 : GUI.IncomingCall = False : ScreenManager.ShowGUI = False
                      End Sub)
         ResetWalkers()
@@ -59,6 +59,7 @@ Public Class TradeCentreTests
     <Fact>
     Public Sub OreShopBehindDoorTwoBuysAndSellsIron()
         NewPlayer()
+        PlayerSettings.Moneys = 16 ' just one Iron
         EnterDoor(2)
         Assert.Contains("NTC_Shop", GameHost.Screens())
         GameHost.Hold(Keys.D, 20) ' to the left chest
@@ -66,22 +67,22 @@ Public Class TradeCentreTests
         Assert.Contains("Shop Menu", GameHost.Screens())
         ' Iron is listed second: 16 to buy, 14.4 (paid as 14) to sell.
         Keys_(Keys.S, Keys.Enter, Keys.Enter, Keys.Enter)
-        Assert.Equal(84.0, PlayerSettings.Moneys)
+        Assert.Equal(0.0, PlayerSettings.Moneys)
         Assert.Equal(1, PlayerSettings.Ores(1))
         Keys_(Keys.Enter, Keys.D, Keys.Enter, Keys.Enter)
-        Assert.Equal(98.0, PlayerSettings.Moneys)
+        Assert.Equal(14.0, PlayerSettings.Moneys)
         Assert.Equal(0, PlayerSettings.Ores(1))
     End Sub
 
     <Fact>
     Public Sub OreShopRefusesABuyThePlayerCannotPayAndDoesNotSellInstead()
         NewPlayer()
-        PlayerSettings.Moneys = 10
+        PlayerSettings.Moneys = 15 ' one short of an Iron at 16
         PlayerSettings.Ores(1) = 2
         Shop_Menu.menunum = 0
         GameHost.Start(Function() {New Shop_Menu})
         Keys_(Keys.S, Keys.Enter, Keys.Enter, Keys.Enter, Keys.Enter)
-        Assert.Equal(10.0, PlayerSettings.Moneys)
+        Assert.Equal(15.0, PlayerSettings.Moneys)
         Assert.Equal(2, PlayerSettings.Ores(1))
     End Sub
 
@@ -114,18 +115,18 @@ Public Class TradeCentreTests
     Public Sub RepairRoomBehindDoorFiveRefuelsAtThePumpAndRepairsAtTheRobot()
         NewPlayer()
         PlayerSettings.Moneys = 10000
-        PlayerSettings.ShipFuel = 4000
+        PlayerSettings.ShipFuel = 200
         PlayerSettings.HP = 80
         EnterDoor(5)
         Assert.Contains("NTC_Repair", GameHost.Screens())
         GameHost.Hold(Keys.D, 15) ' to the pump
         Keys_(Keys.Enter)
         Assert.Equal(PlayerSettings.ShipFuelmax, PlayerSettings.ShipFuel)
-        Assert.Equal(4000.0, PlayerSettings.Moneys)
+        Assert.Equal(200.0, PlayerSettings.Moneys) ' just the repair of 20 HP
         GameHost.Hold(Keys.D, 105) ' to the robot
         Keys_(Keys.Enter, Keys.Enter, Keys.Enter)
         Assert.Equal(100.0F, PlayerSettings.HP)
-        Assert.Equal(3800.0, PlayerSettings.Moneys)
+        Assert.Equal(0.0, PlayerSettings.Moneys)
     End Sub
 
     <Fact>
@@ -176,14 +177,21 @@ Public Class TradeCentreTests
     <Fact>
     Public Sub ShipyardBehindDoorFourPutsAnOwnedSkinOnTheShip()
         NewPlayer()
-        PlayerSettings.Skins = "111" & PlayerSettings.Skins.Substring(3)
+        PlayerSettings.Skins = PlayerSettings.Skins.Replace("0", "1")
         EnterDoor(4)
         Assert.Contains("ModularShips", GameHost.Screens())
         Dim before = PCInfo.Ship
-        Keys_(Keys.Enter, Keys.D, Keys.D, Keys.Enter, Keys.Enter)
+        Keys_(Keys.D, Keys.Enter, Keys.D, Keys.D, Keys.Enter, Keys.D, Keys.Down, Keys.Enter) ' hull 1, skin 2, green down
         Assert.Equal(2, PlayerSettings.SkinNum)
         Assert.NotSame(before, PCInfo.Ship)
         Assert.Contains("TC_Main", GameHost.Screens())
+        ' The Trade Centre's arrival save holds the choice.
+        GameHost.Run(Sub()
+                         PlayerSettings.Reset(True)
+                         Save.Load()
+                     End Sub)
+        Assert.Equal({1, 2}, {PlayerSettings.ShipType, PlayerSettings.SkinNum})
+        Assert.Equal(New Color(255, 254, 255), PlayerSettings.ShipCol)
     End Sub
 
     <Fact>

@@ -349,12 +349,12 @@ Public Class ModularShips : Inherits BaseScreen
                         ' The textures are built from the values just chosen, before they are
                         ' written to PlayerSettings.
                         Assemble(ShipSel, SkinSel, rgb)
-                        ScreenManager.AddScreen(New TC_Main)
                         ' Only these three values are stored. The thruster frames are derived
                         ' again from ShipType by Assemble, not stored.
                         PlayerSettings.ShipType = ShipSel
                         PlayerSettings.SkinNum = SkinSel
                         PlayerSettings.ShipCol = rgb
+                        ScreenManager.AddScreen(New TC_Main)
                         TC_Main.entering = -4
                         ' Unloading comes last, after the new menu screen has been added and the
                         ' settings written.

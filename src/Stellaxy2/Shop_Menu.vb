@@ -403,10 +403,9 @@ Public Class Shop_Menu
                         End If
                         If Input.KeyPressed(Keys.Enter) Then
                             Sounds.MenuBeep.Play(PlayerSettings.Sounds / 100, 0, 0)
-                            ' With BSamt at 1 this test needs funds for two units before the buy
-                            ' step opens. A price of 40 requires at least 80 in Moneys. The
-                            ' quantity step then re-checks affordability before each increase.
-                            If yesno And (BSamt + 1) * Items(selecteditem).Price.X <= PlayerSettings.Moneys Then 'Buy
+                            ' The BSamt units bought must be affordable before the buy step opens.
+                            ' The quantity step then re-checks affordability before each increase.
+                            If yesno And BSamt * Items(selecteditem).Price.X <= PlayerSettings.Moneys Then 'Buy
                                 tempprice.X = Items(selecteditem).Price.X 'to buy 1
                                 staite = 2
                                 tempprice.Y = tempprice.X * BSamt
@@ -635,9 +634,8 @@ Public Class Shop_Menu
                             End If
                         End If
                         ' A zero price (full HP, full tank or 6 probes) cannot be chosen, and Draw
-                        ' shows "No Attention Needed." The BSamt + 1 test needs funds for twice
-                        ' the cost, as in the ore shop.
-                        If Input.KeyPressed(Keys.Enter) And Items(selecteditem).Price.X > 0 And (BSamt + 1) * Items(selecteditem).Price.X <= PlayerSettings.Moneys Then 'Buy
+                        ' shows "No Attention Needed."
+                        If Input.KeyPressed(Keys.Enter) And Items(selecteditem).Price.X > 0 And BSamt * Items(selecteditem).Price.X <= PlayerSettings.Moneys Then 'Buy
                             Sounds.MenuBeep.Play(PlayerSettings.Sounds / 100, 0, 0)
                             tempprice.X = Items(selecteditem).Price.X 'to buy 1
                             staite = 1

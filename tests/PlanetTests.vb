@@ -185,8 +185,14 @@ Public Class PlanetTests
     <Fact>
     Public Sub ACrashLosesTheProbeAndItsOres()
         NewGame()
-        Descend(4)
+        ' The airless Moon, in a game that never made a Weather screen (the tests share one game).
+        GameHost.Run(Sub()
+                         Weather.snw = Nothing
+                         Weather.ran = Nothing
+                     End Sub)
+        Descend(10)
         GameHost.Press(Keys.Enter)
+        Assert.DoesNotContain("Weather", GameHost.Screens())
         GameHost.Run(Sub() PlayerSettings.Ores(105) = 9)
         GameHost.Run(Sub() PlayerSettings.Difficulty = 1)
         For i = 0 To 100
@@ -224,6 +230,8 @@ Public Class PlanetTests
     <Fact>
     Public Sub SPressedTwiceFoundsAColonyThatFillsAndIsWithdrawnInItsCity()
         NewGame()
+        ' Outside galaxy 0, where a city on a body without Qst is a ruin.
+        GameHost.Run(Sub() PCInfo.Galaxy = 1)
         Assert.True(OtherStar() > 0)
         GameHost.Start(Function() {New Descend})
         LandProbe()
@@ -239,7 +247,27 @@ Public Class PlanetTests
         Assert.Equal("COLONY", GameHost.Run(Function() MPS2.Chunks(MPS2.CurrChunk).CityN))
         Dim base = GameHost.Run(Function() PlayerSettings.Bases(0))
         Assert.Equal(New Vector4(PCInfo.Galaxy, PCInfo.StarNo, PCInfo.Body, MPS2.Chunks(MPS2.CurrChunk).Seedc), base.Location)
-        ' GlobalUpdate (started by TC_Main) adds 1-3 a minute.
+        ' The new colony is a ruin. Enter releases the rover, which drives 40 px off the probe
+        ' (staying on the 128 px chunk) and enters it; its shop house is searched. DBalien
+        ' carries over from the last city; a colony's people are human.
+        GameHost.Press(Keys.Enter)
+        Dim way = If(GameHost.Run(Function() 640 - MPS2.Chunks(MPS2.CurrChunk).Pos.X) >= 40, Keys.A, Keys.D)
+        For i = 0 To 100
+            If GameHost.Run(Function() Math.Abs(Rover.xhi + 14) >= 40) Then Exit For
+            GameHost.Hold(way, 1)
+        Next
+        GameHost.Run(Sub() CityView.DBalien = 0)
+        Do
+            GameHost.Press(Keys.Enter)
+            Assert.Contains("CityView", GameHost.Screens())
+            If CityView.Hasshop < 7 Then Exit Do
+            GameHost.Hold(Keys.A, 10)
+        Loop
+        GameHost.Hold(Keys.D, CityView.Hasshop * 161 / 2 + 20)
+        GameHost.Press(Keys.Enter)
+        Assert.Equal("Found Nothing", GameHost.Run(Function() CStr(GetType(CityView).GetField("FoundTXT", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(ScreenManager.FindSc("CityView")))))
+        ' With a quest on the body the colony stands. GlobalUpdate (started by TC_Main) adds 1-3 a minute.
+        GameHost.Run(Sub() DataBase.CB_StarModule(PCInfo.Body).Qst = True)
         GameHost.Start(Function() {New GlobalUpdate})
         GameHost.Frames(3610)
         Assert.InRange(base.Storage.value, 1, 3)
@@ -251,9 +279,14 @@ Public Class PlanetTests
         Loop Until CityView.Hasshop < 7
         Dim shop = CityView.Hasshop
         GameHost.Hold(Keys.D, shop * 161 / 2 + 20)
+        ' Production 4 is Sulpher (Ores 104); Enter withdraws the whole storage.
+        GameHost.Run(Sub() base.Production = 4)
+        Dim sulpher = GameHost.Run(Function() PlayerSettings.Ores(104))
         GameHost.Press(Keys.Enter)
         Assert.Contains("Shop Menu", GameHost.Screens())
         Assert.Equal(15, Shop_Menu.menunum)
+        GameHost.Press(Keys.Enter)
+        Assert.Equal(sulpher + base.Storage.value, GameHost.Run(Function() PlayerSettings.Ores(104)))
     End Sub
 
     ''' <summary>CityView's residents (private), the one index that holds a quest or -1.</summary>

@@ -511,7 +511,7 @@ Public Class CityView : Inherits BaseScreen
     ''' </summary>
     Dim ftcd As Integer = 1
     Dim sparks(50) As QuestSparks
-    Dim sel As Integer
+    Dim sel As Integer = -1
     Dim Scroll As Integer = 1290
     Dim destroyed As Boolean = False
     Public Overrides Sub Draw()

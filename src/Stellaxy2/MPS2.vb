@@ -756,8 +756,11 @@ Public Class MPS2
                 Console.WriteLine(GUI.Format)
                 GUI.Format = 5
                 Rover.stait = 1
-                Weather.snw.Stop()
-                Weather.ran.Stop()
+                ' The Weather sounds are stopped only when the Weather screen is loaded.
+                If ScreenManager.Find("Weather") = True Then
+                    Weather.snw.Stop()
+                    Weather.ran.Stop()
+                End If
                 Crash.Stop()
                 CW.Stop()
                 land.Stop()

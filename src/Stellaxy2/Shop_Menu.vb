@@ -288,7 +288,7 @@ Public Class Shop_Menu
                     Case 3
                         Items.Add(SLcreate("Tin", New Vector2(0, -1), New Rectangle(555, 281, 16, 16), PlayerSettings.Bases(index).Storage.value))
                     Case 4
-                        Items.Add(SLcreate("Sulphur", New Vector2(0, -1), New Rectangle(572, 281, 16, 16), PlayerSettings.Bases(index).Storage.value))
+                        Items.Add(SLcreate("Sulpher", New Vector2(0, -1), New Rectangle(572, 281, 16, 16), PlayerSettings.Bases(index).Storage.value))
                     Case 5
                         Items.Add(SLcreate("Potassium", New Vector2(0, -1), New Rectangle(589, 281, 16, 16), PlayerSettings.Bases(index).Storage.value))
                     Case 6

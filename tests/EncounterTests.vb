@@ -171,9 +171,17 @@ Public Class EncounterTests
     <Fact>
     Public Sub GameOverOnTheHardestDifficultyWipesTheSaveAndShowsTheTitle()
         GalaxyTests.NewGame()
-        ' The save folder is kept aside for the tests that follow.
-        Dim keep = IO.Path.Combine(IO.Path.GetTempPath(), "encounters-save")
-        FileIO.FileSystem.CopyDirectory(Save.loc, keep, True)
+        ' The save folder and, on Linux, the save files and Mods named "...\Save\..." beside it are
+        ' kept aside for the tests that follow.
+        Dim beside = IO.Path.GetDirectoryName(Save.loc)
+        Dim keep = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "encounters-save" & Guid.NewGuid().ToString("N"))).FullName
+        Dim copy = Sub(from As String, into As String)
+                       For Each f In IO.Directory.GetFileSystemEntries(from).Where(Function(e) IO.Path.GetFileName(e).StartsWith(IO.Path.GetFileName(Save.loc)))
+                           Dim dest = IO.Path.Combine(into, IO.Path.GetFileName(f))
+                           If IO.Directory.Exists(f) Then FileIO.FileSystem.CopyDirectory(f, dest, True) Else IO.File.Copy(f, dest, True)
+                       Next
+                   End Sub
+        copy(beside, keep)
         GameHost.Run(Sub()
                          PlayerSettings.Difficulty = 3
                          PlayerSettings.Moneys = 500
@@ -184,8 +192,10 @@ Public Class EncounterTests
         GameHost.Frames(3)
         Assert.Equal({"TitleScreen", "MainMenu"}, GameHost.Screens().Where(Function(s) s <> "Debug").ToArray())
         Assert.False(GameHost.Run(Function() IO.Directory.Exists(Save.loc)))
+        Assert.Empty(IO.Directory.GetFileSystemEntries(beside).Where(Function(f) f.StartsWith(Save.loc & "\")))
+        Assert.False(GameHost.Run(Function() Field(Of List(Of MenuEntry))(ScreenManager.FindSc("MainMenu"), "Entries")(1).Enabled))
         Assert.Equal(0, GameHost.Run(Function() PlayerSettings.Difficulty))
-        FileIO.FileSystem.CopyDirectory(keep, Save.loc, True)
+        copy(keep, beside)
     End Sub
     ''' <summary>
     ''' Each stage of the final chain, brought near its end the way a won fight leaves it: escorts

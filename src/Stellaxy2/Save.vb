@@ -10,8 +10,12 @@ Public Class Save
     Public Shared Loading As Boolean = True
     Public Shared Sub Nuke()
         ' Deletes the whole save folder recursively, including Mods. It throws if the folder does
-        ' not exist.
+        ' not exist. Where "\" is no separator (Linux), the save files and Mods are named
+        ' "...\Save\..." beside that folder, so those go too.
         IO.Directory.Delete(loc, True)
+        For Each f In IO.Directory.GetFileSystemEntries(IO.Path.GetDirectoryName(loc)).Where(Function(e) e.StartsWith(loc & "\"))
+            If IO.Directory.Exists(f) Then IO.Directory.Delete(f, True) Else IO.File.Delete(f)
+        Next
     End Sub
     Public Shared Sub CreateFiles()
         loc = My.Application.Info.DirectoryPath + "\Save"

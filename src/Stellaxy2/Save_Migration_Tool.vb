@@ -34,10 +34,10 @@ Public Class Save_Migration_Tool
             Select Case ListBox1.Items(ListBox1.SelectedIndex).ToString
                 Case "1.0.3.2_O"
                     ' Overwrite is True, so same-named files already in Save are replaced.
-                    My.Computer.FileSystem.CopyDirectory("C:\Users\" + System.Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame", My.Application.Info.DirectoryPath + "\Save", True)
+                    For Each f In My.Computer.FileSystem.GetFiles("C:\Users\" + System.Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame") : My.Computer.FileSystem.CopyFile(f, My.Application.Info.DirectoryPath + "\Save\" + Path.GetFileName(f), True) : Next
                     MsgBox("Loaded Previous Save!")
                 Case "1.0.4.1_O"
-                    My.Computer.FileSystem.CopyDirectory(My.Application.Info.DirectoryPath + "\Content\Save", My.Application.Info.DirectoryPath + "\Save", True)
+                    For Each f In My.Computer.FileSystem.GetFiles(My.Application.Info.DirectoryPath + "\Content\Save") : My.Computer.FileSystem.CopyFile(f, My.Application.Info.DirectoryPath + "\Save\" + Path.GetFileName(f), True) : Next
                     MsgBox("Loaded Previous Save!")
                 Case Else
                     MsgBox("Something went wrong trying to Load your Save.")

@@ -298,10 +298,12 @@ Public Class Aminals
 						pos.X = 1280 + 10 - Rover.xhi / 2
 					End If
 					AImod = RNG.Free(0, 1)
+					' Horizontal dust only moves right, so it always enters from the left.
+					If AImod = 0 Then pos.X = -10 - Rover.xhi / 2
 					' VB / gives a Double, so 37 / 10 = 3.7 px per call.
-					If AImod = 0 Then vel.X = RNG.Free(0, 50) / 10
+					If AImod = 0 Then vel.X = RNG.Free(1, 50) / 10
 
-					If AImod = 1 Then vel = New Vector2(RNG.Free(-50, 50) / 10, RNG.Free(0, 50) / 10)
+					If AImod = 1 Then vel = New Vector2(RNG.Free(-50, 50) / 10, -RNG.Free(0, 50) / 10)
 
 				Case 2, 3
 					'Fish & Slug Pos and Dir

@@ -74,6 +74,12 @@ Public Class Ascend
     Public Overrides Sub HandleInput()
         ' Enter skips the rest of the animation and goes straight to the orbit menu.
         If Input.KeyPressed(Keys.Enter) Then
+            Select Case PCInfo.StarName
+                Case "Sun"
+                    Orbit_Menu.type = DataBase.CB_SunSS(PCInfo.Body).Type
+                Case Else
+                    Orbit_Menu.type = DataBase.CB_StarModule(PCInfo.Body).Type
+            End Select
             ScreenManager.AddScreen(New Orbit_Menu)
             ' This name must match the Name set in the constructor, or the screen is not unloaded.
             ScreenManager.UnloadScreen("Ascend")
@@ -116,16 +122,16 @@ Public Class Ascend
                 ' roughly 4.3 seconds at one step per frame and 60 frames a second.
                 If probepos.X < 0 Then
                     probepos = New Point(0, 0)
-                    ScreenManager.AddScreen(New Orbit_Menu)
-                    ' Orbit_Menu.type is set through the class after the new menu is added, using
-                    ' the same star and body lookup that Draw uses. The Enter path in HandleInput
-                    ' leaves it unchanged.
+                    ' Orbit_Menu.type is set through the class before the new menu is built,
+                    ' since its constructor reads it, using the same star and body lookup that
+                    ' Draw uses. The Enter path in HandleInput sets it the same way.
                     Select Case PCInfo.StarName
                         Case "Sun"
                             Orbit_Menu.type = DataBase.CB_SunSS(PCInfo.Body).Type
                         Case Else
                             Orbit_Menu.type = DataBase.CB_StarModule(PCInfo.Body).Type
                     End Select
+                    ScreenManager.AddScreen(New Orbit_Menu)
                     ScreenManager.UnloadScreen("Ascend")
                 End If
             End If

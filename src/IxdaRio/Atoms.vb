@@ -1,3 +1,4 @@
+Imports System.Diagnostics
 Imports System.Threading
 Imports Microsoft.Xna.Framework
 Imports Microsoft.Xna.Framework.Graphics
@@ -16,6 +17,8 @@ Public Class Atoms
     ''' </summary>
     Public Shared Bodies(500) As Pluxars
     Dim AniTime As Double = 0
+    Dim stepLock As New Object
+    Dim stepWatch As Stopwatch = Stopwatch.StartNew()
     Public Shared thread1, thread2, thread3, thread4, thread5, thread6 As Thread
 
     Dim literal As Boolean = False
@@ -55,11 +58,13 @@ Public Class Atoms
     End Sub
     Sub ThrdTsk(ByVal thrd As Integer)
         While 1 = 1
+            SyncLock stepLock
             If paused = False Then
-                AniTime += Globals.GameTime.ElapsedGameTime.TotalMilliseconds
+                AniTime = stepWatch.Elapsed.TotalMilliseconds
                 ' Thread stepping uses a fixed 60 ms interval and ignores goat.
                 If AniTime > 60 Then
                     AniTime = 0
+                    stepWatch.Restart()
                     For i = 0 To Bodies.Length - 1
                         If Bodies(i).Dead = False Then
                             Bodies(i).Logik()
@@ -74,6 +79,7 @@ Public Class Atoms
                     Next
                 End If
             End If
+            End SyncLock
         End While
     End Sub
     Sub Regen(ByVal q As Integer)

@@ -76,6 +76,7 @@ Public Class Battle : Inherits BaseScreen
         ' Difficulty 0 gives 50 HP and Difficulty 3 gives 200. The bar in Draw is MS_HP * 2 pixels
         ' wide.
         MS_HP = 50 + Difficulty * 50
+        Bullet.roundlim = 100
         survivors = enemies.Length
         pos = New Vector2(640, 680)
         ' limit is the highest slot index allowed to fire, so Weapon 0 lets 11 bullets fly at

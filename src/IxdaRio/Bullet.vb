@@ -8,7 +8,10 @@ Public Class Bullet
     Public rot As Single
     Public Inuse As Boolean = False
     Public Owner As Integer = 1
-    Dim roundlim As Integer = 100
+    ''' <summary>
+    ''' One threshold for every bullet of the battle; Battle's New sets it back to 100.
+    ''' </summary>
+    Public Shared roundlim As Integer = 100
     ''' <summary>
     ''' Y is subtracted, so a positive vel.Y moves up the screen, where Y grows downward. Leaving
     ''' the 1280 by 720 area frees the slot for reuse.
@@ -16,7 +19,7 @@ Public Class Bullet
     Public Sub Phys()
         loc.X += vel.X
         loc.Y -= vel.Y
-        rot = Math.Atan2(loc.Y, loc.X)
+        rot = Math.Atan2(vel.X, vel.Y)
         If loc.X < 0 Or loc.X > 1280 Or loc.Y < 0 Or loc.Y > 720 Then
             Inuse = False
         End If

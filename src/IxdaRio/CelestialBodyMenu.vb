@@ -77,6 +77,7 @@ Public Class CelestialBodyMenu
             Sounds.MenuBeep.Play(PlayerSettings.Sounds / 100, 0.0F, 0.0F)
             SunSS.freeze = False
             StarModule.freeze = False
+            Supernova.freeze = False
             ScreenManager.UnloadScreen("CBMenu")
         End If
 

@@ -177,10 +177,9 @@ Public Class CityView
                             destroyed = False
                             DBalien = 13
                         End If
-                        ' Inside this branch StarName is never "Sun", so DBalien always ends as
-                        ' the star module's Species. The name tests above only decide whether
-                        ' destroyed stays set.
-                        If PCInfo.StarName <> "Sun" Then DBalien = DataBase.CB_StarModule(PCInfo.Body).Species
+                        ' A non-zero species from the star module overrides the species chosen
+                        ' by the name tests above.
+                        If DataBase.CB_StarModule(PCInfo.Body).Species <> 0 Then DBalien = DataBase.CB_StarModule(PCInfo.Body).Species
                         ' Outside galaxy 0 the ruin flag depends only on the star module's Qst.
                         ' False means ruined, whatever the name tests decided.
                         If PCInfo.Galaxy > 0 Then
@@ -875,7 +874,7 @@ Public Class CityView
                         ElseIf buf >= 26 AndAlso buf <= 50 Then
                             Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(10 + (J * 260), 370, 130, 130), New Rectangle(618, 644, 13, 13), Color.White)
                         ElseIf buf >= 51 AndAlso buf <= 75 Then
-                            Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(10 + (J * 250), 250, 130, 250), New Rectangle(618, 658, 13, 25), Color.White)
+                            Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(10 + (J * 260), 250, 130, 250), New Rectangle(618, 658, 13, 25), Color.White)
                         Else
                             Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(10 + (J * 260), 370, 130, 130), New Rectangle(618, 684, 13, 13), Color.White)
 

@@ -25,6 +25,7 @@ Public Class Descend
     Dim playerpos As Point = New Point(CInt(Globals.GameSize.X / 6 * 5), CInt(Globals.GameSize.Y / 6 * 5))
     Dim defaultsize As Integer = 200
     Dim expo As Integer = 7
+    Dim musicSwitched As Boolean = False
 
     Sub New()
         Name = "Descend"
@@ -44,9 +45,8 @@ Public Class Descend
 
     Public Overrides Sub HandleInput()
         If Input.KeyPressed(Keys.Enter) Then
-            ' probepos.X equals 194 only one tick before arrival, or after the pin in Update that
-            ' has already switched the music. In those cases the music change is skipped here.
-            If probepos.X < 194 Then
+            ' Once the pin in Update has switched the music, the music change is skipped here.
+            If Not musicSwitched Then
                 MusicKeeper.SS.Stop()
                 MusicKeeper.Exploring.Play()
             End If
@@ -87,6 +87,7 @@ Public Class Descend
 
                     MusicKeeper.SS.Stop()
                     MusicKeeper.Exploring.Play()
+                    musicSwitched = True
                     ScreenManager.AddScreen(New Landing())
                     ScreenManager.AddScreen(New MPS2())
                     ScreenManager.UnloadScreen("Descend")

@@ -32,9 +32,9 @@ Public Class Dortero_AI
             velocity.X = 0
         End If
         If location.Y + range < goal.Y Then
-            velocity.Y -= speed
-        ElseIf location.Y - range > goal.Y Then
             velocity.Y += speed
+        ElseIf location.Y - range > goal.Y Then
+            velocity.Y -= speed
         Else
             velocity.Y = 0
         End If

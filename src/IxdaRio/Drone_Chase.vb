@@ -148,7 +148,7 @@ Public Class Drone_Chase
 
                 'If it's hit someone
                 For e = 0 To Drones.Length - 1
-                    If Not Drones(e).Dead And Bullets(x).Pos.X - 3 < Drones(e).Pos.X + 12 And Bullets(x).Pos.X + 3 > Drones(e).Pos.X - 1 And Bullets(x).Pos.Y - 1 < Drones(e).Pos.Y + 14 And Bullets(x).Pos.Y + 4 > Drones(e).Pos.Y - 9 Then
+                    If Not Drones(e).Dead And Bullets(x).Pos.X - 3 < Drones(e).Pos.X + 12 And Bullets(x).Pos.X + 3 > Drones(e).Pos.X - 12 And Bullets(x).Pos.Y - 1 < Drones(e).Pos.Y + 14 And Bullets(x).Pos.Y + 4 > Drones(e).Pos.Y - 9 Then
                         Drones(e).HP -= PlayerSettings.Damage
                         Bullets.RemoveAt(x)
                         Removedone = True
@@ -168,7 +168,7 @@ Public Class Drone_Chase
                 ' Clamp at 0 so the health bar never gets a negative width.
                 PlayerSettings.HP = 0
                 ScreenManager.AddScreen(New GameOver())
-                ScreenManager.UnloadScreen("Battle")
+                ScreenManager.UnloadScreen("Drone Chase")
             End If
         End If
 

@@ -781,7 +781,7 @@ Public Class EasterEggs
                     ' so the slot shows the change only if SolarBody is a class.
                     DataBase.CB_StarModule(DataBase.CB_StarModule.Length - 1 - i).Colour.R = 255
                     For a = 0 To 10
-                        DataBase.CB_StarModule(2).Colous(a).R = 255
+                        DataBase.CB_StarModule(DataBase.CB_StarModule.Length - 1 - i).Colous(a).R = 255
                     Next
                 Next
             Case "Kalamari"

@@ -15,7 +15,7 @@ Public Class FS_PhaseII
     Dim Drones(50) As CDrones, Bullets As List(Of BB2Bullets)
     Dim MSdrones(3) As MSdrone  'MS moveset
     Dim pewcd As Integer = 50, Blazin As Boolean = False, aminate As Integer = 0
-    Dim rot As Single, vel As Vector2, alive As Integer = 20, Offset As Integer = 0
+    Dim rot As Single, vel As Vector2, alive As Integer = 20, Offset As Integer = 0, OffsetRem As Single = 0
     Dim shield As Boolean = True, Shoot As Boolean = False, MSHP As Integer = 100, MSPOS As Vector2
     Dim Explode As Integer = 200, Explosions(50) As Explodies
 
@@ -99,8 +99,8 @@ Public Class FS_PhaseII
             ' runs the exit. Negative values are kept here so the recount cannot overwrite them.
             If alive < 0 Then Else alive = 0
             ' The world scrolls opposite to the player's horizontal speed. Offset is an Integer,
-            ' so each step is rounded to whole pixels.
-            Offset -= vel.X
+            ' so the fractional part is carried in OffsetRem until it makes a whole pixel.
+            OffsetRem -= vel.X : Offset += Math.Truncate(OffsetRem) : OffsetRem -= Math.Truncate(OffsetRem)
             For x = 0 To Drones.Length - 1
                 If Drones(x).Dead = False Then
                     Drones(x).AI()
@@ -200,7 +200,7 @@ Public Class FS_PhaseII
                         ' All shots share one cycle: any single shot passing Y 900 or hitting the
                         ' player restarts it for every mothership.
                         If MSdrones(z).Shotpos.Y > 900 Then alive = 0
-                        If Pos.X - 1 < MSdrones(z).Shotpos.X + 31 And Pos.X + 4 > MSdrones(z).Shotpos.X - 1 And
+                        If Pos.X - 1 < MSdrones(z).Shotpos.X + 15 And Pos.X + 4 > MSdrones(z).Shotpos.X - 17 And
                            Pos.Y - 2 < MSdrones(z).Shotpos.Y + 22 And Pos.Y + 4 > MSdrones(z).Shotpos.Y - 1 Then
                             ' Difficulty values outside 0 to 3 take no damage from a shot.
                             Select Case PlayerSettings.Difficulty

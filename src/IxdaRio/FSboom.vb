@@ -18,7 +18,7 @@ Public Class FSboom
             Explosions(i) = New Explodies
             ' Offsets are relative to the mothership's top-left corner on screen, not to the
             ' screen itself.
-            Explosions(i).Pos = New Vector2(RNG.Free(0, 220), RNG.Free(0, 104))
+            Explosions(i).Pos = New Vector2(RNG.Free(0, 440), RNG.Free(0, 208))
             Explosions(i).State = RNG.Free(0, 2)
         Next
     End Sub

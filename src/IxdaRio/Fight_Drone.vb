@@ -144,7 +144,8 @@ Public Class Fight_Drone : Inherits BaseScreen
                     Else
                         ' Only one dead drone is removed and rewarded per tick. Exit For is needed
                         ' because the list has just shrunk under the outer loop.
-                        Emenies.RemoveAt(ie) : GUI.moneyschange += RNG.Free(50, 400) : PlayerSettings.Moneys += GUI.moneyschange
+                        Dim reward As Integer = RNG.Free(50, 400)
+                        Emenies.RemoveAt(ie) : GUI.moneyschange += reward : PlayerSettings.Moneys += reward
                         PlayerSettings.Ores(RNG.Free(0, 3)) += RNG.Free(5, 20)
                         Exit For
                     End If

@@ -103,7 +103,7 @@ Public Class FlyingThroughFS
               End If
             End If
             If Panels(i).X < -720 Then
-              Panels(i).X += 2880
+              Panels(i).X += 720 * Panels.Length
               If Stopp = 0 Then
                 Panels(i).Y = RNG.Free(0, 3)
               ElseIf Stopp = 1 Then
@@ -188,8 +188,8 @@ Public Class FlyingThroughFS
               Doors(i).dir = 0
             End If
             ' Hits are only tested while a barrier is between x 250 and 900. The ship box is its
-            ' texture size doubled, as drawn, and each barrier is tested as 221 by 221.
-            If Doors(i).Pos.X < 900 And Doors(i).Pos.X > 250 And player.X + PCInfo.Ship.Width * 2 > Doors(i).Pos.X And player.X < Doors(i).Pos.X + 221 And player.Y + PCInfo.Ship.Height * 2 > Doors(i).Pos.Y And player.Y < Doors(i).Pos.Y + 221 Then
+            ' texture size doubled, as drawn, and each barrier is tested as its drawn 25 by 221.
+            If Doors(i).Pos.X < 900 And Doors(i).Pos.X > 250 And player.X + PCInfo.Ship.Width * 2 > Doors(i).Pos.X And player.X < Doors(i).Pos.X + 25 And player.Y + PCInfo.Ship.Height * 2 > Doors(i).Pos.Y And player.Y < Doors(i).Pos.Y + 221 Then
               PlayerSettings.HP = 0.0F
               MusicKeeper.SkiaKing.Stop()
               ScreenManager.AddScreen(New GameOver)
@@ -205,7 +205,7 @@ Public Class FlyingThroughFS
             ' Panels stop recycling once 720 or fewer steps remain, so the corridor scrolls away
             ' before the end.
             If Panels(i).X < -720 And outdist > 720 Then
-              Panels(i).X += 2880
+              Panels(i).X += 720 * Panels.Length
               Panels(i).Y = RNG.Free(0, 3)
             End If
           Next

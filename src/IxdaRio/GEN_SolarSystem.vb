@@ -146,7 +146,7 @@ Public Class GEN_SolarSystem
                 If DataBase.CB_StarModule(i).Life > 0 Then
 
 
-                    If Stars.Locations(i).QQ = True Then
+                    If Stars.Locations(seed).QQ = True Then
                         DataBase.CB_StarModule(i).Qst = True
                     End If
 
@@ -245,21 +245,21 @@ Public Class GEN_SolarSystem
                 End If
                 ' Size 4 gives 0.046, and size 15 gives 0.09.
                 DataBase.CB_StarModule(i).Gravity = 0.03 + (0.004 * DataBase.CB_StarModule(i).Size.X)
-                DataBase.CB_StarModule(i).AirFriction = 0
+                If DataBase.CB_StarModule(i).atmosphere = False Then DataBase.CB_StarModule(i).AirFriction = 0
                 ' Gives 0.1 to 2.0.
                 DataBase.CB_StarModule(i).timescale = RNG.Fixed(100, 2000, 0) / 1000
                 ' Size 10 gives 28000 to 32000.
                 DataBase.CB_StarModule(i).heit = DataBase.CB_StarModule(i).Size.X * RNG.Fixed(2800, 3200, 0)
             End If
 
-            If i < maxbodies Then
+            If i <= maxbodies And i <> 0 Then
                 DataBase.CB_StarModule(i).hassatt = CBool(RNG.Fixed(0, 2, 0))
             End If
 
             If DataBase.CB_StarModule(i).hassatt Then
                 ' The cap grows with size: size 4 gives CInt(5.28) = 5, and size 15 gives
-                ' CInt(25.78) = 26.
-                DataBase.CB_StarModule(i).satts = RNG.Fixed(0, CInt(DataBase.CB_StarModule(i).Size.X ^ 1.2), 0)
+                ' CInt(25.78) = 26, held to the last index that the moon letters allow.
+                DataBase.CB_StarModule(i).satts = RNG.Fixed(0, System.Math.Min(CInt(DataBase.CB_StarModule(i).Size.X ^ 1.2), alphabet.Length - 1), 0)
 
                     ' Runs satts + 1 times, so Sattelites needs at least satts + 1 entries. These
                     ' entries are created again with final names in the moon pass.
@@ -320,8 +320,8 @@ Public Class GEN_SolarSystem
         'Alien planet
         If Stars.Locations(seed).Aliens > 0 And maxbodies > 0 Then
             ' The maxbodies > 0 guard keeps the upper bound of this index draw from going below
-            ' zero.
-            DataBase.CB_StarModule(RNG.Fixed(0, maxbodies - 1, 0)).Species = RNG.Fixed(0, 10, 0)
+            ' its lower bound of 1.
+            DataBase.CB_StarModule(RNG.Fixed(1, maxbodies, 0)).Species = RNG.Fixed(0, 10, 0)
         End If
         For r = 1 To maxbodies
             If DataBase.CB_StarModule(r).hassatt = True Then
@@ -347,12 +347,12 @@ Public Class GEN_SolarSystem
                     DataBase.CB_StarModule(slot).Type = 3
                     ' parint links the flat copy back to its planet index r.
                     DataBase.CB_StarModule(slot).parint = r
-                    slot += 1
 
                     If DataBase.CB_StarModule(slot).Size.X > 2 Then
                         DataBase.Photigropho(slot) = PlanetMaker.createmoon(slot, seed + PCInfo.Seed + slot, DataBase.CB_StarModule(slot).Size.X)
                         DataBase.CB_StarModule(slot).manual = True
                     End If
+                    slot += 1
                 Next
             End If
         Next

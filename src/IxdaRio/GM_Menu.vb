@@ -20,7 +20,7 @@ Public Class GM_Menu
         Name = "GMmenu"
         State = ScreenState.Active
         ' Sun and Trade Centre can be chosen only in galaxy 0. Elsewhere the selection starts on
-        ' Go FTL.
+        ' Go FTL, or on Exit when Go FTL is disabled.
         If PCInfo.Galaxy = 0 Then
             AddEntry("Goto Sun", True)
             AddEntry("Goto Trade Centre", True)
@@ -32,6 +32,7 @@ Public Class GM_Menu
         ' Going FTL requires EngineType 4 or higher.
         If PlayerSettings.EngineType < 4 Then
             AddEntry("Go FTL", False)
+            If MenuSelect = 2 Then MenuSelect = 3
         Else
             AddEntry("Go FTL", True)
         End If

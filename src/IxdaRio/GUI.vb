@@ -48,18 +48,16 @@ Public Class GUI
             If (Aminate > 199) Then
                 Aminate = 0
             End If
-            ' Only Format 7 advances battlow. The low-battery blink in Format 3 reads it as it was
-            ' last left.
+            ' Formats 3 and 7 advance battlow for their low-battery blink.
             Select Case Format
 
                 Case 0
                 Case 1
                 Case 2
-                Case 3
                 Case 4
                 Case 5
                 Case 6
-                Case 7
+                Case 3, 7
                     battlow -= 1
                     If (battlow <= 0) Then
                         battlow = 100
@@ -489,7 +487,7 @@ Public Class GUI
             Case 8
                 Globals.SpriteBatch.Draw(BottomBar, New Rectangle(0, 600, 201, 120), New Rectangle(0, 12, 201, 120), Color.White)
                 Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(2, 618, 197, 100), Color.Black) 'Message Background
-                If (Not Galaxy_View.selected = -1) Then Globals.SpriteBatch.DrawString(Fonts.OCRAEXT8, Galaxies.GA(Galaxy_View.selected).Name, New Vector2(2, 601), Color.Black) 'star Name
+                If (Galaxy_View.selected > -1) Then Globals.SpriteBatch.DrawString(Fonts.OCRAEXT8, Galaxies.GA(Galaxy_View.selected).Name, New Vector2(2, 601), Color.Black) 'star Name
             Case 9
                 Globals.SpriteBatch.Draw(BottomBar, New Rectangle(0, 588, 1280, 132), Color.White)
                 Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(2, 618, 197, 100), Color.Black) 'Message Background
@@ -1063,10 +1061,10 @@ Public Class GUI
                         ' Eight ores per column: column = Floor(c / 8) and row = c Mod 8. For
                         ' example, c = 10 gives x 906 and y 630. The 96-pixel column step lines up
                         ' with the dividers at 807, 903 and 999 drawn in refresh. A Changing value
-                        ' from 1 to 9 fades the highlight by Changing / 10, and values above 10
+                        ' from 1 to 9 fades the highlight by Changing / 10, and values from 10 up
                         ' show it at full colour.
                         Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(810 + (Math.Floor(c / 8) * 96), 602 + (14 * (c Mod 8)), 93, 12), DataBase.OresINDEX(c).Colour * (Changing(c) / 10)) 'name bloop
-                    ElseIf (Changing(c) > 10) Then
+                    ElseIf (Changing(c) >= 10) Then
                         Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(810 + (Math.Floor(c / 8) * 96), 602 + (14 * (c Mod 8)), 93, 12), DataBase.OresINDEX(c).Colour) 'name bloop
                     End If
                     Globals.SpriteBatch.DrawString(Fonts.Arial_8, DataBase.OresINDEX(c).Name, New Vector2(811 + (Math.Floor(c / 8) * 96), 600 + (14 * (c Mod 8))), Color.White)
@@ -1081,7 +1079,7 @@ Public Class GUI
                 For c = 0 To OreNames.Length - 1
                     If (Changing(c) > 0 And Changing(c) < 10) Then
                         Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(810 + (Math.Floor(c / 8) * 96), 602 + (14 * (c Mod 8)), 93, 12), DataBase.OresINDEX(c).Colour * (Changing(c) / 10)) 'name bloop
-                    ElseIf (Changing(c) > 10) Then
+                    ElseIf (Changing(c) >= 10) Then
                         Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(810 + (Math.Floor(c / 8) * 96), 602 + (14 * (c Mod 8)), 93, 12), DataBase.OresINDEX(c).Colour) 'name bloop
                     End If
                     Globals.SpriteBatch.DrawString(Fonts.Arial_8, DataBase.OresINDEX(c).Name, New Vector2(811 + (Math.Floor(c / 8) * 96), 600 + (14 * (c Mod 8))), Color.White)
@@ -1113,7 +1111,7 @@ Public Class GUI
             For c = 0 To OreNames.Length - 1
                 If (Changing(c) > 0 And Changing(c) < 10) Then
                     Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(810 + (Math.Floor(c / 8) * 96), 602 + (14 * (c Mod 8)), 93, 12), DataBase.OresINDEX(c).Colour * (Changing(c) / 10)) 'name bloop
-                ElseIf (Changing(c) > 10) Then
+                ElseIf (Changing(c) >= 10) Then
                     Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(810 + (Math.Floor(c / 8) * 96), 602 + (14 * (c Mod 8)), 93, 12), DataBase.OresINDEX(c).Colour) 'name bloop
                 End If
                 Globals.SpriteBatch.DrawString(Fonts.Arial_8, DataBase.OresINDEX(c).Name, New Vector2(811 + (Math.Floor(c / 8) * 96), 600 + (14 * (c Mod 8))), Color.White)
@@ -1178,7 +1176,7 @@ Public Class GUI
     Public Shared Itemsz(10) As ItemNotif
     Public Shared IncomingCall As Boolean = False
     ''' <summary>
-    ''' Starts at 1, so the first Format 7 step takes it to 0 and it resets to 100. The blink is on
+    ''' Starts at 1, so the first Format 3 or 7 step takes it to 0 and it resets to 100. The blink is on
     ''' for the half of the cycle below 50.
     ''' </summary>
     Public Shared battlow As Integer = 1

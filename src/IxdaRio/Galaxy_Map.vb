@@ -198,7 +198,7 @@ Public Class Galaxy_Map : Inherits BaseScreen
                         MusicKeeper.Abandoned.Play()
                         ScreenManager.AddScreen(New WreckedShip)
                         ScreenManager.ShowGUI = True
-                        Dim FuelDistance As Double = Maths.Distance(Stars.Locations(PCInfo.StarNoNe).loca, Stars.Locations(0).loca) * PlayerSettings.consumption
+                        Dim FuelDistance As Double = Maths.Distance(Stars.Locations(PCInfo.StarNoNe).loca, WrShip.Pos) * PlayerSettings.consumption
                         PlayerSettings.ShipFuel -= FuelDistance
                         WreckedShip.alientype = WrShip.Alien
                         ScreenManager.UnloadScreen("Galaxy Map")
@@ -323,7 +323,7 @@ Public Class Galaxy_Map : Inherits BaseScreen
                             End If
                         Next
                     End If
-                ElseIf Quest_Menu.Items(0).Objective = 0 Then
+                ElseIf Quest_Menu.Items(0).Objective = 0 And Quest_Menu.Items(0).galaxy = PCInfo.Galaxy Then
                     qloc = WrShip.Pos
                 End If
             End If
@@ -370,10 +370,12 @@ Public Class Galaxy_Map : Inherits BaseScreen
 
             End If
         Next
-        For a = 0 To Wrmholes.Length - 1
-            spriteBatch.Draw(Textures.SS, New Rectangle(Wrmholes(a).Entry.X * zoom + loc.X * zoom, Wrmholes(a).Entry.Y * zoom + loc.Y * zoom, 20 * zoomg, 20 * zoomg), New Rectangle(1029, 423, 31, 31), Color.White)
-            spriteBatch.Draw(Textures.SS, New Rectangle(Wrmholes(a).Exitpos.X * zoom + loc.X * zoom, Wrmholes(a).Exitpos.Y * zoom + loc.Y * zoom, 10 * zoomg, 10 * zoomg), New Rectangle(1029, 423, 31, 31), Color.White)
-        Next
+        If PCInfo.Galaxy = 0 Then
+            For a = 0 To Wrmholes.Length - 1
+                spriteBatch.Draw(Textures.SS, New Rectangle(Wrmholes(a).Entry.X * zoom + loc.X * zoom, Wrmholes(a).Entry.Y * zoom + loc.Y * zoom, 20 * zoomg, 20 * zoomg), New Rectangle(1029, 423, 31, 31), Color.White)
+                spriteBatch.Draw(Textures.SS, New Rectangle(Wrmholes(a).Exitpos.X * zoom + loc.X * zoom, Wrmholes(a).Exitpos.Y * zoom + loc.Y * zoom, 10 * zoomg, 10 * zoomg), New Rectangle(1029, 423, 31, 31), Color.White)
+            Next
+        End If
         If PCInfo.Galaxy = 0 Then
             spriteBatch.Draw(Textures.SS, New Rectangle(TradeCentre.X * zoom + loc.X * zoom, TradeCentre.Y * zoom + loc.Y * zoom, tcsiz3e * zoom, tcsiz3e * zoom), New Rectangle(193, 396, 23, 23), Color.White)
         End If

@@ -17,16 +17,16 @@ Public Class GameCode : Inherits BaseScreen
         ScreenManager.FreezeAll("Shop Menu")
         ' Opening this screen removes every existing unlock marker. After that, only codes entered
         ' during this visit recreate their files.
-        If File.Exists("C:\Users\" + Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame\Kurtjmac") Then File.Delete("C:\Users\" + Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame\Kurtjmac")
-        If File.Exists("C:\Users\" + Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame\ScottManley") Then File.Delete("C:\Users\" + Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame\ScottManley")
-        If File.Exists("C:\Users\" + Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame\Markiplier") Then File.Delete("C:\Users\" + Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame\Markiplier")
-        If File.Exists("C:\Users\" + Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame\GiantWaffle") Then File.Delete("C:\Users\" + Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame\GiantWaffle")
-        If File.Exists("C:\Users\" + Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame\Sevadus") Then File.Delete("C:\Users\" + Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame\Sevadus")
-        If File.Exists("C:\Users\" + Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame\Barnacules") Then File.Delete("C:\Users\" + Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame\Barnacules")
-        If File.Exists("C:\Users\" + Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame\MonotoneTim") Then File.Delete("C:\Users\" + Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame\MonotoneTim")
-        If File.Exists("C:\Users\" + Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame\NickPontmercy") Then File.Delete("C:\Users\" + Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame\NickPontmercy")
-        If File.Exists("C:\Users\" + Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame\Antvenom") Then File.Delete("C:\Users\" + Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame\Antvenom")
-        If File.Exists("C:\Users\" + Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame\GameDawg") Then File.Delete("C:\Users\" + Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame\GameDawg")
+        If File.Exists(Save.loc + "Kurtjmac") Then File.Delete(Save.loc + "Kurtjmac")
+        If File.Exists(Save.loc + "ScottManley") Then File.Delete(Save.loc + "ScottManley")
+        If File.Exists(Save.loc + "Markiplier") Then File.Delete(Save.loc + "Markiplier")
+        If File.Exists(Save.loc + "GiantWaffle") Then File.Delete(Save.loc + "GiantWaffle")
+        If File.Exists(Save.loc + "Sevadus") Then File.Delete(Save.loc + "Sevadus")
+        If File.Exists(Save.loc + "Barnacules") Then File.Delete(Save.loc + "Barnacules")
+        If File.Exists(Save.loc + "MonotoneTim") Then File.Delete(Save.loc + "MonotoneTim")
+        If File.Exists(Save.loc + "NickPontmercy") Then File.Delete(Save.loc + "NickPontmercy")
+        If File.Exists(Save.loc + "Antvenom") Then File.Delete(Save.loc + "Antvenom")
+        If File.Exists(Save.loc + "GameDawg") Then File.Delete(Save.loc + "GameDawg")
     End Sub
 
     Public Overrides Sub HandleInput()
@@ -93,44 +93,51 @@ Public Class GameCode : Inherits BaseScreen
         ElseIf Input.KeyPressed(Keys.Enter) Then
             ' Matching is exact and case-sensitive, so every Case must be uppercase with no
             ' spaces. streamname is not cleared afterwards; Delete empties it for another try.
+            Try
+            Directory.CreateDirectory(Save.loc)
             Select Case streamname
                 Case "KURTJMAC"
                     messagea = "Special character Kurtjmac unlocked! To The Farlands!"
                     ' An unlock is just the existence of this empty file. Dispose releases the
                     ' handle right away so the file is not left open. File.Create needs the folder
                     ' to exist already, otherwise it throws.
-                    File.Create("C:\Users\" + Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame\Kurtjmac").Dispose()
+                    File.Create(Save.loc + "Kurtjmac").Dispose()
                 Case "SCOTTMANLEY"
                     messagea = "Special character Scott Manley unlocked! Fly Safe!"
-                    File.Create("C:\Users\" + Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame\ScottManley").Dispose()
+                    File.Create(Save.loc + "ScottManley").Dispose()
                 Case "MARKIPLIER"
                     messagea = "Special character Markiplier unlocked! Hello Everybody!"
-                    File.Create("C:\Users\" + Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame\Markiplier").Dispose()
+                    File.Create(Save.loc + "Markiplier").Dispose()
                 Case "GIANTWAFFLE"
                     messagea = "Special character GiantWaffle unlocked! My Dudes!"
-                    File.Create("C:\Users\" + Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame\GiantWaffle").Dispose()
+                    File.Create(Save.loc + "GiantWaffle").Dispose()
                 Case "SEVADUS"
                     messagea = "Special character Sevadus unlocked! F*ck Glen!"
-                    File.Create("C:\Users\" + Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame\Sevadus").Dispose()
+                    File.Create(Save.loc + "Sevadus").Dispose()
                 Case "BARNACULES"
                     messagea = "Special character Barnacules unlocked! aka Jerry!"
-                    File.Create("C:\Users\" + Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame\Barnacules").Dispose()
+                    File.Create(Save.loc + "Barnacules").Dispose()
                 Case "MONOTONETIM"
                     messagea = "Special character MonotoneTim unlocked! | |l || |_ "
-                    File.Create("C:\Users\" + Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame\MonotoneTim").Dispose()
+                    File.Create(Save.loc + "MonotoneTim").Dispose()
                 Case "NICKPONTMERCY"
                     messagea = "Special character Nick Pontmercy unlocked! Leviosaaaa!"
-                    File.Create("C:\Users\" + Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame\NickPontmercy").Dispose()
+                    File.Create(Save.loc + "NickPontmercy").Dispose()
                 Case "ANTVENOM"
                     messagea = "Special character Antvenom unlocked! Welcome back to another game!"
-                    File.Create("C:\Users\" + Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame\Antvenom").Dispose()
+                    File.Create(Save.loc + "Antvenom").Dispose()
                 Case "GAMEDAWG"
                     messagea = "Special character GameDawg unlocked! Hello everyone, Gamedawg here and welcome back!"
-                    File.Create("C:\Users\" + Environment.UserName + "\AppData\Roaming\EvraroGames\SpaceGame\GameDawg").Dispose()
+                    File.Create(Save.loc + "GameDawg").Dispose()
                 Case Else
                     ' The typed text is echoed back so the player can see what was compared.
                     messagea = "Error, streamer name '" + streamname + "' is invalid"
             End Select
+            Catch ex As IOException
+                messagea = "Error, the unlock for '" + streamname + "' could not be saved"
+            Catch ex As UnauthorizedAccessException
+                messagea = "Error, the unlock for '" + streamname + "' could not be saved"
+            End Try
         ElseIf Input.KeyPressed(Keys.F8) Then
             ' ResumeAll undoes the FreezeAll from the constructor; unloading without it would
             ' leave the shop frozen.

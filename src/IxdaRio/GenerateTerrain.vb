@@ -517,7 +517,7 @@ Public Class GenerateTerrain
                         SpriteBatch.Draw(Textures.Null, New Rectangle(X, Landing.Height + Terrain(i).Y + Sqrt(4320 - Terrain(i).Y), 1 * width, 720 - Terrain(i).Y + Abs(Landing.Height)), CB_StarModule(PCInfo.Body).Colous(10))
                         'these are for the insertion of structures/bases/subbodies...
                         If CB_StarModule(PCInfo.Body).Name = "Mann" And PCInfo.StarName = "Autnagrag" Then
-                            ' Each landmark is found by seeding a fresh Random(PCInfo.Seed) on
+                            ' Each landmark is found by seeding a fresh Random(PCInfo.Seed plus Gen's offset) on
                             ' every column, so its first value, and thus its column, is the same
                             ' every frame.
                             Dim r As New Random(PCInfo.Seed)
@@ -536,7 +536,7 @@ Public Class GenerateTerrain
                             End If
                         End If
                         If CB_StarModule(PCInfo.Body).Name = "Pandora" And PCInfo.StarName = "Alpha Centauri A" Then
-                            Dim r As New Random(PCInfo.Seed)
+                            Dim r As New Random(PCInfo.Seed + 1)
                             If i = 50000 + r.Next(-10000, 10000) Then
                                 SpriteBatch.Draw(Textures.SS, New Rectangle(X - 15, Landing.Height + Terrain(i).Y - 250, 164, 250), New Rectangle(42 * 3 + 1, 34 * 6 + 1, 26, 30), Color.White)
                                 If PlayerSettings.Achievements(2) = 0 Then
@@ -550,7 +550,7 @@ Public Class GenerateTerrain
                             End If
                         End If
                         If CB_StarModule(PCInfo.Body).Name = "Bop" And PCInfo.StarName = "Kerbol" Then
-                            Dim r As New Random(PCInfo.Seed)
+                            Dim r As New Random(PCInfo.Seed + 2)
                             If i = 50000 + r.Next(-10000, 10000) Then
                                 SpriteBatch.Draw(Textures.SS, New Rectangle(X, Landing.Height + Terrain(i).Y - 32, 19, 32), New Rectangle(58 * 3 + 4, 41 * 6 + 5, 19, 32), Color.White)
                                 If PlayerSettings.Achievements(3) = 0 Then
@@ -564,7 +564,7 @@ Public Class GenerateTerrain
                             End If
                         End If
                         If CB_StarModule(PCInfo.Body).Name = "Hel" And PCInfo.StarName = "Thanatos" Then
-                            Dim r As New Random(PCInfo.Seed)
+                            Dim r As New Random(PCInfo.Seed + 3)
                             If i = 50000 + r.Next(-10000, 10000) Then
                                 SpriteBatch.Draw(Textures.SS, New Rectangle(X, Landing.Height + Terrain(i).Y - 30, 9 * 2, 15 * 2), New Rectangle(97 * 3, 21 * 15, 21 - 12, 36 - 21), Color.White)
                                 If PlayerSettings.Achievements(4) = 0 Then
@@ -578,7 +578,7 @@ Public Class GenerateTerrain
                             End If
                         End If
                         If CB_StarModule(PCInfo.Body).Name = "Octopopoulos" And PCInfo.StarName = "Kalamari" Then
-                            Dim r As New Random(PCInfo.Seed)
+                            Dim r As New Random(PCInfo.Seed + 4)
                             If i = 50000 + r.Next(-10000, 10000) Then
                                 SpriteBatch.Draw(Textures.SS, New Rectangle(X, Landing.Height + Terrain(i).Y - 30, 9 * 2, 15 * 2), New Rectangle(21 * 13 - 2, 21 * 15, 21 - 12, 36 - 21), Color.White)
                                 If PlayerSettings.Achievements(5) = 0 Then
@@ -592,7 +592,7 @@ Public Class GenerateTerrain
                             End If
                         End If
                         If CB_StarModule(PCInfo.Body).Name = "Sovyett" And PCInfo.StarName = "Proletaria" Then
-                            Dim r As New Random(PCInfo.Seed)
+                            Dim r As New Random(PCInfo.Seed + 5)
                             If i = 50000 + r.Next(-10000, 10000) Then
                                 SpriteBatch.Draw(Textures.SS, New Rectangle(X, Landing.Height + Terrain(i).Y - 30, 9 * 2, 15 * 2), New Rectangle(21 * 12 + 9, 21 * 15, 21 - 12, 36 - 21), Color.White)
                                 If PlayerSettings.Achievements(6) = 0 Then
@@ -605,7 +605,7 @@ Public Class GenerateTerrain
                             End If
                         End If
                         If CB_StarModule(PCInfo.Body).Name = "Blob" And PCInfo.StarName = "Blob" Then
-                            Dim r As New Random(PCInfo.Seed)
+                            Dim r As New Random(PCInfo.Seed + 6)
                             If i = 50000 + r.Next(-10000, 10000) Then
                                 SpriteBatch.Draw(Textures.SS, New Rectangle(X, Landing.Height + Terrain(i).Y - 30, 9 * 2, 15 * 2), New Rectangle(140 * 2 + 1, 21 * 15, 21 - 12, 36 - 21), Color.White)
                                 If PlayerSettings.Achievements(7) = 0 Then
@@ -619,7 +619,7 @@ Public Class GenerateTerrain
                             End If
                         End If
                         If CB_StarModule(PCInfo.Body).Name = "Home" And PCInfo.StarName = "Bramenia" Then
-                            Dim r As New Random(PCInfo.Seed)
+                            Dim r As New Random(PCInfo.Seed + 7)
                             If i = 50000 + r.Next(-10000, 10000) Then
                                 SpriteBatch.Draw(Textures.SS, New Rectangle(X, Landing.Height + Terrain(i).Y - 30, 9 * 2, 15 * 2), New Rectangle(150 * 2 + 1, 21 * 15, 21 - 12, 36 - 21), Color.White)
                                 If PlayerSettings.Achievements(8) = 0 Then

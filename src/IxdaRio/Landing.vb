@@ -410,10 +410,10 @@ Public Class Landing
         If Vel.Y > 7000 Then
             Vel.Y = 7000
         End If
-        ' AI runs only for entries with Type above 0, so entries set to -1 stay idle.
-        If lif > 0 And Not Amn(0).Type = -1 Then
+        ' AI runs only for entries with Type 0 or above, so entries set to -1 stay idle.
+        If lif > 0 Then
             For q = 0 To Amn.Length - 1
-                If Amn(q).Type > 0 Then
+                If Amn(q).Type >= 0 Then
                     Amn(q).AI()
                 End If
             Next
@@ -506,9 +506,9 @@ Public Class Landing
             amnamin = 0
         End If
         ' Animals are skipped while a CityView screen is present.
-        If lif > 0 And Not ScreenManager.Find("CityView") And Not Amn(0).Type = -1 Then
+        If lif > 0 And Not ScreenManager.Find("CityView") Then
             For q = 0 To Amn.Length - 1
-                If Amn(q).Type > 0 Then
+                If Amn(q).Type >= 0 Then
                     If Amn(q).cdcount <= 0 Then
                         Select Case Amn(q).Type
                             Case 0
@@ -575,10 +575,10 @@ Public Class Landing
                                     End If
                                 End If
                             Case 3
-                                If Amn(q).dntmov = True Then
+                                If Amn(q).dntmov = True And Amn(q).trnar = True Then
                                     Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Amn(q).pos.X + Rover.xhi / 2 - 5, Amn(q).pos.Y + Height - 2, 6, 5), New Rectangle(281, 169, 6, 5), Amn(q).colour)
 
-                                ElseIf Amn(q).trnar = True And Amn(q).dntmov = True Then
+                                ElseIf Amn(q).trnar = False And Amn(q).dntmov = True Then
                                     Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Amn(q).pos.X + Rover.xhi / 2 - 5, Amn(q).pos.Y + Height - 2, 6, 5), New Rectangle(281, 169, 6, 5), Amn(q).colour, 0, New Vector2(0, 0), SpriteEffects.FlipHorizontally, 0)
 
                                 ElseIf Amn(q).trnar = True Then

@@ -64,6 +64,7 @@ Partial Public Class LoreBook
         Sounds.Tablet.Play(PlayerSettings.Sounds / 100, 0, 0)
     End Sub
     Public Overrides Sub HandleInput()
+        Dim comSceneAtStart As Integer = Comsc
         ' Escape on any submenu clears the whole call state. The menu returns home only when no
         ' contact page is open; otherwise the Contacts case below closes the page, so an open page
         ' needs two presses.
@@ -85,6 +86,7 @@ Partial Public Class LoreBook
                     idleanim = 0
                     talkingsides = New Point(0, 0)
                     talkalien = 0
+                    GUI.IncomingCall = False
             End Select
         End If
 
@@ -327,9 +329,10 @@ Partial Public Class LoreBook
                     End Select
                 Case 6
                     ' Enter on the call screen sets the countdown to 1, so the current line ends
-                    ' on the next tick. A call opened from the constructor waits at scene 4 with
-                    ' ComCD at 0 and only moves on through this.
-                    ComCD = 1
+                    ' on the next tick, except when it picks a reply option in scene 3. A call
+                    ' opened from the constructor waits at scene 4 with ComCD at 0 and only moves
+                    ' on through this.
+                    If comSceneAtStart <> 3 Then ComCD = 1
             End Select
         End If
     End Sub

@@ -122,7 +122,7 @@ Public Class MPS : Inherits BaseScreen
 
         If Input.KeyPressed(Keys.T) Then
             Seed += 1
-            GenTerr()
+            Genall()
         End If
     End Sub
 
@@ -544,7 +544,7 @@ Public Class MPS : Inherits BaseScreen
         Do Until Q > 256
             ' At zoom 1 the surface lies at world row offset + sl = 1720, the same line layer uses
             ' for trees and underwater colour.
-            Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(Q * 5, (offset + camera.Y) * zoom + sl - Math.Sin(Q + flow), 5, 720), DataBase.CB_SunSS(PCInfo.Body).Colous(1))
+            Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(Q * 5, (offset + sl + camera.Y) * zoom - Math.Sin(Q + flow), 5, 720), DataBase.CB_SunSS(PCInfo.Body).Colous(1))
             Q += 1
         Loop
 
@@ -552,7 +552,7 @@ Public Class MPS : Inherits BaseScreen
         For q = 0 To Chunks.Length - 1
             ' Chunks whose left edge is a full chunk width or more off the left of the screen, or
             ' past the right bound, are skipped.
-            If (q * 1280 + camera.X) * zoom > -1280 And (q * 1280 + camera.X) * zoom < 2460 Then
+            If (q * 1280 + camera.X) * zoom > -1280 * zoom And (q * 1280 + camera.X) * zoom < 2460 Then
                 Globals.SpriteBatch.Draw(Chunks(q), New Rectangle((q * 1280 + camera.X) * zoom, (0 + camera.Y) * zoom, 1280 * zoom, 2048 * zoom), Color.White)
             End If
             If (q * -1280 + camera.X) * zoom > -1280 And (q * -1280 + camera.X) * zoom < 2660 Then

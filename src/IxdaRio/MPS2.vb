@@ -95,6 +95,7 @@ Public Class MPS2
         ' Each chunk is generated before its offset is worked out, because the offset reads its
         ' Terr. DrawT comes last.
         For I = 0 To Chunks.Length - 1
+            If Chunks(I) IsNot Nothing AndAlso Chunks(I).Img IsNot Nothing Then Chunks(I).Img.Dispose()
             Chunks(I) = New TexChunk
             ' The first chunk starts one width off screen at x = -128, so chunk 10 starts at 1152.
             Chunks(I).Pos = New Vector2(128 * (I - 1), 0)
@@ -114,6 +115,7 @@ Public Class MPS2
             Chunks(I).DrawT()
         Next
         
+        hasocean = False
         If PCInfo.StarName = "Sun" Then
             If DataBase.CB_SunSS(PCInfo.Body).hasocean = True Then
                 hasocean = True
@@ -293,17 +295,17 @@ Public Class MPS2
                         Else
                             q = CurrChunk + 1
                         End If
-                        If Chunks(q).Terr(630 + I - Chunks(CurrChunk).Pos.X - 127) + Chunks(q).Offset > x Then
-                            x = Chunks(q).Terr(630 + I - Chunks(CurrChunk).Pos.X - 127) + Chunks(q).Offset
+                        If Chunks(q).Terr(630 + I - Chunks(CurrChunk).Pos.X - 128) + Chunks(q).Offset > x Then
+                            x = Chunks(q).Terr(630 + I - Chunks(CurrChunk).Pos.X - 128) + Chunks(q).Offset
                         End If
-                        If Chunks(q).Terr(630 + I - Chunks(CurrChunk).Pos.X - 127) + Chunks(q).Offset < m Then
-                            m = Chunks(q).Terr(630 + I - Chunks(CurrChunk).Pos.X - 127) + Chunks(q).Offset
+                        If Chunks(q).Terr(630 + I - Chunks(CurrChunk).Pos.X - 128) + Chunks(q).Offset < m Then
+                            m = Chunks(q).Terr(630 + I - Chunks(CurrChunk).Pos.X - 128) + Chunks(q).Offset
                         End If
                         If I = 0 Then
-                            posesC.X = Chunks(q).Terr(630 + I - Chunks(CurrChunk).Pos.X - 127) + Chunks(q).Offset
+                            posesC.X = Chunks(q).Terr(630 + I - Chunks(CurrChunk).Pos.X - 128) + Chunks(q).Offset
                         End If
                         If I = 20 Then
-                            posesC.Y = Chunks(q).Terr(630 + I - Chunks(CurrChunk).Pos.X - 127) + Chunks(q).Offset
+                            posesC.Y = Chunks(q).Terr(630 + I - Chunks(CurrChunk).Pos.X - 128) + Chunks(q).Offset
                         End If
                         Continue For
                     End If
@@ -502,11 +504,11 @@ Public Class MPS2
                             Else
                                 p = CurrChunk + 1
                             End If
-                            If Chunks(p).Terr(630 + I - Chunks(CurrChunk).Pos.X - 127) + Chunks(p).Offset > h Then
-                                h = Chunks(p).Terr(630 + I - Chunks(CurrChunk).Pos.X - 127) + Chunks(p).Offset
+                            If Chunks(p).Terr(630 + I - Chunks(CurrChunk).Pos.X - 128) + Chunks(p).Offset > h Then
+                                h = Chunks(p).Terr(630 + I - Chunks(CurrChunk).Pos.X - 128) + Chunks(p).Offset
                             End If
-                            If Chunks(p).Terr(630 + I - Chunks(CurrChunk).Pos.X - 127) + Chunks(p).Offset < l Then
-                                l = Chunks(p).Terr(630 + I - Chunks(CurrChunk).Pos.X - 127) + Chunks(p).Offset
+                            If Chunks(p).Terr(630 + I - Chunks(CurrChunk).Pos.X - 128) + Chunks(p).Offset < l Then
+                                l = Chunks(p).Terr(630 + I - Chunks(CurrChunk).Pos.X - 128) + Chunks(p).Offset
                             End If
                             Continue For
                         End If

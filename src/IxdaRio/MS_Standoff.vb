@@ -22,6 +22,7 @@ Public Class MS_Standoff : Inherits BaseScreen
     Dim vel As Vector2
     Dim alive As Integer = 20
     Dim Offset As Integer = 0
+    Dim OffsetExact As Single = 0
     Dim shield As Boolean = True
     Dim shotpart(50) As Shotparts
     Dim Shoot As Boolean = False
@@ -113,9 +114,9 @@ Public Class MS_Standoff : Inherits BaseScreen
             ' reset here only while alive is not negative, so a phase value survives from one tick
             ' to the next.
             If Not alive < 0 Then alive = 0
-            ' Offset is an Integer, so each new value is rounded. A velocity smaller than 0.5
-            ' leaves the mothership's position unchanged.
-            Offset -= vel.X
+            ' Offset is an Integer, so it is rounded from OffsetExact, where sub-pixel steps add up.
+            OffsetExact -= vel.X
+            Offset = OffsetExact
             For I = 0 To Drones.Length - 1
                 If Not Drones(I).Dead Then
                     Drones(I).AI()
@@ -146,7 +147,8 @@ Public Class MS_Standoff : Inherits BaseScreen
                 Bullets(I).Pos.X -= vel.X
                 If Bullets(I).Pos.Y < -50 Or Bullets(I).Pos.X < -50 Or Bullets(I).Pos.X > 1280 + 50 Then Bullets.RemoveAt(I) : Exit For
                 For A = 0 To Drones.Length - 1
-                    If Bullets(I).Pos.X - 1 < Drones(A).Pos.X + 12 And _
+                    If Not Drones(A).Dead And _
+                    Bullets(I).Pos.X - 1 < Drones(A).Pos.X + 12 And _
                     Bullets(I).Pos.X + 4 > Drones(A).Pos.X - 12 And _
                     Bullets(I).Pos.Y - 1 < Drones(A).Pos.Y + 14 And _
                     Bullets(I).Pos.Y + 4 > Drones(A).Pos.Y - 9 Then

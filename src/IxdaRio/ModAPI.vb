@@ -18,7 +18,7 @@ Public Class ModAPI
             ModList = New List(Of String)
 
             'Player added Mods
-            If ModList.Count <> 0 Then
+            If IO.Directory.GetDirectories(IxdaRio.Save.loc & "\Mods").Length <> 0 Then
                 ' Each subdirectory of Mods counts as one mod. ApplyMods reads only the files
                 ' directly inside it.
                 Hasmods = True
@@ -106,7 +106,7 @@ Public Class ModAPI
                                         ' Planet lines carry a two-digit planet number in columns
                                         ' 1-2. Values start at column 7, so "p03 Gr:9.8" sets
                                         ' planet 3's Gravity to 9.8.
-                                        If MoF(cnt).Contains("p") Then
+                                        If MoF(cnt).StartsWith("p", StringComparison.Ordinal) Then
                                             Dim pno = CInt(MoF(cnt).Substring(1, 2))
                                             ' "Co:" writes the star's PlanetData for SC 0 or 1.
                                             ' The module fields below are written only with SC 1

@@ -245,10 +245,9 @@ Public Class ModularShips : Inherits BaseScreen
                     ' conversion, so "1" passes, "0" fails, and a non-digit throws
                     ' InvalidCastException. Or does not short-circuit, so Substring runs even for
                     ' hull 0. The string must therefore reach that index, or
-                    ' ArgumentOutOfRangeException is thrown. Hull 6 with skin 16 needs at least
-                    ' 113 characters. The check uses the SkinSel left over from earlier, not a
-                    ' fresh skin choice.
-                    If PlayerSettings.Skins.Substring(SkinSel + (16 * ShipSel), 1) = 1 Or ShipSel = 0 Then
+                    ' ArgumentOutOfRangeException is thrown. Hull 6 needs at least 97
+                    ' characters. The check reads the hull's skin 0 slot, not a skin choice.
+                    If PlayerSettings.Skins.Substring(16 * ShipSel, 1) = 1 Or ShipSel = 0 Then
                         CurrStep = 1
                     End If
                 End If
@@ -284,7 +283,7 @@ Public Class ModularShips : Inherits BaseScreen
                         CurrStep = 2
                     End If
                 End If
-                ' Going back keeps SkinSel, so the hull check at step 0 will then use it.
+                ' Going back keeps SkinSel; the hull check at step 0 does not read it.
                 If Input.KeyPressed(Keys.Escape) Then
                     CurrStep = 0
                 End If
@@ -345,7 +344,7 @@ Public Class ModularShips : Inherits BaseScreen
                         ' Magenta is the key colour Assemble passes to Transparancy. This test
                         ' singles out a tint identical to it. Color equality compares all four
                         ' channels, and alpha is 255 here.
-                        If rgb = Color.Magenta Then rgb.R += 1
+                        If rgb = Color.Magenta Then rgb.G += 1
                         ' The textures are built from the values just chosen, before they are
                         ' written to PlayerSettings.
                         Assemble(ShipSel, SkinSel, rgb)
@@ -559,11 +558,11 @@ Public Class ModularShips : Inherits BaseScreen
                                 Globals.SpriteBatch.Draw(Textures.SC, New Rectangle((Globals.GameSize.X / 2) - (Ships(ShipSel).Size.X * 5), (Globals.GameSize.Y / 2) - (Ships(ShipSel).Size.Y * 5), Ships(ShipSel).Size.X * 10, Ships(ShipSel).Size.Y * 10), Ships(ShipSel).Tex_Special, Color.White)
                             End If
                     End Select
-                    ' Lock marker. It reads character w of PlayerSettings.Skins with no hull
-                    ' offset, and skin 0 never gets it. The digit comparison converts the
+                    ' Lock marker. It reads character w of PlayerSettings.Skins at the selected
+                    ' hull's offset, and skin 0 never gets it. The digit comparison converts the
                     ' character as in HandleInput, so a non-digit throws here too. And is not
                     ' short-circuited, so Substring runs for w = 0 as well.
-                    If PlayerSettings.Skins.Substring(w, 1) = 0 And w <> 0 Then
+                    If PlayerSettings.Skins.Substring(w + (16 * ShipSel), 1) = 0 And w <> 0 Then
                         If w < SkinSel Then
                             Globals.SpriteBatch.Draw(Textures.SC, New Rectangle(500 - (120 * (SkinSel - w)), Globals.GameSize.Y / 2 - (Ships(ShipSel).Size.Y * 1.5), Ships(ShipSel).Size.X * 3, Ships(ShipSel).Size.Y * 3), Ships(ShipSel).Tex_Locked, Color.White)
                         ElseIf w > SkinSel Then

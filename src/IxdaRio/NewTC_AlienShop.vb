@@ -210,14 +210,14 @@ Public Class NewTC_AlienShop
                 Case 0
                     SpriteBatch.DrawString(Fonts.Arial_16, "Customer! My home we use many 'Shiny Stone', might you provide some for Trade?", New Vector2(640 - (Fonts.Arial_16.MeasureString("Customer! My home we use many 'Shiny Stone', might you provide some for Trade?").X / 2), 50), Color.Black)
                     ' The script texture is drawn in 1230-pixel slices, one row every 15 pixels.
-                    ' The upper bound rounds instead of truncating, so a width of 2000 gives 1.63,
-                    ' which becomes 2, and draws three rows at Y 100, 115 and 130.
-                    For y As Integer = 0 To speech.Width / 1230
+                    ' The upper bound is the last slice that starts inside the texture, so a width
+                    ' of 2000 draws two rows at Y 100 and 115.
+                    For y As Integer = 0 To (speech.Width - 1) \ 1230
                         SpriteBatch.Draw(speech, New Rectangle(20, (100 + (y * 15)), 1240, 13), New Rectangle(0 + (y * 1230), 0, 1230, 13), Color.Green)
                     Next
                 Case 1
                     SpriteBatch.DrawString(Fonts.Arial_16, "You will be in disbelief with this product and what it can do for you!", New Vector2(640 - (Fonts.Arial_16.MeasureString("You will be in disbelief with this product and what it can do for you!").X / 2), 50), Color.Black)
-                    For y As Integer = 0 To speech.Width / 1230
+                    For y As Integer = 0 To (speech.Width - 1) \ 1230
                         SpriteBatch.Draw(speech, New Rectangle(20, (100 + (y * 15)), 1240, 13), New Rectangle(0 + (y * 1230), 0, 1230, 13), Color.DarkCyan)
                     Next
                 Case 2
@@ -228,7 +228,7 @@ Public Class NewTC_AlienShop
                     SpriteBatch.DrawString(Fonts.Arial_16, LanguageGen.LangProcedural("I can provide you an FTL drive.", 7), New Vector2(640 - (Fonts.Arial_16.MeasureString(LanguageGen.LangProcedural("I can provide you an FTL drive.", 7)).X / 2), 115), Color.DarkGoldenrod)
                 Case 3
                     SpriteBatch.DrawString(Fonts.Arial_16, "Ayy Homie, I got the hookup for ya!", New Vector2(640 - (Fonts.Arial_16.MeasureString("Ayy Homie, I got the hookup for ya!").X / 2), 50), Color.Black)
-                    For y As Integer = 0 To speech.Width / 1230
+                    For y As Integer = 0 To (speech.Width - 1) \ 1230
                         SpriteBatch.Draw(speech, New Rectangle(20, (100 + (y * 15)), 1240, 13), New Rectangle(0 + (y * 1230), 0, 1230, 13), Color.DarkGoldenrod)
                     Next
                 Case 4

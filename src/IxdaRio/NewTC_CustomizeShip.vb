@@ -88,7 +88,7 @@ Public Class NewTC_CustomizeShip
                     ' Ownership is checked again before assembling. The index rule is the same as
                     ' in step 0: skinsel + 16 * ShipSel, with skin 0 always accepted.
                     If CDbl(PlayerSettings.Skins.Substring(skinsel + (16 * ShipSel), 1)) = 1 Or skinsel = 0 Then
-                        If C = Color.Magenta Then C.R += 1
+                        If C = Color.Magenta Then C.R -= 1
                         ' Assemble must run before TC_Main is created, because it fills
                         ' PCInfo.Ship, ShipF1 and ShipF2 from these choices.
                         Assemble(ShipSel, skinsel, C)

@@ -131,9 +131,8 @@ Public Class NewTC_Market
                 End If
             Next
         End If
-        ' Negating entering reverses the door animation. Y drops below 437 only after the player
-        ' has shrunk past the door.
-        If (Input.KeyPressed(Keys.S) Or Input.KeyPressed(Keys.Down)) And player.Y < 437 Then
+        ' Negating entering reverses the door animation at any point of the walk-in.
+        If (Input.KeyPressed(Keys.S) Or Input.KeyPressed(Keys.Down)) And entering > 0 Then
             entering *= -1
         End If
         If (Not (Input.KeyDown(Keys.A) Or Input.KeyDown(Keys.Left))) And (Not (Input.KeyDown(Keys.D) Or Input.KeyDown(Keys.Right))) Then

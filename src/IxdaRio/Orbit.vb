@@ -49,10 +49,14 @@ Public Class Orbit
 
         ' Only a shortfall is charged. With fuelmax 100 and fuel 60, ShipFuel drops by 40 and fuel
         ' becomes 100. A full tank leaves ShipFuel alone.
-        If PlayerSettings.fuel < PlayerSettings.fuelmax Then
+        If PlayerSettings.fuel < PlayerSettings.fuelmax And PlayerSettings.ShipFuel >= PlayerSettings.fuelmax - PlayerSettings.fuel Then
 
             PlayerSettings.ShipFuel = CSng(PlayerSettings.ShipFuel - (PlayerSettings.fuelmax - PlayerSettings.fuel))
             PlayerSettings.fuel = PlayerSettings.fuelmax
+        ElseIf PlayerSettings.fuel < PlayerSettings.fuelmax And PlayerSettings.ShipFuel > 0 Then
+            ' A reserve smaller than the shortfall is moved over whole and the tank stays partly empty.
+            PlayerSettings.fuel = PlayerSettings.fuel + PlayerSettings.ShipFuel
+            PlayerSettings.ShipFuel = 0
         End If
 
         ' The starfield is a fixed 1280x720 and is built once per screen, so the stars stay still

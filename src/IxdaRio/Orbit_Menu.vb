@@ -83,7 +83,7 @@ Public Class Orbit_Menu
         ' This order matches the mode 2 Enter handler: 0 Back To Parent, 1 Send Probe, 2 Info, 3
         ' Exit.
         Sattmy("Back To Parent", True)
-        Sattmy("Send Probe", True)
+        Sattmy("Send Probe", Entries(2).Enabled)
         Sattmy("Info", True)
         Sattmy("Exit", True)
 
@@ -155,7 +155,7 @@ Public Class Orbit_Menu
                     Entries(0).Enabled = False
                 End If
             Case Else
-                If DataBase.CB_StarModule(PCInfo.Body).hassatt And DataBase.CB_StarModule(PCInfo.Body).satts >= 0 Then
+                If DataBase.CB_StarModule(PCInfo.Body).hassatt And DataBase.CB_StarModule(PCInfo.Body).satts > 0 Then
                     which = 0
                     For i = 0 To DataBase.CB_StarModule(PCInfo.Body).satts - 1
                         If DataBase.CB_StarModule(PCInfo.Body).Sattelites(i).Name <> "NAN" Then
@@ -235,7 +235,7 @@ Public Class Orbit_Menu
                                     ' Both branches set MenuSelect to 0, so the satellite list
                                     ' always opens on its first row, whatever the check above
                                     ' chose.
-                                    If DataBase.CB_SunSS(PCInfo.Body).landable Then
+                                    If DataBase.CB_SunSS(PCInfo.Body).landable And PlayerSettings.probes > 0 Then
                                         Entries(2).Enabled = True
                                         MenuSelect = 0
                                     Else
@@ -253,7 +253,7 @@ Public Class Orbit_Menu
                                         MenuSelect = 1
                                     End If
 
-                                    If DataBase.CB_StarModule(PCInfo.Body).landable Then
+                                    If DataBase.CB_StarModule(PCInfo.Body).landable And PlayerSettings.probes > 0 Then
                                         Entries(2).Enabled = True
                                         MenuSelect = 0
                                     Else
@@ -365,6 +365,7 @@ Public Class Orbit_Menu
                                     PCInfo.Body = i
                                     PCInfo.BodyName = DataBase.CB_SunSS(i).Name
                                     naame = id
+                                    SattMenu(1).Enabled = DataBase.CB_SunSS(i).landable And PlayerSettings.probes > 0
                                     which = 2
                                     MenuSelect = 0
                                     Exit For
@@ -378,6 +379,7 @@ Public Class Orbit_Menu
                                     PCInfo.Body = i
                                     PCInfo.BodyName = DataBase.CB_StarModule(i).Name
                                     naame = id
+                                    SattMenu(1).Enabled = DataBase.CB_StarModule(i).landable And PlayerSettings.probes > 0
                                     which = 2
                                     MenuSelect = 0
                                     Exit For
@@ -442,7 +444,7 @@ Public Class Orbit_Menu
                                     ' lists the satellites of PCInfo.Body. When the parent has
                                     ' satellites it also resets which to 0.
                                     loadsatts()
-                                    If DataBase.CB_SunSS(i).landable Then
+                                    If DataBase.CB_SunSS(i).landable And PlayerSettings.probes > 0 Then
                                         Entries(2).Enabled = True
                                         MenuSelect = 0
                                     Else
@@ -458,7 +460,7 @@ Public Class Orbit_Menu
                                     which = 0
                                     MenuSelect = 0
                                     loadsatts()
-                                    If DataBase.CB_StarModule(i).landable Then
+                                    If DataBase.CB_StarModule(i).landable And PlayerSettings.probes > 0 Then
                                         Entries(2).Enabled = True
                                         MenuSelect = 0
                                     Else
@@ -468,6 +470,8 @@ Public Class Orbit_Menu
                             End Select
                         ' This is the same descent as Send Probe in the body menu.
                         Case 1
+                            ' A satellite's menu can open on this entry while it is disabled.
+                            If Not SattMenu(1).Enabled Then Exit Select
                             GenerateTerrain.deathtype = 0
                             ScreenManager.AddScreen(New Descend())
 

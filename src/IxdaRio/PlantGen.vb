@@ -325,9 +325,10 @@ Public Class PlantGen
             End If
 
 
-            ' The base row is stamped at the start point after pass 0, TrunkThic pixels wide.
+            ' The base row is stamped on the bottom row, just above the start point, after pass 0,
+            ' TrunkThic pixels wide.
             If i = 0 Then
-                DrawLive.Modify(Textures.SS, New Rectangle(poopy.X, poopy.Y, TrunkThic, 1), New Rectangle(422, 424, 7, 7), Wood)
+                DrawLive.Modify(Textures.SS, New Rectangle(poopy.X, poopy.Y - 1, TrunkThic, 1), New Rectangle(422, 424, 7, 7), Wood)
             End If
             If i = 0 Then
                 PrePoint = poopy
@@ -427,7 +428,7 @@ Public Class PlantGen
 
 
             If i = 0 Then
-                DrawLive.Modify(Textures.SS, New Rectangle(poopy.X, poopy.Y, TrunkThic, 1), New Rectangle(422, 424, 7, 7), Wood)
+                DrawLive.Modify(Textures.SS, New Rectangle(poopy.X, poopy.Y - 1, TrunkThic, 1), New Rectangle(422, 424, 7, 7), Wood)
             End If
             If i = 0 Then
                 PrePoint = poopy

@@ -52,13 +52,13 @@ Public Class Pluxars
                 ' Force falls off with distance^1.5, and SearchDist is held as an Integer. A zero
                 ' distance gives an infinite value that the checks after the loop catch.
                 Dim gravity As Double = (6.674 * ((Atoms.Bodies(I).Size * Me.Size))) / (SearchDist ^ 1.5)
-                Dim accelx, accely As Double
+                Dim accelx As Double = 0, accely As Double = 0
                 If deltaX / deltaY < 1 Then
-                    accely = gravity * (deltaX / deltaY)
-                    accelx = gravity - accely
-                ElseIf deltaX / deltaY > 1 Then
-                    accelx = (gravity / (deltaX / deltaY))
+                    accelx = gravity * (deltaX / deltaY)
                     accely = gravity - accelx
+                ElseIf deltaX / deltaY > 1 Then
+                    accely = (gravity / (deltaX / deltaY))
+                    accelx = gravity - accely
                 End If
                 If LouX > Atoms.Bodies(I).LouX Then
                     HVEL -= accelx

@@ -124,6 +124,8 @@ Public Class Pregen
     '################################################################################
     Sub terrainlayeredfix()
         freedraw = Graphics
+        If Chunk IsNot Nothing Then Chunk.Dispose()
+        If livedraw IsNot Nothing Then livedraw.Dispose()
         Chunk = New RenderTarget2D(freedraw.GraphicsDevice, 1280, 720)
         ' Gen must run before drawing, because it fills Terrain and sets sl, which the loops below
         ' read.
@@ -180,6 +182,7 @@ Public Class Pregen
             End If
         Next
         livedraw.End()
+        freedraw.GraphicsDevice.SetRenderTarget(Nothing)
     End Sub
     '--------------------------------------------------------------------------------
     Public Shared sl As Integer

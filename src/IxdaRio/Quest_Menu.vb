@@ -514,10 +514,10 @@ Public Class Quest_Menu : Inherits BaseScreen
                 End If
 
                 ' The For bound was fixed when the loop began, but RemoveAt shrinks Items. This
-                ' check ends the loop when i reaches the current last index rather than the
+                ' check ends the loop when i reaches or passes the current last index rather than the
                 ' original one. The quest that shifts into slot i after a removal is checked on
                 ' the next tick.
-                If i = Items.Count - 1 Then
+                If i >= Items.Count - 1 Then
                     Exit For
                 End If
             Next
@@ -585,7 +585,7 @@ Public Class Quest_Menu : Inherits BaseScreen
                                CInt(Line.Substring(Line.IndexOf("}") + 1, Line.IndexOf("[") - Line.IndexOf("}") - 1)),
                                CSng(Line.Substring(Line.IndexOf("[") + 1, Line.IndexOf("]") - Line.IndexOf("[") - 1)),
                                CInt(Line.Substring(Line.IndexOf("]") + 1, Line.IndexOf("|") - Line.IndexOf("]") - 1)),
-                               Line.Substring(Line.IndexOf("|") + 1, Line.IndexOf("\") - Line.IndexOf("|") - 1),
+                               Line.Substring(Line.IndexOf("|") + 1, Line.IndexOf("\") - Line.IndexOf("|") - 1).TrimEnd(),
                                CInt(Line.Substring(Line.IndexOf("\") + 1)))
                               )
         Next
@@ -599,7 +599,7 @@ Public Class Quest_Menu : Inherits BaseScreen
         Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(posx - 2, 129, 86, 20), New Rectangle(414, 476, 43, 10), Color.White)
         Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(posx + 286, 129, 18, 20), New Rectangle(493, 476, 9, 10), Color.White)
         Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(posx - 2, 505, 86, 20), New Rectangle(414, 465, 43, 10), Color.White)
-        Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(posx + 286, 505, 18, 20), New Rectangle(414, 465, 43, 10), Color.White)
+        Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(posx + 286, 505, 18, 20), New Rectangle(493, 465, 9, 10), Color.White)
         Dim i As Integer
         For i = 0 To Items.Count - 1
             ' The list shows a window of five rows starting at the selected quest, so the

@@ -74,9 +74,9 @@ Public Class RC_Main
                 entering = 5
             End If
         End If
-        ' Only possible once the walk-in has ended near Y 436. Negating turns slot n into -n, so
-        ' Update plays the walk-out.
-        If (Input.KeyPressed(Keys.S) Or Input.KeyPressed(Keys.Down)) And player.Y < 437 Then
+        ' Possible at any point of the walk-in. Negating turns slot n into -n, so Update plays the
+        ' walk-out.
+        If (Input.KeyPressed(Keys.S) Or Input.KeyPressed(Keys.Down)) And entering > 0 Then
             entering *= -1
         End If
 
@@ -122,17 +122,17 @@ Public Class RC_Main
                         Select Case entering
                             Case 1
                                 ScreenManager.AddScreen(New TC_Upgrade)
-                                ScreenManager.UnloadScreen("TC_Main")
+                                ScreenManager.UnloadScreen("RC_Main")
                             Case 2
                                 ScreenManager.AddScreen(New TC_Store)
-                                ScreenManager.UnloadScreen("TC_Main")
+                                ScreenManager.UnloadScreen("RC_Main")
                             ' Slot 3 does nothing, so the player waits there until Down is
                             ' pressed.
                             Case 3
 
                             Case 4
                                 ScreenManager.AddScreen(New TC_Repair)
-                                ScreenManager.UnloadScreen("TC_Main")
+                                ScreenManager.UnloadScreen("RC_Main")
                             Case 5
                                 ' The Shared fields outlive this instance. Putting player back at
                                 ' Y 440 lets the next constructor's scaling loop stop at 460.
@@ -142,7 +142,7 @@ Public Class RC_Main
                                 amination = 0
                                 player = New Rectangle(0, 440, 44, 116)
                                 ScreenManager.AddScreen(New Exitin)
-                                ScreenManager.UnloadScreen("TC_Main")
+                                ScreenManager.UnloadScreen("RC_Main")
                         End Select
                     End If
                 End If

@@ -54,7 +54,7 @@ Public Class RC_Store
         If Input.KeyPressed(Keys.A) Or Input.KeyPressed(Keys.Left) Then
             ' Selling needs at least one unit held, so Ores never drops below 0 here.
             If Ores(Math.Abs(push / 31)) > 0 Then
-                Moneys += OresINDEX(Math.Abs(push / 31)).Value
+                Moneys += OresINDEX(Math.Abs(push / 31)).SValue
                 Ores(Math.Abs(push / 31)) -= 1
             End If
         End If
@@ -64,9 +64,9 @@ Public Class RC_Store
             push += 31
         End If
 
-        ' The lowest stop is push = -31 * (Count - 4). With 10 entries that is -186, which is row
-        ' 6.
-        If (Input.KeyPressed(Keys.S) Or Input.KeyPressed(Keys.Down)) And push > 31 * ((Entries.Count - 4) * -1) Then
+        ' The lowest stop is push = -31 * (Count - 1). With 10 entries that is -279, which is row
+        ' 9.
+        If (Input.KeyPressed(Keys.S) Or Input.KeyPressed(Keys.Down)) And push > 31 * ((Entries.Count - 1) * -1) Then
             push -= 31
         End If
 

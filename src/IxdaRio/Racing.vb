@@ -67,7 +67,7 @@ Public Class Racing : Inherits BaseScreen
 
         ' Planyets holds 51 textures, so satts must not exceed 51.
         For n = 0 To CB_StarModule(0).satts - 1 'Gets planet textures.
-            Planyets(n) = New Texture2D(Graphics.GraphicsDevice, 31, 31) : Planyets(n) = Photigropho(n)
+            Planyets(n) = Photigropho(n)
         Next
 
         starfield = New Texture2D(Graphics.GraphicsDevice, 1280, 720)
@@ -116,7 +116,7 @@ Public Class Racing : Inherits BaseScreen
             GEN_SolarSystem.ProceduralGen2(PCInfo.StarNo) 'REROLL!!!!
         End If
 
-        If Not freeze Then
+        If Not freeze And cooldown <= 0 Then
             ' Each held direction charges fuel separately, so a diagonal costs twice the
             ' consumption per call.
             If Input.KeyDown(Keys.Up) Or Input.KeyDown(Keys.W) Then
@@ -205,6 +205,7 @@ Public Class Racing : Inherits BaseScreen
 
             offset.Y += vvel
             offset.X -= hvel
+            Versus.X -= hvel : Versus.Y += vvel
             ' Every change to velocity in this screen is a multiple of 0.5, so the decay lands on
             ' zero instead of flipping sign. From 3 it stops after 6 steps. Point fields are
             ' Integer, so the Single velocity is rounded when it is added to offset.
@@ -212,8 +213,7 @@ Public Class Racing : Inherits BaseScreen
             If hvel > 0 Then hvel -= 0.5 Else If hvel < 0 Then hvel += 0.5
 
             ' Versus is kept in screen space, so it first shifts with the same camera move as
-            ' offset and then by its own velocity.
-            Versus.X -= hvel : Versus.Y += vvel
+            ' offset (applied above, before the decay) and then by its own velocity.
 
             Versus.X += VersusVel.X : Versus.Y += VersusVel.Y
             ' Each axis gains 1 toward the goal, is clamped to sped and then loses 0.5, so the
@@ -286,7 +286,7 @@ Public Class Racing : Inherits BaseScreen
         If Math.Abs(offset.Y) > 49950 Then
             If offset.Y > 0 Then vvel = -5 Else vvel = 5
         ElseIf Math.Abs(offset.Y) > 49800 Then
-            If offset.Y > 0 Then vvel -= 5 Else vvel -= -10
+            If offset.Y > 0 Then vvel -= 10 Else vvel -= -10
         End If
         ' The warning starts at 43000, before the push-back zone at 49800.
         If Math.Abs(offset.Y) > 43000 Or Math.Abs(offset.X) > 43000 Then
@@ -312,7 +312,7 @@ Public Class Racing : Inherits BaseScreen
         ' Immediate mode draws in call order, so everything after this lies on top of the
         ' starfield.
         SpriteBatch.Draw(starfield, New Rectangle(0, 0, 1280, 720), Color.White) 'Draw Starfield.
-        For n = 1 To Dust.Length - 1
+        For n = 0 To Dust.Length - 1
             SpriteBatch.Draw(Textures.Null, New Rectangle(CInt(Dust(n).Pos.X), CInt(Dust(n).Pos.Y), 1, 1), Color.Silver) 'Draws a 'peice of interstellar dust.
         Next
 
@@ -406,7 +406,7 @@ Public Class Racing : Inherits BaseScreen
         '                                                                       DRAW OVERLAY & SHIP.
         '========================================================================================================================================================
         SpriteBatch.Draw(SS, New Rectangle((GameSize.X / 2) - 7, (GameSize.Y / 2) - 7, 14, 14), New Rectangle(57, 1, 14, 14), Color.Red) ' RED DOT
-        Dim rotez As Single = Math.Atan2(VersusVel.X, VersusVel.Y)
+        Dim rotez As Single = Math.Atan2(VersusVel.X, 0 - VersusVel.Y)
         SpriteBatch.Draw(SS, New Rectangle(CInt(Versus.X), CInt(Versus.Y), 40, 62), New Rectangle(511, 1, 20, 31), Color.White, rotez, New Vector2(10, 15.5F), SpriteEffects.None, 0)
         If blazin = True Then
             ' Up raises vvel, so Atan2(hvel, vvel) is 0 when facing up and grows clockwise. This

@@ -60,8 +60,8 @@ Public Class Rover
                 If stait = 1 Or stait = 7 Then
                     Landing.exx += 1
                     countdown += 1
-                    ' Both directions share countdown, so gloffset moves one step for every 25
-                    ' frames of movement.
+                    ' Both directions share countdown as a signed tally, so gloffset moves one step
+                    ' for every 25 frames of net movement.
                     If countdown = 25 Then
                         MPS2.gloffset += 1
                         countdown = 0
@@ -83,8 +83,8 @@ Public Class Rover
                 attmpt = False
                 If stait = 1 Or stait = 7 Then
                     Landing.exx -= 1
-                    countdown += 1
-                    If countdown = 25 Then
+                    countdown -= 1
+                    If countdown = -25 Then
                         MPS2.gloffset -= 1
                         countdown = 0
                     End If

@@ -4,7 +4,7 @@ Imports Microsoft.Xna.Framework
 Namespace IxdaRio
 Public Class Save
     Public Shared gam As String = "\EvraroGames\SpaceGame\"
-    Public Shared loc As String = "C:\Users\" + Environment.UserName + "\AppData\Roaming" + gam
+    Public Shared loc As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + gam
     Public Shared Loading As Boolean = True
 
     ''' <summary>
@@ -35,7 +35,7 @@ Public Class Save
             Dim readstrdata() As String
             Dim j As Int32
 
-            loc = "C:\Users\" + Environment.UserName + "\AppData\Roaming" + gam
+            loc = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + gam
 
             If System.IO.Directory.Exists(loc) = False Then
                 System.IO.Directory.CreateDirectory(loc)
@@ -227,7 +227,7 @@ Public Class Save
         ' This blocks i() until the restore has finished.
         Loading = True
 
-        k = "C:\Users\" + Environment.UserName + "\AppData\Roaming" + gam
+        k = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + gam
         Try
 
             readstrdata = IO.File.ReadAllLines(k + "Sav.evraro")

@@ -83,6 +83,7 @@ Public Class Screensot
         End If
         If Input.KeyPressed(Keys.F8) Then
             doim = True
+            countonscreen = 0
         End If
         If Input.KeyPressed(Keys.F9) Then
             offset.X -= 2048
@@ -402,7 +403,7 @@ Public Class Screensot
                     ' Bodies past index 10 share one generic sprite, tinted by their Colour.
                     Case Else
 
-                        Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(DataBase.CB_SunSS(i).Drawpt.X, DataBase.CB_SunSS(i).Drawpt.Y, DataBase.CB_SunSS(i).DrawSz.X, DataBase.CB_SunSS(i).DrawSz.Y), New Rectangle(3, 8, 21, 18), DataBase.CB_SunSS(i).Colour, DataBase.CB_SunSS(i).Rotation, New Vector2(10, 12), SpriteEffects.None, 0.0F)
+                        Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(DataBase.CB_SunSS(i).Drawpt.X, DataBase.CB_SunSS(i).Drawpt.Y, DataBase.CB_SunSS(i).DrawSz.X, DataBase.CB_SunSS(i).DrawSz.Y), New Rectangle(3, 8, 21, 18), DataBase.CB_SunSS(i).Colour, DataBase.CB_SunSS(i).Rotation, New Vector2(10.5, 9), SpriteEffects.None, 0.0F)
                 End Select
 
             End If

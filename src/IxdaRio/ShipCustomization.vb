@@ -138,7 +138,7 @@ Public Class ShipCustomization : Inherits BaseScreen
                 If Input.KeyPressed(Keys.Enter) Then
                     ' Same unlock rule as in step 0, checked again when the ship is built.
                     If PlayerSettings.Skins.Substring(skinsel + 16 * ShipSel, 1) = 1 Or skinsel = 0 Then
-                        If C = Color.Magenta Then C.R += 1 'Transparancy color
+                        If C = Color.Magenta Then C.G += 1 'Transparancy color
                         ' Assemble runs first, so PCInfo.Ship, ShipF1 and ShipF2 are already
                         ' rebuilt from ShipSel, skinsel and C before SunSS is created. The same
                         ' three values are then copied into PlayerSettings.

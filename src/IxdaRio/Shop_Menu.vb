@@ -321,7 +321,7 @@ Public Class Shop_Menu
                             ' Buy needs the Buy side chosen and the funds test to pass. Any other
                             ' outcome falls to the ElseIf, which opens the sell dialog whenever
                             ' BSamt (1 here) does not exceed the stock of this ore.
-                            If yesno = True And (BSamt + 1) * Items(selecteditem).Price.X <= PlayerSettings.Moneys Then
+                            If yesno = True And BSamt * Items(selecteditem).Price.X <= PlayerSettings.Moneys Then
                                 ' The unit price is fixed on entering the quantity dialog, so
                                 ' later steps up and down multiply the same value. Example: unit
                                 ' 12 with BSamt 3 gives a total of 36.
@@ -478,7 +478,7 @@ Public Class Shop_Menu
                                     PlayerSettings.consumption *= DataBase.Upgrades(selecteditem).Consumption
                                     PlayerSettings.fuelmax *= DataBase.Upgrades(selecteditem).FuelMax
                                     PlayerSettings.ShipFuelmax *= DataBase.Upgrades(selecteditem).FuelMax
-                                    PlayerSettings.fueltype *= DataBase.Upgrades(selecteditem).FuelType
+                                    PlayerSettings.fueltype = DataBase.Upgrades(selecteditem).FuelType
                                     DataBase.Upgrades(selecteditem).Uses -= 1
                                     ' EngineType only ever rises. Engine index n gives type n + 1,
                                     ' so buying engine 0 after engine 2 keeps type 3.
@@ -551,7 +551,7 @@ Public Class Shop_Menu
 
                         ' Price.X > 0 blocks selecting a service with nothing to repair, refuel or
                         ' restock.
-                        If Input.KeyPressed(Keys.Enter) And Items(selecteditem).Price.X > 0 And (BSamt + 1) * Items(selecteditem).Price.X <= PlayerSettings.Moneys Then
+                        If Input.KeyPressed(Keys.Enter) And Items(selecteditem).Price.X > 0 And BSamt * Items(selecteditem).Price.X <= PlayerSettings.Moneys Then
                             Sounds.MenuBeep.Play(PlayerSettings.Sounds / 100, 0, 0)
                             tempprice.X = Items(selecteditem).Price.X
                             staite = 1
@@ -753,6 +753,7 @@ Public Class Shop_Menu
                             Sounds.MenuBeep.Play(PlayerSettings.Sounds / 100, 0, 0)
                             staite = 0
                             BSamt = 1
+                            PlayerSettings.Upgrades(3) = False
                         End If
 
                         If Input.KeyPressed(Keys.Enter) Then
@@ -764,7 +765,7 @@ Public Class Shop_Menu
                             PlayerSettings.consumption *= DataBase.Upgrades(3).Consumption
                             PlayerSettings.fuelmax *= DataBase.Upgrades(3).FuelMax
                             PlayerSettings.ShipFuelmax *= DataBase.Upgrades(3).FuelMax
-                            PlayerSettings.fueltype *= DataBase.Upgrades(3).FuelType
+                            PlayerSettings.fueltype = DataBase.Upgrades(3).FuelType
                             DataBase.Upgrades(3).Uses -= 1
                             ' Sets type 4 outright, the same value index 3 would give (3 + 1)
                             ' through the upgrade shop's rule.

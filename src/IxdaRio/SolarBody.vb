@@ -255,6 +255,8 @@ Public Class SolarBody
                 orbit += Speed / Screensot.scale
                 orbit += Speed / Screensot.scale
                 orbit += Speed / Screensot.scale
+            Else
+                orbit += Speed / Screensot.scale
             End If
         End If
 

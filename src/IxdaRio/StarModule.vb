@@ -91,7 +91,6 @@ Public Class StarModule
 
         ' Planyets has 51 slots, so satts must not exceed 51.
         For dd = 0 To DataBase.CB_StarModule(0).satts - 1
-            Planyets(dd) = New Texture2D(Globals.Graphics.GraphicsDevice, 31, 31)
             Planyets(dd) = DataBase.Photigropho(dd)
         Next
 
@@ -144,6 +143,10 @@ Public Class StarModule
             Dust(dd).Pos = New Vector2(RNG.Free(0, 1280), RNG.Free(0, 720))
         Next
 
+        If Thrust IsNot Nothing Then
+            Thrust.Stop()
+            Thrust.Dispose()
+        End If
         Thrust = Sounds.Thrust.CreateInstance
         Thrust.IsLooped = True
         ' Sounds is a percentage: 75 gives volume 0.75. The volume must stay between 0 and 1, so
@@ -434,7 +437,7 @@ Public Class StarModule
                 If dd <> 0 Then 'other planets and shit
 
                     If CB_StarModule(dd).Life > 0 Then
-                        If Stars.Locations(dd).QQ Then
+                        If Stars.Locations(PCInfo.StarNo).QQ Then
                             CB_StarModule(dd).Qst = True
 
                         End If
@@ -529,7 +532,7 @@ Public Class StarModule
         Globals.SpriteBatch.Draw(starfield, New Rectangle(0, 0, 1280, 720), Color.White)
 
         'Dust
-        For pt = 1 To Dust.Length - 1
+        For pt = 0 To Dust.Length - 1
             Globals.SpriteBatch.Draw(IxdaRio.Textures.Null, New Rectangle(Dust(pt).Pos.X, Dust(pt).Pos.Y, 1, 1), Color.Silver)
         Next
 
@@ -608,7 +611,7 @@ Public Class StarModule
                                 Case "Minmas"
                                     Globals.SpriteBatch.Draw(IxdaRio.Textures.SS, New Rectangle(CB_StarModule(pl).Drawpt.X, CB_StarModule(pl).Drawpt.Y, CB_StarModule(pl).DrawSz.X, CB_StarModule(pl).DrawSz.Y), New Rectangle(1, 247, 31, 31), Color.White, CB_StarModule(pl).Rotation, New Vector2(15.5, 15.5), SpriteEffects.None, 0)
                                 Case Else
-                                    Globals.SpriteBatch.Draw(IxdaRio.Textures.SS, New Rectangle(CB_StarModule(pl).Drawpt.X, CB_StarModule(pl).Drawpt.Y, CB_StarModule(pl).DrawSz.X, CB_StarModule(pl).DrawSz.Y), New Rectangle(3, 8, 21, 18), CB_StarModule(pl).Colour, CB_StarModule(pl).Rotation, New Vector2(10, 12), SpriteEffects.None, 0)
+                                    Globals.SpriteBatch.Draw(IxdaRio.Textures.SS, New Rectangle(CB_StarModule(pl).Drawpt.X, CB_StarModule(pl).Drawpt.Y, CB_StarModule(pl).DrawSz.X, CB_StarModule(pl).DrawSz.Y), New Rectangle(3, 8, 21, 18), CB_StarModule(pl).Colour, CB_StarModule(pl).Rotation, New Vector2(10.5, 9), SpriteEffects.None, 0)
                             End Select
                         Else
                             ' This first pass draws the upper halves, since the origin is at their

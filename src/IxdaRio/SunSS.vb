@@ -109,6 +109,10 @@ Public Class SunSS
             Dust(a) = New Dust
             Dust(a).Pos = New Vector2(RNG.Free(0, 1280), RNG.Free(0, 720))
         Next
+        If Thrust IsNot Nothing Then
+            Thrust.Stop()
+            Thrust.Dispose()
+        End If
         Thrust = Sounds.Thrust.CreateInstance
         Thrust.IsLooped = True
         ' Divided by 100 into the 0..1 range SoundEffectInstance.Volume takes, e.g. 75 becomes
@@ -174,6 +178,8 @@ Public Class SunSS
                             ' name is "Comet*" it holds the index of the comet under the ship.
                             cmts(cn).GiveItem()
                             cmts(cn).Resetme()
+                            PCInfo.BodyName = "None"
+                            cn = -1
                     End Select
 
                 End If
@@ -348,7 +354,7 @@ Public Class SunSS
                 End If
             Next
             ' Cleared only inside the unpaused tick. While Auto Cling holds the game paused, the
-            ' last body or comet found stays selected and Enter still acts on it.
+            ' last body found stays selected and Enter still acts on it; a comet is cleared once taken.
             PCInfo.BodyName = "None"
             If cn > -1 Then
                 cn = -1
@@ -466,7 +472,7 @@ Public Class SunSS
 
         Globals.SpriteBatch.Draw(starfield, New Rectangle(0, 0, 1280, 720), Color.White)
 
-        For a As Integer = 1 To Dust.Length - 1
+        For a As Integer = 0 To Dust.Length - 1
             Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(Dust(a).Pos.X, Dust(a).Pos.Y, 1, 1), Color.Silver)
         Next
 
@@ -547,7 +553,7 @@ Public Class SunSS
                         Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(DataBase.CB_SunSS(a).Drawpt.X, DataBase.CB_SunSS(a).Drawpt.Y, DataBase.CB_SunSS(a).DrawSz.X, DataBase.CB_SunSS(a).DrawSz.Y), New Rectangle(1, 371, 31, 31), Color.White, DataBase.CB_SunSS(a).Rotation, DataBase.CB_SunSS(a).RotDr, SpriteEffects.None, 0)
                     Case Else
                         ' Bodies without their own sprite use the generic rock, tinted by Colour.
-                        Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(DataBase.CB_SunSS(a).Drawpt.X, DataBase.CB_SunSS(a).Drawpt.Y, DataBase.CB_SunSS(a).DrawSz.X, DataBase.CB_SunSS(a).DrawSz.Y), New Rectangle(3, 8, 21, 18), DataBase.CB_SunSS(a).Colour, DataBase.CB_SunSS(a).Rotation, New Vector2(10, 12), SpriteEffects.None, 0)
+                        Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(DataBase.CB_SunSS(a).Drawpt.X, DataBase.CB_SunSS(a).Drawpt.Y, DataBase.CB_SunSS(a).DrawSz.X, DataBase.CB_SunSS(a).DrawSz.Y), New Rectangle(3, 8, 21, 18), DataBase.CB_SunSS(a).Colour, DataBase.CB_SunSS(a).Rotation, New Vector2(10.5, 9), SpriteEffects.None, 0)
                 End Select
             End If
         Next

@@ -14,6 +14,7 @@ Public Class TC_Repair
 
     Dim Entries As New List(Of MenuEntry)
     Dim MenuSelect As Integer = 0
+    Dim StartHeld As Boolean = False
 
     Dim MenuSize As New Vector2(250, 160)
     Dim MenuPos As New Vector2(120, 80)
@@ -67,6 +68,12 @@ Public Class TC_Repair
         Entries.Add(entry)
     End Sub
 
+    Private Sub RecheckEntries()
+        If PlayerSettings.Moneys < (10 * (PlayerSettings.HPmax - PlayerSettings.HP)) Then Entries.Item(0).Enabled = False
+        If PlayerSettings.Moneys < 100 Then Entries.Item(1).Enabled = False
+        If PlayerSettings.Moneys < (600 - PlayerSettings.probes * 100) Then Entries.Item(2).Enabled = False
+    End Sub
+
     Overrides Sub HandleInput()
 
         If Input.KeyPressed(Keys.Up) Or Input.KeyPressed(Keys.W) Then
@@ -89,7 +96,10 @@ Public Class TC_Repair
             Loop
         End If
 
-        If Input.KeyPressed(Keys.Enter) Or GamePad.GetState(PlayerIndex.One).Buttons.Start = ButtonState.Pressed Then
+        Dim startDown As Boolean = GamePad.GetState(PlayerIndex.One).Buttons.Start = ButtonState.Pressed
+        Dim startPressed As Boolean = startDown And Not StartHeld
+        StartHeld = startDown
+        If Input.KeyPressed(Keys.Enter) Or startPressed Then
             ' The selection can only rest on an enabled row, so the purchases below do not recheck
             ' price or need.
             Select Case MenuSelect
@@ -99,6 +109,7 @@ Public Class TC_Repair
                     PlayerSettings.Moneys -= (10 * (PlayerSettings.HPmax - PlayerSettings.HP))
                     PlayerSettings.HP = PlayerSettings.HPmax
                     Entries.Item(0).Enabled = False
+                    RecheckEntries()
                     ' The bought row is disabled and the selection jumps to Exit, so a second
                     ' Enter leaves the screen instead of buying again.
                     MenuSelect = 3
@@ -106,6 +117,7 @@ Public Class TC_Repair
                     PlayerSettings.ShipFuel = PlayerSettings.ShipFuelmax
                     PlayerSettings.Moneys -= 100
                     Entries.Item(1).Enabled = False
+                    RecheckEntries()
                     MenuSelect = 3
                 Case 2
                     ' As with repair, the price is read from the old probe count before the count
@@ -113,6 +125,7 @@ Public Class TC_Repair
                     PlayerSettings.Moneys -= (600 - PlayerSettings.probes * 100)
                     PlayerSettings.probes = 6
                     Entries.Item(2).Enabled = False
+                    RecheckEntries()
                     MenuSelect = 3
                 Case 3
                     ScreenManager.AddScreen(New TC_Main)
@@ -203,7 +216,7 @@ Public Class TC_Repair
         SpriteBatch.Draw(Textures.SS, New Rectangle(828, 5, 350, 20), New Rectangle(183, 1, 1, 5), Color.Black)
         ' Bar width is the hull fraction of 350 px, so HP 50 of 100 gives 175 px. The black bar
         ' underneath shows the missing part.
-        SpriteBatch.Draw(Textures.SS, New Rectangle(828, 5, PlayerSettings.HP / PlayerSettings.HPmax * 350, 20), New Rectangle(183, 1, 1, 5), New Color(PlayerSettings.HPmax - PlayerSettings.HP * 2, PlayerSettings.HP * 2, 0))
+        SpriteBatch.Draw(Textures.SS, New Rectangle(828, 5, PlayerSettings.HP / PlayerSettings.HPmax * 350, 20), New Rectangle(183, 1, 1, 5), New Color(CInt((PlayerSettings.HPmax - PlayerSettings.HP) * 2), CInt(PlayerSettings.HP * 2), 0))
 
         SpriteBatch.Draw(Textures.SS, New Rectangle(800, 1, 52, 28), New Rectangle(170, 0, 13, 7), Color.White)
 

@@ -88,7 +88,7 @@ Public Class TC_Upgrade
                             PlayerSettings.consumption = PlayerSettings.consumption * DataBase.Upgrades(MenuSelect).Consumption
                             PlayerSettings.fuelmax = PlayerSettings.fuelmax * DataBase.Upgrades(MenuSelect).FuelMax
                             PlayerSettings.ShipFuelmax = PlayerSettings.ShipFuelmax * DataBase.Upgrades(MenuSelect).FuelMax
-                            PlayerSettings.fueltype = PlayerSettings.fueltype * DataBase.Upgrades(MenuSelect).FuelType
+                            PlayerSettings.fueltype = DataBase.Upgrades(MenuSelect).FuelType
 
                             PlayerSettings.Moneys -= DataBase.Upgrades(MenuSelect).Cost
                             DataBase.Upgrades(MenuSelect).Uses -= 1
@@ -200,7 +200,7 @@ Public Class TC_Upgrade
 
             Case Is = 2
                 For c = 4 To 7
-                    If PlayerSettings.Upgrades(c) = True Or DataBase.Upgrades(c).Cost > PlayerSettings.Moneys Or DataBase.Upgrades(c).Material_ > PlayerSettings.Ores(DataBase.Upgrades(c).Material) Or DataBase.Upgrades(4).EngineReq > PlayerSettings.EngineType Then
+                    If PlayerSettings.Upgrades(c) = True Or DataBase.Upgrades(c).Cost > PlayerSettings.Moneys Or DataBase.Upgrades(c).Material_ > PlayerSettings.Ores(DataBase.Upgrades(c).Material) Or DataBase.Upgrades(c).EngineReq > PlayerSettings.EngineType Then
                         AddEntry(DataBase.Upgrades(c).Name, False)
                     Else
                         AddEntry(DataBase.Upgrades(c).Name, True)
@@ -364,18 +364,18 @@ Public Class TC_Upgrade
                     End If
 
                     Globals.SpriteBatch.DrawString(Fonts.Arial_16, "Maximum Probe Fuel: " & Math.Round(PlayerSettings.fuelmax * DataBase.Upgrades(MenuSelect).FuelMax, 2), New Vector2(0, 580), Color.Black)
-                    If PlayerSettings.consumption > PlayerSettings.fuelmax * DataBase.Upgrades(MenuSelect).FuelMax Then
+                    If PlayerSettings.fuelmax < PlayerSettings.fuelmax * DataBase.Upgrades(MenuSelect).FuelMax Then
                         Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(625, 582, 14, 14), New Rectangle(169, 97, 7, 7), Color.White)
-                    ElseIf PlayerSettings.consumption < PlayerSettings.fuelmax * DataBase.Upgrades(MenuSelect).FuelMax Then
+                    ElseIf PlayerSettings.fuelmax > PlayerSettings.fuelmax * DataBase.Upgrades(MenuSelect).FuelMax Then
                         Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(625, 582, 14, 14), New Rectangle(161, 97, 7, 7), Color.White)
                     Else
                         Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(625, 582, 14, 14), New Rectangle(177, 97, 7, 7), Color.White)
                     End If
 
                     Globals.SpriteBatch.DrawString(Fonts.Arial_16, "Maximum Ship Fuel: " & Math.Round(PlayerSettings.ShipFuelmax * DataBase.Upgrades(MenuSelect).FuelMax, 2), New Vector2(0, 600), Color.Black)
-                    If PlayerSettings.consumption > PlayerSettings.ShipFuelmax * DataBase.Upgrades(MenuSelect).FuelMax Then
+                    If PlayerSettings.ShipFuelmax < PlayerSettings.ShipFuelmax * DataBase.Upgrades(MenuSelect).FuelMax Then
                         Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(625, 602, 14, 14), New Rectangle(169, 97, 7, 7), Color.White)
-                    ElseIf PlayerSettings.consumption < PlayerSettings.ShipFuelmax * DataBase.Upgrades(MenuSelect).FuelMax Then
+                    ElseIf PlayerSettings.ShipFuelmax > PlayerSettings.ShipFuelmax * DataBase.Upgrades(MenuSelect).FuelMax Then
                         Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(625, 602, 14, 14), New Rectangle(161, 97, 7, 7), Color.White)
                     Else
                         Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(625, 602, 14, 14), New Rectangle(177, 97, 7, 7), Color.White)
@@ -420,18 +420,18 @@ Public Class TC_Upgrade
                     End If
 
                     Globals.SpriteBatch.DrawString(Fonts.Arial_16, "Maximum Probe Fuel: " & Math.Round(PlayerSettings.fuelmax * DataBase.Upgrades(MenuSelect + 4).FuelMax, 2), New Vector2(0, 580), Color.Black)
-                    If PlayerSettings.consumption > PlayerSettings.fuelmax * DataBase.Upgrades(MenuSelect + 4).FuelMax Then
+                    If PlayerSettings.fuelmax < PlayerSettings.fuelmax * DataBase.Upgrades(MenuSelect + 4).FuelMax Then
                         Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(625, 582, 14, 14), New Rectangle(169, 97, 7, 7), Color.White)
-                    ElseIf PlayerSettings.consumption < PlayerSettings.fuelmax * DataBase.Upgrades(MenuSelect + 4).FuelMax Then
+                    ElseIf PlayerSettings.fuelmax > PlayerSettings.fuelmax * DataBase.Upgrades(MenuSelect + 4).FuelMax Then
                         Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(625, 582, 14, 14), New Rectangle(161, 97, 7, 7), Color.White)
                     Else
                         Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(625, 582, 14, 14), New Rectangle(177, 97, 7, 7), Color.White)
                     End If
 
                     Globals.SpriteBatch.DrawString(Fonts.Arial_16, "Maximum Ship Fuel: " & Math.Round(PlayerSettings.ShipFuelmax * DataBase.Upgrades(MenuSelect + 4).FuelMax, 2), New Vector2(0, 600), Color.Black)
-                    If PlayerSettings.consumption > PlayerSettings.ShipFuelmax * DataBase.Upgrades(MenuSelect + 4).FuelMax Then
+                    If PlayerSettings.ShipFuelmax < PlayerSettings.ShipFuelmax * DataBase.Upgrades(MenuSelect + 4).FuelMax Then
                         Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(625, 602, 14, 14), New Rectangle(169, 97, 7, 7), Color.White)
-                    ElseIf PlayerSettings.consumption < PlayerSettings.ShipFuelmax * DataBase.Upgrades(MenuSelect + 4).FuelMax Then
+                    ElseIf PlayerSettings.ShipFuelmax > PlayerSettings.ShipFuelmax * DataBase.Upgrades(MenuSelect + 4).FuelMax Then
                         Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(625, 602, 14, 14), New Rectangle(161, 97, 7, 7), Color.White)
                     Else
                         Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(625, 602, 14, 14), New Rectangle(177, 97, 7, 7), Color.White)
@@ -465,12 +465,12 @@ Public Class TC_Upgrade
                     End If
 
                     Globals.SpriteBatch.DrawString(Fonts.Arial_16, "Parachute Drag: " & Math.Round(PlayerSettings.Parachutu * DataBase.Upgrades(MenuSelect + 8).Speed, 2), New Vector2(0, 640), Color.Black)
-                    If PlayerSettings.consumption > PlayerSettings.ShipFuelmax * DataBase.Upgrades(MenuSelect + 4).FuelMax Then
-                        Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(625, 602, 14, 14), New Rectangle(169, 97, 7, 7), Color.White)
-                    ElseIf PlayerSettings.consumption < PlayerSettings.ShipFuelmax * DataBase.Upgrades(MenuSelect + 4).FuelMax Then
-                        Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(625, 602, 14, 14), New Rectangle(161, 97, 7, 7), Color.White)
+                    If PlayerSettings.Parachutu < PlayerSettings.Parachutu * DataBase.Upgrades(MenuSelect + 8).Speed Then
+                        Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(625, 642, 14, 14), New Rectangle(169, 97, 7, 7), Color.White)
+                    ElseIf PlayerSettings.Parachutu > PlayerSettings.Parachutu * DataBase.Upgrades(MenuSelect + 8).Speed Then
+                        Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(625, 642, 14, 14), New Rectangle(161, 97, 7, 7), Color.White)
                     Else
-                        Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(625, 602, 14, 14), New Rectangle(177, 97, 7, 7), Color.White)
+                        Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(625, 642, 14, 14), New Rectangle(177, 97, 7, 7), Color.White)
                     End If
 
                     Globals.SpriteBatch.DrawString(Fonts.Arial_16, "In Stock: " & DataBase.Upgrades(MenuSelect + 8).Uses, New Vector2(0, 540), Color.Black)

@@ -19,13 +19,13 @@ Public Class TEST_Chunk
                 ElseIf I < 70 Then
                     H -= Math.Log(x + 1)
                 ElseIf I < 80 Then
-                    H += Math.Sin(x + 1 Mod I)
+                    H += Math.Sin((x + 1) Mod I)
                 ElseIf I < 90 Then
-                    H -= Math.Sin(x + 1 Mod I)
+                    H -= Math.Sin((x + 1) Mod I)
                 ElseIf I < 100 Then
-                    H += Math.Cos(x + 1 Mod I)
+                    H += Math.Cos((x + 1) Mod I)
                 ElseIf I < 110 Then
-                    H -= Math.Cos(x + 1 Mod I)
+                    H -= Math.Cos((x + 1) Mod I)
                 ElseIf I < 120 Then
                     H += Math.Sin(x + 1)
                 ElseIf I < 130 Then

@@ -64,7 +64,7 @@ Public Class MainMenu
 
 
     Public Overrides Sub HandleInput()
-        If Input.KeyPressed(Keys.Up) Or Input.KeyPressed(Keys.W) And slide >= 0 Then
+        If (Input.KeyPressed(Keys.Up) Or Input.KeyPressed(Keys.W)) And slide >= 0 Then
             MenuSelect -= 1
 
             If MenuSelect < 0 Then
@@ -81,7 +81,7 @@ Public Class MainMenu
             Loop
             Sounds.MenuBeep.Play(PlayerSettings.Sounds / 100, 0, 0)
         End If
-        If Input.KeyPressed(Keys.Down) Or Input.KeyPressed(Keys.S) And slide >= 0 Then
+        If (Input.KeyPressed(Keys.Down) Or Input.KeyPressed(Keys.S)) And slide >= 0 Then
             MenuSelect += 1
 
             If MenuSelect > Entries.Count - 1 Then
@@ -320,14 +320,14 @@ Public Class Options
                     ' Catch. A failure skips the remaining deletes and the label, but
                     ' PlayerSettings.Reset still runs.
                     Try
-                        System.IO.File.Delete("C:\Users\" & Environment.UserName & "\AppData\Roaming\EvraroGames\SpaceGame\Sav.evraro")
-                        System.IO.File.Delete("C:\Users\" & Environment.UserName & "\AppData\Roaming\EvraroGames\SpaceGame\Quests.evraro")
-                        System.IO.File.Delete("C:\Users\" & Environment.UserName & "\AppData\Roaming\EvraroGames\SpaceGame\Sav920A.evraro")
-                        System.IO.File.Delete("C:\Users\" & Environment.UserName & "\AppData\Roaming\EvraroGames\SpaceGame\Sav921A.evraro")
-                        System.IO.File.Delete("C:\Users\" & Environment.UserName & "\AppData\Roaming\EvraroGames\SpaceGame\Sav922A.evraro")
-                        System.IO.File.Delete("C:\Users\" & Environment.UserName & "\AppData\Roaming\EvraroGames\SpaceGame\Sav923A.evraro")
-                        System.IO.File.Delete("C:\Users\" & Environment.UserName & "\AppData\Roaming\EvraroGames\SpaceGame\Sav924A.evraro")
-                        System.IO.File.Delete("C:\Users\" & Environment.UserName & "\AppData\Roaming\EvraroGames\SpaceGame\Sav932A.evraro")
+                        System.IO.File.Delete(Save.loc & "Sav.evraro")
+                        System.IO.File.Delete(Save.loc & "Quests.evraro")
+                        System.IO.File.Delete(Save.loc & "Sav920A.evraro")
+                        System.IO.File.Delete(Save.loc & "Sav921A.evraro")
+                        System.IO.File.Delete(Save.loc & "Sav922A.evraro")
+                        System.IO.File.Delete(Save.loc & "Sav923A.evraro")
+                        System.IO.File.Delete(Save.loc & "Sav924A.evraro")
+                        System.IO.File.Delete(Save.loc & "Sav932A.evraro")
 
 
                         ' Keeps repeated presses from appending the suffix more than once.
@@ -350,10 +350,12 @@ Public Class Options
                 Case 3
                     ' Contact lines are added disabled, so the skip loops never put the cursor on
                     ' them.
-                    AddEntry("Twitter: @SampleGameNews or @SampleStudio", False)
-                    AddEntry("Dev's Twitter: @SampleDeveloper", False)
-                    AddEntry("Email: game@mail.example", False)
-                    AddEntry("Business Email: studio@mail.example", False)
+                    If Entries.Count < 5 Then
+                        AddEntry("Twitter: @SampleGameNews or @SampleStudio", False)
+                        AddEntry("Dev's Twitter: @SampleDeveloper", False)
+                        AddEntry("Email: game@mail.example", False)
+                        AddEntry("Business Email: studio@mail.example", False)
+                    End If
                 Case 30
                     Select Case Entries(3).Text
                         Case "Difficulty: Easy"

@@ -23,7 +23,6 @@ Public Class TreeTest
         PlayerSettings.Reset()
         ScreenManager.ShowGUI = False
         ProceduralGen2(420)
-        mun = New Texture2D(Graphics.GraphicsDevice, 80, 80)
         mun = createmoon(1, 34, 3)
     End Sub
 

@@ -31,8 +31,8 @@ Public Class Weather
         For I As Integer = 0 To particles.Length - 1
             particles(I) = New WeatherFX
         Next
-        ' The calendar check forces type 6 here. In Update it replaces each rolled type with 4 but
-        ' leaves the loop that the roll chose.
+        ' The calendar check forces type 6 here. In Update it replaces each rolled type with 6 and
+        ' switches to the snow loop.
         If Date.Now.Month = 12 And Date.Now.Day > 20 Then
             Type = 6
         End If
@@ -94,9 +94,19 @@ Public Class Weather
                 End If
             Else
                 ' Places with a set Landing.weather get it only on a roll above 80, and otherwise
-                ' the weather clears. This branch does not start any loop.
+                ' the weather clears. The loop follows the type, as in the roll above.
                 If Randomz.GetRandom(0, 100) > 80 Then
                     Type = Landing.weather
+                    If Type = 2 Or Type = 4 Or Type = 5 Then
+                        ran.Play()
+                        snw.Stop()
+                    ElseIf Type > 5 Then
+                        snw.Play()
+                        ran.Stop()
+                    Else
+                        ran.Stop()
+                        snw.Stop()
+                    End If
                 Else
                     Type = 0
                     ran.Stop()
@@ -104,7 +114,9 @@ Public Class Weather
                 End If
             End If
             If Date.Now.Month = 12 And Date.Now.Day > 20 Then
-                Type = 4
+                Type = 6
+                snw.Play()
+                ran.Stop()
             End If
             weatherclock = RNG.Free(500, 5000000)
         End If

@@ -21,10 +21,9 @@ Public Class WreckedShip : Inherits BaseScreen
     Dim talking As Boolean = False
     Dim Textbox As Texture2D
     ''' <summary>
-    ''' itemname is overwritten in the constructor on every path shown. An empty string means
-    ''' nothing to find.
+    ''' An empty string means nothing to find, as for alien types the constructor has no find for.
     ''' </summary>
-    Dim itemname As String = "NOTHING"
+    Dim itemname As String = ""
     Dim itemam As Integer
     ''' <summary>
     ''' player is Shared and outlives this screen, so the constructor resets it at the end.
@@ -86,7 +85,7 @@ Public Class WreckedShip : Inherits BaseScreen
             Case 5
                 doorwidth = 210
         End Select
-        If RNG.Free(0, 1000) < -980 Then
+        If RNG.Free(0, 1000) < 980 Then
             ' Select Case takes the first matching branch, so 150 falls in "140 To 150" and never
             ' reaches the species loot.
             Select Case RNG.Free(0, 200)
@@ -261,19 +260,19 @@ Public Class WreckedShip : Inherits BaseScreen
         If Input.KeyPressed(Keys.Enter) Then
             If talking Then
                 talking = False
-                ' Clearing itemname makes any later box in room 2 read "Nothing here.", and the
-                ' next opening skips the two named items.
-                itemname = ""
+                ' Clearing itemname in room 2 makes any later box there read "Nothing here.", and
+                ' the next opening grants nothing.
+                If Room = 2 Then itemname = "" : itemam = 0
             Else
-                ' Loot is granted when the box opens, not when it closes, and the grant does not
-                ' check which room the player is in.
+                ' Loot is granted when the box opens, not when it closes, and only in room 2,
+                ' where the find is reported.
                 talking = True
                 ' These two items always go in with a count of 1, whatever itemam holds.
-                If itemname = "Organic Material" Then
+                If Room = 2 AndAlso itemname = "Organic Material" Then
                     PlayerSettings.AddToInv("Organic Material", 1)
-                ElseIf itemname = "Advanced Diode" Then
+                ElseIf Room = 2 AndAlso itemname = "Advanced Diode" Then
                     PlayerSettings.AddToInv("Advanced Diode", 1)
-                Else
+                ElseIf Room = 2 AndAlso itemname <> "" Then
                     Select Case alientype
                         Case 0 'Humans
                             ' Humans pay out itemam as money. When itemam is 0 the balance is
@@ -283,12 +282,10 @@ Public Class WreckedShip : Inherits BaseScreen
                         Case 1 'Maeji
                             PlayerSettings.AddToInv("Photograph of Maeji Soldier", 1)
                         Case 2 'Djelv
-                            ' This is a fresh roll, separate from the one that picked itemname in
-                            ' the constructor.
-                            If RNG.Free(0, 5) > 3 Then
+                            If itemname = "Vladle" Then
                                 PlayerSettings.AddToInv("Vladle", itemam)
                             Else
-                                PlayerSettings.AddToInv("Staluble", itemam)
+                                PlayerSettings.AddToInv(itemname, itemam)
                             End If
                     End Select
                 End If
@@ -707,7 +704,7 @@ Public Class WreckedShip : Inherits BaseScreen
                     If itemname = "" Then
                         SpriteBatch.DrawString(Fonts.Arial_16, "Nothing here.", New Vector2(640 - (Fonts.Arial_16.MeasureString("Nothing here.").X / 2), 50), Color.Black)
                     Else
-                        SpriteBatch.DrawString(Fonts.Arial_16, "Found " & itemam & " " & itemname & ".", New Vector2(640 - (Fonts.Arial_16.MeasureString("Found one " & itemname & ".").X / 2), 50), Color.Black)
+                        SpriteBatch.DrawString(Fonts.Arial_16, "Found " & itemam & " " & itemname & ".", New Vector2(640 - (Fonts.Arial_16.MeasureString("Found " & itemam & " " & itemname & ".").X / 2), 50), Color.Black)
                     End If
                 Case 3
                     SpriteBatch.DrawString(Fonts.Arial_16, "No one's here..", New Vector2(640 - (Fonts.Arial_16.MeasureString("No one's here..").X / 2), 50), Color.Black)

@@ -100,15 +100,15 @@ Public Class comet
             PlayerSettings.Ores(1) += Am
             GUI.Itemsz(fff).name = DataBase.OresINDEX(1).Name
             GUI.Itemsz(fff).amt = Am
-        ElseIf tx.G = tx.R And tx.R = tx.B And tx.R > 7 Then
+        ElseIf tx.G = tx.R And tx.R = tx.B And tx.R >= 7 Then
             PlayerSettings.Ores(2) += Am
             GUI.Itemsz(fff).name = DataBase.OresINDEX(2).Name
             GUI.Itemsz(fff).amt = Am
-        ElseIf tx.G = tx.R And tx.R = tx.B And tx.R > 4 And tx.R < 7 Then
+        ElseIf tx.G = tx.R And tx.R = tx.B And tx.R >= 4 And tx.R < 7 Then
             PlayerSettings.Ores(8) += Am
             GUI.Itemsz(fff).name = DataBase.OresINDEX(8).Name
             GUI.Itemsz(fff).amt = Am
-        ElseIf tx.G = tx.R And tx.R = tx.B And tx.R < 4 And tx.R > 2 Then
+        ElseIf tx.G = tx.R And tx.R = tx.B And tx.R < 4 And tx.R >= 2 Then
             PlayerSettings.Ores(3) += Am
             GUI.Itemsz(fff).name = DataBase.OresINDEX(3).Name
             GUI.Itemsz(fff).amt = Am

@@ -258,14 +258,16 @@ Public Class Aminals
                     Else
                         pos.X = 1290 - Rover.xhi / 2
                     End If
-                    ' Mode 0 flies right at 0 to 5 px per tick, and mode 1 moves on both axes.
+                    ' Mode 0 enters on the left and flies right at 0.1 to 5 px per tick, and mode 1
+                    ' moves on both axes while rising.
                     ' VB's / is floating-point division, so tenths are kept.
                     AImod = RNG.Free(0, 1)
                     If AImod = 0 Then
-                        vel.X = RNG.Free(0, 50) / 10
+                        pos.X = -10 - Rover.xhi / 2
+                        vel.X = RNG.Free(1, 50) / 10
                     End If
                     If AImod = 1 Then
-                        vel = New Vector2(RNG.Free(-50, 50) / 10, RNG.Free(0, 50) / 10)
+                        vel = New Vector2(RNG.Free(-50, 50) / 10, -RNG.Free(0, 50) / 10)
                     End If
                 Case 2 To 3
                     If pos.X + Rover.xhi / 2 >= 640 Then

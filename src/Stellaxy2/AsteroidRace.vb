@@ -153,7 +153,7 @@ Public Class AsteroidRace
             ' Placement is recounted from scratch on each step. It equals the number of racers
             ' whose X is ahead of the player.
             placement = 0
-            If Goal > 0 Then
+            If Goal >= 0 Then
 
                 For i = 0 To Ricers.Length - 1
                     Ricers(i).AI()

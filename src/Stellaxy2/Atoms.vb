@@ -12,6 +12,7 @@ Namespace Stellaxy2
 Public Class Atoms
     Inherits BaseScreen
     Dim AniTime As Double = 0
+    Dim stepWatch As Stopwatch = Stopwatch.StartNew()
 
     Public Shared Bodies As List(Of Pluxars)
     Public Shared thread1 As Thread
@@ -73,9 +74,11 @@ Public Class Atoms
     Public Sub ThrdTsk(thrd As Integer)
         Do
             If paused = False Then
-                AniTime += GameTime.ElapsedGameTime.TotalMilliseconds
+                SyncLock Bodies
+                AniTime = stepWatch.Elapsed.TotalMilliseconds
                 If AniTime > 60 Then
                     AniTime = 0
+                    stepWatch.Restart()
                     For I = 0 To Bodies.Count - 1
                         If Bodies(I).Dead = False Then
                             Bodies(I).Logik()
@@ -87,6 +90,7 @@ Public Class Atoms
                     Next
 
                 End If
+                End SyncLock
             End If
         Loop
     End Sub
@@ -123,7 +127,11 @@ Public Class Atoms
                 If Bodies(I).Dead = False Then
                     Bodies(I).Logik()
                 Else
-                    If Info.Mode = 0 Then Regen()
+                    If Info.Mode = 0 Then
+                        Regen()
+                        Bodies(I) = Bodies(Bodies.Count - 1)
+                        Bodies.RemoveAt(Bodies.Count - 1)
+                    End If
                 End If
             Next
         End If

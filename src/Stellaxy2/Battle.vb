@@ -297,7 +297,7 @@ Public Class Battle : Inherits BaseScreen
 
         SpriteBatch.Draw(Textures.SS, New Rectangle(398, 24, 500, 20), New Rectangle(183, 1, 1, 5), New Color(50, 50, 50))
         ' For example, HP 30 of HPmax 100 gives 150 of the 500 pixels.
-        SpriteBatch.Draw(Textures.SS, New Rectangle(398, 24, PlayerSettings.HP / PlayerSettings.HPmax * 500, 20), New Rectangle(183, 1, 1, 5), New Color(PlayerSettings.HPmax - PlayerSettings.HP * 2 , PlayerSettings.HP * 2, 0))
+        SpriteBatch.Draw(Textures.SS, New Rectangle(398, 24, PlayerSettings.HP / PlayerSettings.HPmax * 500, 20), New Rectangle(183, 1, 1, 5), New Color(CInt((PlayerSettings.HPmax - PlayerSettings.HP) * 2), CInt(PlayerSettings.HP * 2), 0))
         SpriteBatch.Draw(Textures.SS, New Rectangle(370, 20, 52, 28), New Rectangle(170, 0, 13, 7), Color.White)
 
         If oktogo Then SpriteBatch.DrawString(Fonts.OCRAEXT, "Press 'Enter' to Continue", New Vector2(GameSize.X / 2 - Fonts.OCRAEXT.MeasureString("Press 'Enter' to Continue").X / 2, GameSize.Y - Fonts.OCRAEXT.MeasureString("Press 'Enter' to Continue").Y), Color.Gray)

@@ -41,8 +41,8 @@ Public Class Character_Customization
         Me.Name = "CharCustom"
         Me.State = ScreenState.Active
         Textures.SS.GetData(texcols)
-        IplayerSettings.SkinC = New Color(texcols(1052929 + skinSlider.X).R, texcols(1052929 + skinSlider.X).G, texcols(1052929 + skinSlider.X).B)
-        IplayerSettings.HairC = New Color(texcols(1048833 + hairslider.X).R, texcols(1048833 + hairslider.X).G, texcols(1048833 + hairslider.X).B)
+        IplayerSettings.SkinC = New Color(texcols(2048 * (skinSlider.Y + 549) + 298 + skinSlider.X).R, texcols(2048 * (skinSlider.Y + 549) + 298 + skinSlider.X).G, texcols(2048 * (skinSlider.Y + 549) + 298 + skinSlider.X).B)
+        IplayerSettings.HairC = New Color(texcols(2048 * (hairslider.Y + 549) + 348 + hairslider.X).R, texcols(2048 * (hairslider.Y + 549) + 348 + hairslider.X).G, texcols(2048 * (hairslider.Y + 549) + 348 + hairslider.X).B)
     End Sub
 
     Public Overrides Sub HandleInput()

@@ -815,7 +815,7 @@ Public Class CityView : Inherits BaseScreen
                             Case 26 To 50
                                 SpriteBatch.Draw(Textures.SS, New Rectangle(10 + A * 260, 370, 130, 130), New Rectangle(618, 644, 13, 13), Color.White)
                             Case 51 To 75
-                                SpriteBatch.Draw(Textures.SS, New Rectangle(10 + A * 250, 250, 130, 250), New Rectangle(618, 658, 13, 25), Color.White)
+                                SpriteBatch.Draw(Textures.SS, New Rectangle(10 + A * 260, 250, 130, 250), New Rectangle(618, 658, 13, 25), Color.White)
                             Case Else
                                 SpriteBatch.Draw(Textures.SS, New Rectangle(10 + A * 260, 370, 130, 130), New Rectangle(618, 684, 13, 13), Color.White)
                         End Select

@@ -94,15 +94,15 @@ Public Class comet
             PlayerSettings.Ores(1) += am
             GUI.Itemsz(ind).name = DataBase.OresINDEX(1).Name
             GUI.Itemsz(ind).amt = am
-        ElseIf aaa.G = aaa.R And aaa.R = aaa.B And aaa.R > 7 Then
+        ElseIf aaa.G = aaa.R And aaa.R = aaa.B And aaa.R >= 7 Then
             PlayerSettings.Ores(2) += am
             GUI.Itemsz(ind).name = DataBase.OresINDEX(2).Name
             GUI.Itemsz(ind).amt = am
-        ElseIf aaa.G = aaa.R And aaa.R = aaa.B And aaa.R > 4 And aaa.R < 7 Then
+        ElseIf aaa.G = aaa.R And aaa.R = aaa.B And aaa.R >= 4 And aaa.R < 7 Then
             PlayerSettings.Ores(8) += am
             GUI.Itemsz(ind).name = DataBase.OresINDEX(8).Name
             GUI.Itemsz(ind).amt = am
-        ElseIf aaa.G = aaa.R And aaa.R = aaa.B And aaa.R < 4 And aaa.R > 2 Then
+        ElseIf aaa.G = aaa.R And aaa.R = aaa.B And aaa.R < 4 And aaa.R >= 2 Then
             PlayerSettings.Ores(3) += am
             GUI.Itemsz(ind).name = DataBase.OresINDEX(3).Name
             GUI.Itemsz(ind).amt = am

@@ -84,7 +84,6 @@ Public Class DarkStarModule
         ' satts textures are copied into Planyets, which has only 51 slots (0 to 50). A star with
         ' more than 51 satellites would overflow the array here.
         For q As Integer = 0 To (DataBase.CB_StarModule(0).satts - 1)
-            Planyets(q) = New Texture2D(Globals.Graphics.GraphicsDevice, 31, 31)
             Planyets(q) = DataBase.Photigropho(q)
 
         Next
@@ -135,6 +134,10 @@ Public Class DarkStarModule
             Dust(w) = New Dust
             Dust(w).Pos = New Vector2(RNG.Free(0, 1280), RNG.Free(0, 720))
         Next
+        If Thrust IsNot Nothing Then
+            Thrust.Stop()
+            Thrust.Dispose()
+        End If
         Thrust = Sounds.Thrust.CreateInstance
         Thrust.IsLooped = True
         ' PlayerSettings.Sounds is a percentage, so 50 gives a volume of 0.5. SoundEffectInstance
@@ -513,7 +516,7 @@ Public Class DarkStarModule
                 If DataBase.CB_StarModule(q).Drawable Then
                     If Not q = 0 Then
                         If DataBase.CB_StarModule(q).Life > 0 Then
-                            If Stars.Locations(q).QQ Then
+                            If Stars.Locations(PCInfo.StarNo).QQ Then
                                 DataBase.CB_StarModule(q).Qst = True
                             End If
                         End If
@@ -660,7 +663,7 @@ Public Class DarkStarModule
         Dim high As Single
 
         Globals.SpriteBatch.Draw(starfield, New Rectangle(0, 0, 1280, 720), Color.White)
-        For q As Integer = 1 To Dust.Length - 1
+        For q As Integer = 0 To Dust.Length - 1
             Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(CInt(Dust(q).Pos.X), CInt(Dust(q).Pos.Y), 1, 1), Color.Silver)
         Next
 
@@ -772,7 +775,7 @@ Public Class DarkStarModule
                             Case "Ale"
                                 Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(DataBase.CB_StarModule(q).Drawpt.X, DataBase.CB_StarModule(q).Drawpt.Y, DataBase.CB_StarModule(q).DrawSz.X, DataBase.CB_StarModule(q).DrawSz.Y), New Rectangle(1, 619, 31, 31), Color.White, DataBase.CB_StarModule(q).Rotation, New Vector2(15.5F, 15.5F), SpriteEffects.None, 0)
                             Case Else
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(DataBase.CB_StarModule(q).Drawpt.X, DataBase.CB_StarModule(q).Drawpt.Y, DataBase.CB_StarModule(q).DrawSz.X, DataBase.CB_StarModule(q).DrawSz.Y), New Rectangle(3, 8, 21, 18), DataBase.CB_StarModule(q).Colour, DataBase.CB_StarModule(q).Rotation, New Vector2(10, 12), SpriteEffects.None, 0)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(DataBase.CB_StarModule(q).Drawpt.X, DataBase.CB_StarModule(q).Drawpt.Y, DataBase.CB_StarModule(q).DrawSz.X, DataBase.CB_StarModule(q).DrawSz.Y), New Rectangle(3, 8, 21, 18), DataBase.CB_StarModule(q).Colour, DataBase.CB_StarModule(q).Rotation, New Vector2(10.5, 9), SpriteEffects.None, 0)
                         End Select
                     Else      'randomised
                         ' Randomised planets are drawn in layers. First comes the back half of

@@ -90,12 +90,6 @@ Public Class DataBase
                 For f = 0 To 10
                     ' A Texture2D needs a created GraphicsDevice, so ALIENSLOAD must run after
                     ' graphics are initialised.
-                    Aliens(i).Idle(f) = New Texture2D(Graphics.GraphicsDevice, 43, 53)
-                    Aliens(i).IdleBlink(f) = New Texture2D(Graphics.GraphicsDevice, 43, 53)
-                    Aliens(i).Talk(f) = New Texture2D(Graphics.GraphicsDevice, 43, 53)
-                    Aliens(i).TalkBlink(f) = New Texture2D(Graphics.GraphicsDevice, 43, 53)
-                    Aliens(i).Angry(f) = New Texture2D(Graphics.GraphicsDevice, 43, 53)
-                    Aliens(i).Happy(f) = New Texture2D(Graphics.GraphicsDevice, 43, 53)
                     Aliens(i).Idle(f) = AlCommAminations.DefaultAmn(i, 0, f)
                     Aliens(i).IdleBlink(f) = AlCommAminations.DefaultAmn(i, 1, f)
                     Aliens(i).Talk(f) = AlCommAminations.DefaultAmn(i, 2, f)

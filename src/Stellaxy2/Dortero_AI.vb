@@ -34,10 +34,10 @@ Public Class Dortero_AI
         End If
 
         If location.Y + range < goal.Y Then
-            velocity.Y -= speed
+            velocity.Y += speed
         Else
             If location.Y - range > goal.Y Then
-                velocity.Y += speed
+                velocity.Y -= speed
             Else
                 velocity.Y = 0
             End If

@@ -77,9 +77,10 @@ Public Class Dungeons
                             ' walls of the floor above passes.
                             Do
                                 Floors(i).Ladders(x) = New Rectangle(RNG.Free(0, 1000), 590, 70, 310)
-                                For c = 0 To Floors(i - 1).Walls.Length - 1
-                                    If Math.Abs(Floors(i).Ladders(x).X - Floors(i - 1).Walls(c).X) > 80 Then
-                                        NotCollide = True
+                                NotCollide = True
+                                For c = 0 To Floors(i - 1).Walls.Length - 2
+                                    If Math.Abs(Floors(i).Ladders(x).X - Floors(i - 1).Walls(c).X) <= 80 Then
+                                        NotCollide = False
                                     End If
                                 Next
                             Loop Until NotCollide = True
@@ -87,9 +88,10 @@ Public Class Dungeons
                             Dim NotCollide = False
                             Do
                                 Floors(i).Ladders(x) = New Rectangle(RNG.Free(Floors(i).Ladders(x - 1).X + 240, Floors(i).Ladders(x - 1).X + 940), 590, 70, 310)
-                                For c = 0 To Floors(i - 1).Walls.Length - 1
-                                    If Math.Abs(Floors(i).Ladders(x).X - Floors(i - 1).Walls(c).X) > 80 Then
-                                        NotCollide = True
+                                NotCollide = True
+                                For c = 0 To Floors(i - 1).Walls.Length - 2
+                                    If Math.Abs(Floors(i).Ladders(x).X - Floors(i - 1).Walls(c).X) <= 80 Then
+                                        NotCollide = False
                                     End If
                                 Next
                             Loop Until NotCollide = True
@@ -155,6 +157,7 @@ Public Class Dungeons
                 Dim Free = True
                 Dim c = 0
                 Do
+                    Free = True
                     Floors(i).LootLoc = RNG.Free(0, 2500)
                     Floors(i).LootBounds.X = Floors(i).LootLoc
                     For x = 0 To Floors(i).Walls.Length - 2
@@ -220,6 +223,7 @@ Public Class Dungeons
                 Dim Free = True
                 Dim c = 0
                 Do
+                    Free = True
                     Floors(i).Shoploc = RNG.Free(1280, 2300)
                     Floors(i).ShopBounds.X = Floors(i).Shoploc
                     For x = 0 To Floors(i).Walls.Length - 2
@@ -255,6 +259,7 @@ Public Class Dungeons
                 ' alien.
                 Floors(i).SOS.Bounds.Y = 620 - Floors(i).SOS.Bounds.Height
                 Do
+                    Free = True
                     Floors(i).SOS.Bounds.X = RNG.Free(1280, 2300)
                     For x = 0 To Floors(i).Walls.Length - 2
                         If Maths.Collision(Floors(i).SOS.Bounds, Floors(i).Walls(x), False) Then
@@ -281,6 +286,7 @@ Public Class Dungeons
                 Dim Free = True
                 Dim c = 0
                 Do
+                    Free = True
                     Floors(i).Enemy.Bounds.X = RNG.Free(1280, 2300)
                     For x = 0 To Floors(i).Walls.Length - 2
                         If Maths.Collision(Floors(i).Enemy.Bounds, Floors(i).Walls(x), False) Then

@@ -1625,7 +1625,7 @@ Public Class EasterEggs
                         End Select
                     Case 33
                         Select Case pl
-                            Case 5
+                            Case 1
                                 Return "Hel"
                         End Select
                     Case 34

@@ -34,6 +34,7 @@ Namespace Stellaxy2
         ''' shots are shifted directly each step instead.
         ''' </summary>
         Dim Offset As Integer = 0
+        Dim OffsetRest As Single = 0
         Dim shield As Boolean = True
         Dim Shoot As Boolean = False
         Dim MSHP As Integer = 100
@@ -154,7 +155,10 @@ Namespace Stellaxy2
                 ' line. No drone comes back to life, so once the count reaches 0 nothing raises it
                 ' again.
                 If alive >= 0 Then alive = 0
-                Offset -= vel.X
+                OffsetRest -= vel.X
+                Dim wholeOffset As Double = Math.Truncate(OffsetRest)
+                Offset += CInt(wholeOffset)
+                OffsetRest -= CSng(wholeOffset)
                 For i = 0 To Drones.Length - 1
                     If Not Drones(i).Dead Then
 
@@ -265,7 +269,7 @@ Namespace Stellaxy2
                                 ' are destroyed.
                                 alive = 0
                             End If
-                            If Pos.X - 1 < MSdrones(i).Shotpos.X + 31 And Pos.X + 4 > MSdrones(i).Shotpos.X - 1 And Pos.Y - 2 < MSdrones(i).Shotpos.Y + 22 And Pos.Y + 4 > MSdrones(i).Shotpos.Y - 1 Then
+                            If Pos.X - 1 < MSdrones(i).Shotpos.X + 15 And Pos.X + 4 > MSdrones(i).Shotpos.X - 17 And Pos.Y - 2 < MSdrones(i).Shotpos.Y + 22 And Pos.Y + 4 > MSdrones(i).Shotpos.Y - 1 Then
                                 ' Shot damage by difficulty is 10, 20, 25 or 50. Any other
                                 ' difficulty value takes no damage.
                                 Select Case PlayerSettings.Difficulty

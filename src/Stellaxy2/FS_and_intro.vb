@@ -27,7 +27,7 @@ Public Class FSboom
         State = ScreenState.Active
         For i As Integer = 0 To Explosions.Length - 1
             Explosions(i) = New Explodies
-            Explosions(i).Pos = New Vector2(RNG.Free(0, 220), RNG.Free(0, 104))
+            Explosions(i).Pos = New Vector2(RNG.Free(0, 440), RNG.Free(0, 208))
             Explosions(i).State = RNG.Free(0, 2)
         Next
     End Sub
@@ -214,7 +214,7 @@ Public Class Intro
         SpriteBatch.Draw(Starfield, New Rectangle(0, 0, 1280, 720), Color.White)
 
         'Dust
-        For i As Integer = 1 To Constants.Dust.Length - 1
+        For i As Integer = 0 To Constants.Dust.Length - 1
             SpriteBatch.Draw(Null, New Rectangle(Constants.Dust(i).Pos.X, Constants.Dust(i).Pos.Y, 1, 1), Color.Silver)
         Next
 

@@ -120,10 +120,10 @@ Public Class FlyingThroughFS
                         ElseIf player.Y < 1 Then
                             Panels(z).X -= 15
                         End If
-                        ' A panel fully past the left edge jumps 2880 (four panel widths) to the
+                        ' A panel fully past the left edge jumps one panel width per panel to the
                         ' right.
                         If Panels(z).X < -720 Then
-                            Panels(z).X += 2880
+                            Panels(z).X += 720 * Panels.Length
                             If Stopp = 0 Then
                                 Panels(z).Y = RNG.Free(0, 3)
                             ElseIf Stopp = 1 Then
@@ -193,7 +193,7 @@ Public Class FlyingThroughFS
                         End If
                         ' Collision is only tested while a door's X is between 250 and 900.
                         If Doors(i).Pos.X < 900 And Doors(i).Pos.X > 250 Then
-                            If player.X + PCInfo.Ship.Width * 2 > Doors(i).Pos.X And player.X < Doors(i).Pos.X + 221 Then
+                            If player.X + PCInfo.Ship.Width * 2 > Doors(i).Pos.X And player.X < Doors(i).Pos.X + 25 Then
                                 If player.Y + PCInfo.Ship.Height * 2 > Doors(i).Pos.Y And player.Y < Doors(i).Pos.Y + 221 Then
                                     PlayerSettings.HP = 0
                                     MusicKeeper.SkiaKing.Stop()
@@ -209,7 +209,7 @@ Public Class FlyingThroughFS
                         ' Panels recycle only while outdist is above 720, so in the last stretch
                         ' they scroll away and leave the starfield.
                         If Panels(i).X < -720 And outdist > 720 Then
-                            Panels(i).X += 2880
+                            Panels(i).X += 720 * Panels.Length
                             Panels(i).Y = RNG.Free(0, 3)
                         End If
                     Next

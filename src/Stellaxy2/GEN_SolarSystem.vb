@@ -124,7 +124,7 @@ Public Class GEN_SolarSystem
                 If DataBase.CB_StarModule(i).Life > 0 Then DataBase.CB_StarModule(i).hasocean = True
                 If DataBase.CB_StarModule(i).Life > 0 Then 'insert aliens here 
 
-                    If Stars.Locations(i).QQ = True Then DataBase.CB_StarModule(i).Qst = True
+                    If Stars.Locations(seed).QQ = True Then DataBase.CB_StarModule(i).Qst = True
                     ' This runs before NameP.Create replaces the name, so quest destinations are
                     ' matched against the name built from the index and "Planet Name".
                     For I2 = 0 To Quest_Menu.Items.Count - 1
@@ -230,12 +230,12 @@ Public Class GEN_SolarSystem
                 If DataBase.CB_StarModule(i).atmosphere = True Then DataBase.CB_StarModule(i).AirFriction = RNG.Fixed(1, 1000) / 100
                 ' At size 10 this gives 0.03 + 0.04 = 0.07, replacing the 100 set for gas giants.
                 DataBase.CB_StarModule(i).Gravity = 0.03 + 0.004 * DataBase.CB_StarModule(i).Size.X
-                DataBase.CB_StarModule(i).AirFriction = 0.0F
+                If DataBase.CB_StarModule(i).atmosphere = False Then DataBase.CB_StarModule(i).AirFriction = 0.0F
                 DataBase.CB_StarModule(i).timescale = RNG.Fixed(100, 2000) / 1000
                 ' At size 10 the height falls between 28000 and 32000.
                 DataBase.CB_StarModule(i).heit = DataBase.CB_StarModule(i).Size.X * RNG.Fixed(2800, 3200)
             End If
-            If i < aliens Then DataBase.CB_StarModule(i).hassatt = RNG.Fixed(0, 2)
+            If i <= aliens And i <> 0 Then DataBase.CB_StarModule(i).hassatt = RNG.Fixed(0, 2)
             If DataBase.CB_StarModule(i).hassatt = True Then
                 ' The moon count is capped by size to the power 1.2, so size 15 allows about 26.
                 ' The loop runs 0 to satts, so Sattelites needs room for satts + 1 entries.
@@ -308,11 +308,11 @@ Public Class GEN_SolarSystem
                     DataBase.CB_StarModule(PlanetLifeLoc).Dist = DataBase.CB_StarModule(i).Sattelites(q).Dist
                     DataBase.CB_StarModule(PlanetLifeLoc).Type = 3
                     DataBase.CB_StarModule(PlanetLifeLoc).parint = i
-                    PlanetLifeLoc += 1
                     If DataBase.CB_StarModule(PlanetLifeLoc).Size.X > 2 Then
                         DataBase.Photigropho(PlanetLifeLoc) = createmoon(PlanetLifeLoc, seed + PCInfo.Seed + PlanetLifeLoc, DataBase.CB_StarModule(PlanetLifeLoc).Size.X)
                         If PlanetLifeLoc <= DataBase.CB_StarModule.Length - 1 Then DataBase.CB_StarModule(PlanetLifeLoc).manual = True
                     End If
+                    PlanetLifeLoc += 1
                 Next
             Else
                 ReDim DataBase.CB_StarModule(i).Sattelites(0)

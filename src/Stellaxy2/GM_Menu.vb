@@ -22,7 +22,7 @@ Public Class GM_Menu
         'add entries to the Menu
         If PCInfo.Galaxy = 0 Then
             ' Fixed destinations exist only in galaxy 0. Elsewhere both are disabled and the
-            ' selection starts at index 2.
+            ' selection starts at the first enabled entry from index 2.
             AddEntry("Goto Sun", True)
             AddEntry("Goto Trade Centre", True)
         Else
@@ -33,6 +33,10 @@ Public Class GM_Menu
         ' FTL needs EngineType 4 or higher.
         If PlayerSettings.EngineType < 4 Then AddEntry("Go FTL", False) Else AddEntry("Go FTL", True)
         AddEntry("Exit", True)
+        ' Always stops because Exit is always enabled.
+        Do While Entries(MenuSelect).Enabled = False
+            MenuSelect += 1
+        Loop
     End Sub
 
     Public Sub AddEntry(ByVal text As String, ByVal enabled As Boolean)

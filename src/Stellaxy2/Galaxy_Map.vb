@@ -383,7 +383,7 @@ Public Class Galaxy_Map
                         WreckedShip.alientype = WrShip.Alien
                         ScreenManager.AddScreen(New WreckedShip)
                         ScreenManager.ShowGUI = False
-                        Dim mult As Double = Maths.Distance(Stars.Locations(PCInfo.StarNoNe).loca, Stars.Locations(0).loca) * PlayerSettings.consumption
+                        Dim mult As Double = Maths.Distance(Stars.Locations(PCInfo.StarNoNe).loca, WrShip.Pos) * PlayerSettings.consumption
                         PlayerSettings.ShipFuel -= mult
                         ScreenManager.UnloadScreen("Galaxy Map")
                     Case "Gas Cloud*"
@@ -564,8 +564,7 @@ Public Class Galaxy_Map
                     goingto = i
                 End If
             Next
-            ' The trade centre and wormholes can be selected only in galaxy 0, though wormholes
-            ' are drawn in every galaxy.
+            ' The trade centre and wormholes can be selected, and are drawn, only in galaxy 0.
             If PCInfo.Galaxy = 0 Then
                 If TradeCentre.X + loc.X < (Globals.GameSize.X / 2) + EC And TradeCentre.X + loc.X + tcsiz3e > (Globals.GameSize.X / 2) - EC And TradeCentre.Y + loc.Y < (Globals.GameSize.Y / 2) + EC And TradeCentre.Y + loc.Y + tcsiz3e > (Globals.GameSize.Y / 2) - EC Then
                     PCInfo.StarName = "TradeCentre*"
@@ -629,7 +628,7 @@ Public Class Galaxy_Map
                             End If
                         Next
                     End If
-                ElseIf Quest_Menu.Items(0).Objective = 0 Then
+                ElseIf Quest_Menu.Items(0).Objective = 0 And WrShip.Galaxy = PCInfo.Galaxy Then
                     qloc = WrShip.Pos
                 End If
             ElseIf Quest_Menu.QSTS.Count > 0 And QF And qloc = New Vector2(-1, -1) Then
@@ -652,40 +651,40 @@ Public Class Galaxy_Map
                             End If
                         Next
                     End If
-                ElseIf Quest_Menu.QSTS(0).Type = 0 Then
+                ElseIf Quest_Menu.QSTS(0).Type = 0 And WrShip.Galaxy = PCInfo.Galaxy Then
                     qloc = WrShip.Pos
                 End If
             End If
 
-            ' Recomputed whenever a quest count changes. In this pass 0 means no match, and stars
-            ' are matched without the galaxy filter used in New.
+            ' Recomputed whenever a quest count changes. In this pass -1 means no match, as in New,
+            ' and stars are matched without the galaxy filter used in New.
             If QN <> Quest_Menu.Items.Count Or QN2 <> Quest_Menu.QSTS.Count Then
-                QFF = 0
+                QFF = -1
                 For m = 0 To Quest_Menu.Items.Count - 1
                     For i = 1 To Stars.Locations.Length - 1
                         If Quest_Menu.Items(m).Destination.Contains(Stars.Locations(i).Name) Then
-                            If QFF = 0 Then
+                            If QFF = -1 Then
                                 QFF = i
                             End If
                             Exit For
                         Else
-                            If Not QFF = 0 Then
+                            If Not QFF = -1 Then
                                 Exit For
                             End If
                         End If
                     Next
                 Next
                 QN = Quest_Menu.Items.Count
-                QFF2 = 0
+                QFF2 = -1
                 For m = 0 To Quest_Menu.QSTS.Count - 1
                     For i = 1 To Stars.Locations.Length - 1
                         If Quest_Menu.QSTS(m).Destination.Y = i Then
-                            If QFF2 = 0 Then
+                            If QFF2 = -1 Then
                                 QFF2 = i
                             End If
                             Exit For
                         Else
-                            If Not QFF2 = 0 Then
+                            If Not QFF2 = -1 Then
                                 Exit For
                             End If
                         End If
@@ -801,18 +800,18 @@ Public Class Galaxy_Map
                 'Egg.
                 Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(camera.X, camera.Y, 31 * drawsize, 31 * drawsize), New Rectangle(343, 677, 31, 31), Galaxies.GA(PCInfo.Galaxy).colours(0))
 
-            ' Rotated types add 15 to the position and pivot on 15.5, the centre of the 31 px
-            ' source.
+            ' Rotated types add half the drawn size to the position and pivot on 15.5, the centre
+            ' of the 31 px source.
             Case 50
                 'Rotating Egg.
-                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(camera.X + 15, camera.Y + 15, 31 * drawsize, 31 * drawsize), New Rectangle(247, 709, 31, 31), Galaxies.GA(PCInfo.Galaxy).colours(0), Galaxies.GA(PCInfo.Galaxy).rotate, New Vector2(15.5, 15.5), SpriteEffects.None, 0)
+                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(camera.X + 31 * drawsize / 2, camera.Y + 31 * drawsize / 2, 31 * drawsize, 31 * drawsize), New Rectangle(247, 709, 31, 31), Galaxies.GA(PCInfo.Galaxy).colours(0), Galaxies.GA(PCInfo.Galaxy).rotate, New Vector2(15.5, 15.5), SpriteEffects.None, 0)
 
             Case 60
                 'Static rotated egg.
-                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(camera.X + 15, camera.Y + 15, 31 * drawsize, 31 * drawsize), New Rectangle(279, 709, 31, 31), Galaxies.GA(PCInfo.Galaxy).colours(0), Galaxies.GA(PCInfo.Galaxy).rotate, New Vector2(15.5, 15.5), SpriteEffects.None, 0)
+                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(camera.X + 31 * drawsize / 2, camera.Y + 31 * drawsize / 2, 31 * drawsize, 31 * drawsize), New Rectangle(279, 709, 31, 31), Galaxies.GA(PCInfo.Galaxy).colours(0), Galaxies.GA(PCInfo.Galaxy).rotate, New Vector2(15.5, 15.5), SpriteEffects.None, 0)
             Case 70
                 'Static black/white rotated egg.
-                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(camera.X + 15, camera.Y + 15, 31 * drawsize, 31 * drawsize), New Rectangle(311, 709, 31, 31), Galaxies.GA(PCInfo.Galaxy).colours(0), Galaxies.GA(PCInfo.Galaxy).rotate, New Vector2(15.5, 15.5), SpriteEffects.None, 0)
+                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(camera.X + 31 * drawsize / 2, camera.Y + 31 * drawsize / 2, 31 * drawsize, 31 * drawsize), New Rectangle(311, 709, 31, 31), Galaxies.GA(PCInfo.Galaxy).colours(0), Galaxies.GA(PCInfo.Galaxy).rotate, New Vector2(15.5, 15.5), SpriteEffects.None, 0)
 
             Case 80
                 'Static black/white egg.
@@ -935,11 +934,13 @@ Public Class Galaxy_Map
 
         Next
         'Draw Wormholes
-        For i = 0 To Wrmholes.Length - 1
-            ' Entries are drawn at 20 units and exits at 10.
-            Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Wrmholes(i).Entry.X * zoom + (loc.X * zoom), Wrmholes(i).Entry.Y * zoom + (loc.Y * zoom), 20 * zoomg, 20 * zoomg), New Rectangle(1029, 423, 31, 31), Color.White)
-            Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Wrmholes(i).Exitpos.X * zoom + (loc.X * zoom), Wrmholes(i).Exitpos.Y * zoom + (loc.Y * zoom), 10 * zoomg, 10 * zoomg), New Rectangle(1029, 423, 31, 31), Color.White)
-        Next
+        If PCInfo.Galaxy = 0 Then
+            For i = 0 To Wrmholes.Length - 1
+                ' Entries are drawn at 20 units and exits at 10.
+                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Wrmholes(i).Entry.X * zoom + (loc.X * zoom), Wrmholes(i).Entry.Y * zoom + (loc.Y * zoom), 20 * zoomg, 20 * zoomg), New Rectangle(1029, 423, 31, 31), Color.White)
+                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Wrmholes(i).Exitpos.X * zoom + (loc.X * zoom), Wrmholes(i).Exitpos.Y * zoom + (loc.Y * zoom), 10 * zoomg, 10 * zoomg), New Rectangle(1029, 423, 31, 31), Color.White)
+            Next
+        End If
         'Draw some events
 
         For i = 0 To Cevents.Length - 1

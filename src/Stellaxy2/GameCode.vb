@@ -19,35 +19,35 @@ Public Class GameCode : Inherits BaseScreen
 
         ' Every open of this screen removes all existing unlock marker files. Only codes entered
         ' afterwards stay unlocked.
-        If System.IO.File.Exists(My.Application.Info.DirectoryPath & "Content\Save\Kurtjmac") Then
-            System.IO.File.Delete(My.Application.Info.DirectoryPath & "Content\Save\Kurtjmac")
+        If System.IO.File.Exists(My.Application.Info.DirectoryPath & "\Content\Save\Kurtjmac") Then
+            System.IO.File.Delete(My.Application.Info.DirectoryPath & "\Content\Save\Kurtjmac")
         End If
-        If System.IO.File.Exists(My.Application.Info.DirectoryPath & "Content\Save\ScottManley") Then
-            System.IO.File.Delete(My.Application.Info.DirectoryPath & "Content\Save\ScottManley")
+        If System.IO.File.Exists(My.Application.Info.DirectoryPath & "\Content\Save\ScottManley") Then
+            System.IO.File.Delete(My.Application.Info.DirectoryPath & "\Content\Save\ScottManley")
         End If
-        If System.IO.File.Exists(My.Application.Info.DirectoryPath & "Content\Save\Markiplier") Then
-            System.IO.File.Delete(My.Application.Info.DirectoryPath & "Content\Save\Markiplier")
+        If System.IO.File.Exists(My.Application.Info.DirectoryPath & "\Content\Save\Markiplier") Then
+            System.IO.File.Delete(My.Application.Info.DirectoryPath & "\Content\Save\Markiplier")
         End If
-        If System.IO.File.Exists(My.Application.Info.DirectoryPath & "Content\Save\GiantWaffle") Then
-            System.IO.File.Delete(My.Application.Info.DirectoryPath & "Content\Save\GiantWaffle")
+        If System.IO.File.Exists(My.Application.Info.DirectoryPath & "\Content\Save\GiantWaffle") Then
+            System.IO.File.Delete(My.Application.Info.DirectoryPath & "\Content\Save\GiantWaffle")
         End If
-        If System.IO.File.Exists(My.Application.Info.DirectoryPath & "Content\Save\Sevadus") Then
-            System.IO.File.Delete(My.Application.Info.DirectoryPath & "Content\Save\Sevadus")
+        If System.IO.File.Exists(My.Application.Info.DirectoryPath & "\Content\Save\Sevadus") Then
+            System.IO.File.Delete(My.Application.Info.DirectoryPath & "\Content\Save\Sevadus")
         End If
-        If System.IO.File.Exists(My.Application.Info.DirectoryPath & "Content\Save\Barnacules") Then
-            System.IO.File.Delete(My.Application.Info.DirectoryPath & "Content\Save\Barnacules")
+        If System.IO.File.Exists(My.Application.Info.DirectoryPath & "\Content\Save\Barnacules") Then
+            System.IO.File.Delete(My.Application.Info.DirectoryPath & "\Content\Save\Barnacules")
         End If
-        If System.IO.File.Exists(My.Application.Info.DirectoryPath & "Content\Save\MonotoneTim") Then
-            System.IO.File.Delete(My.Application.Info.DirectoryPath & "Content\Save\MonotoneTim")
+        If System.IO.File.Exists(My.Application.Info.DirectoryPath & "\Content\Save\MonotoneTim") Then
+            System.IO.File.Delete(My.Application.Info.DirectoryPath & "\Content\Save\MonotoneTim")
         End If
-        If System.IO.File.Exists(My.Application.Info.DirectoryPath & "Content\Save\NickPontmercy") Then
-            System.IO.File.Delete(My.Application.Info.DirectoryPath & "Content\Save\NickPontmercy")
+        If System.IO.File.Exists(My.Application.Info.DirectoryPath & "\Content\Save\NickPontmercy") Then
+            System.IO.File.Delete(My.Application.Info.DirectoryPath & "\Content\Save\NickPontmercy")
         End If
-        If System.IO.File.Exists(My.Application.Info.DirectoryPath & "Content\Save\Antvenom") Then
-            System.IO.File.Delete(My.Application.Info.DirectoryPath & "Content\Save\Antvenom")
+        If System.IO.File.Exists(My.Application.Info.DirectoryPath & "\Content\Save\Antvenom") Then
+            System.IO.File.Delete(My.Application.Info.DirectoryPath & "\Content\Save\Antvenom")
         End If
-        If System.IO.File.Exists(My.Application.Info.DirectoryPath & "Content\Save\GameDawg") Then
-            System.IO.File.Delete(My.Application.Info.DirectoryPath & "Content\Save\GameDawg")
+        If System.IO.File.Exists(My.Application.Info.DirectoryPath & "\Content\Save\GameDawg") Then
+            System.IO.File.Delete(My.Application.Info.DirectoryPath & "\Content\Save\GameDawg")
         End If
     End Sub
     Public Overrides Sub HandleInput()
@@ -122,34 +122,34 @@ Public Class GameCode : Inherits BaseScreen
                     ' File.Create returns an open stream; Dispose closes it at once so the handle
                     ' is not held. The file stays empty because its existence is the unlock, and
                     ' File.Create throws if the Save folder is missing.
-                    System.IO.File.Create(My.Application.Info.DirectoryPath & "Content\Save\Kurtjmac").Dispose()
+                    System.IO.File.Create(My.Application.Info.DirectoryPath & "\Content\Save\Kurtjmac").Dispose()
                 Case "SCOTTMANLEY"
                     messagea = "Special character Scott Manley unlocked! Fly Safe!"
-                    System.IO.File.Create(My.Application.Info.DirectoryPath & "Content\Save\ScottManley").Dispose()
+                    System.IO.File.Create(My.Application.Info.DirectoryPath & "\Content\Save\ScottManley").Dispose()
                 Case "MARKIPLIER"
                     messagea = "Special character Markiplier unlocked! Hello Everybody!"
-                    System.IO.File.Create(My.Application.Info.DirectoryPath & "Content\Save\Markiplier").Dispose()
+                    System.IO.File.Create(My.Application.Info.DirectoryPath & "\Content\Save\Markiplier").Dispose()
                 Case "GIANTWAFFLE"
                     messagea = "Special character GiantWaffle unlocked! My Dudes!"
-                    System.IO.File.Create(My.Application.Info.DirectoryPath & "Content\Save\GiantWaffle").Dispose()
+                    System.IO.File.Create(My.Application.Info.DirectoryPath & "\Content\Save\GiantWaffle").Dispose()
                 Case "SEVADUS"
                     messagea = "Special character Sevadus unlocked! F*ck Glen!"
-                    System.IO.File.Create(My.Application.Info.DirectoryPath & "Content\Save\Sevadus").Dispose()
+                    System.IO.File.Create(My.Application.Info.DirectoryPath & "\Content\Save\Sevadus").Dispose()
                 Case "BARNACULES"
                     messagea = "Special character Barnacules unlocked! aka Jerry!"
-                    System.IO.File.Create(My.Application.Info.DirectoryPath & "Content\Save\Barnacules").Dispose()
+                    System.IO.File.Create(My.Application.Info.DirectoryPath & "\Content\Save\Barnacules").Dispose()
                 Case "MONOTONETIM"
                     messagea = "Special character MonotoneTim unlocked! | |l || |_ "
-                    System.IO.File.Create(My.Application.Info.DirectoryPath & "Content\Save\MonotoneTim").Dispose()
+                    System.IO.File.Create(My.Application.Info.DirectoryPath & "\Content\Save\MonotoneTim").Dispose()
                 Case "NICKPONTMERCY"
                     messagea = "Special character Nick Pontmercy unlocked! Leviosaaaa!"
-                    System.IO.File.Create(My.Application.Info.DirectoryPath & "Content\Save\NickPontmercy").Dispose()
+                    System.IO.File.Create(My.Application.Info.DirectoryPath & "\Content\Save\NickPontmercy").Dispose()
                 Case "ANTVENOM"
                     messagea = "Special character Antvenom unlocked! Welcome back to another game!"
-                    System.IO.File.Create(My.Application.Info.DirectoryPath & "Content\Save\Antvenom").Dispose()
+                    System.IO.File.Create(My.Application.Info.DirectoryPath & "\Content\Save\Antvenom").Dispose()
                 Case "GAMEDAWG"
                     messagea = "Special character GameDawg unlocked! Hello everyone, Gamedawg here and welcome back!"
-                    System.IO.File.Create(My.Application.Info.DirectoryPath & "Content\Save\GameDawg").Dispose()
+                    System.IO.File.Create(My.Application.Info.DirectoryPath & "\Content\Save\GameDawg").Dispose()
                 Case Else
                     messagea = "Error, streamer name '" & streamname & "' is invalid"
             End Select

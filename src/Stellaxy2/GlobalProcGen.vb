@@ -13,8 +13,8 @@ Public Class GlobalProcGen
                 Dim PName As Random = new Random(PCInfo.Body)
                 Dim Lets As String = ""
                 For a As Integer = 0 To GName.Next(10,35)
-                    Lets += LettersC.SubString(GName.Next(0,LettersC.Length-1), 1)
-                    Lets += LettersV.SubString(PName.Next(0,LettersV.Length-1), 1)
+                    Lets += LettersC.SubString(GName.Next(0,LettersC.Length), 1)
+                    Lets += LettersV.SubString(PName.Next(0,LettersV.Length), 1)
                 Next
                 ' The loop runs at least 11 times, adding two letters each, so at least 22 letters
                 ' exist and a length of at most 15 always fits.

@@ -70,7 +70,7 @@ Public Class Inventory_Menu
             End If
         Else
             SpriteBatch.Draw(Textures.Null, New Rectangle(285 + Pos.X * 33, 130 + Pos.Y * 33, -50, 33), Color.Black * 0.6F)
-            SpriteBatch.Draw(Options, New Rectangle(3120 + Pos.X * 33, 130 + 2 + Pos.Y * 33, Options.Width, Options.Height), Color.White)
+            SpriteBatch.Draw(Options, New Rectangle(285 - 50 + 2 + Pos.X * 33, 130 + 2 + Pos.Y * 33, Options.Width, Options.Height), Color.White)
             If optsel = 0 Then
                 SpriteBatch.Draw(Textures.Null, New Rectangle(285 + Pos.X * 33, 130 + Pos.Y * 33, -50, 16), Color.Yellow * 0.2F)
             Else

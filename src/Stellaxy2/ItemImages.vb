@@ -284,7 +284,7 @@ Public Class ItemImages
                 Return New Rectangle(1247, 153, 29, 29)
 
             Case "Tesseract"
-                Return New Rectangle(1257, 183, 29, 29)
+                Return New Rectangle(1247, 183, 29, 29)
 
             Case "Species Detector"
                 Return New Rectangle(1187, 183, 29, 29)

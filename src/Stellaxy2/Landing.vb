@@ -86,7 +86,7 @@ Public Class Landing
         Next
         starfield = DrawLive.Retrieve()
 
-        starfieldPLLX = New Texture2D(Globals.Graphics.GraphicsDevice, 1280, 720)
+        starfieldPLLX = New Texture2D(Globals.Graphics.GraphicsDevice, 1280, 1220)
         DrawLive.Send(starfieldPLLX)
         DrawLive.Modify(Textures.Null, New Rectangle(0, 0, 1280, 1220), New Rectangle(0, 0, 1, 1), Color.Black)
         For i = 0 To 200
@@ -524,8 +524,8 @@ Public Class Landing
         If Vel.Y > 7000 Then Vel.Y = 7000
         If lif > 0 And Amn(0).Type <> -1 Then
             For i = 0 To Amn.Length - 1
-                ' Only types above 0 get AI; -1 marks an empty list.
-                If Amn(i).Type > 0 Then Amn(i).AI()
+                ' Only types 0 and above get AI; -1 marks an empty list.
+                If Amn(i).Type >= 0 Then Amn(i).AI()
             Next
         End If
 
@@ -632,7 +632,7 @@ Public Class Landing
 
         If lif > 0 And ScreenManager.Find("CityView") = False And Amn(0).Type <> -1 Then
             For i As Integer = 0 To Amn.Length - 1
-                If Amn(i).Type > 0 Then
+                If Amn(i).Type >= 0 Then
                     If Amn(i).cdcount <= 0 Then
                         Select Case Amn(i).Type
                             Case 0
@@ -691,9 +691,9 @@ Public Class Landing
                                 End If
 
                             Case 3
-                                If Amn(i).dntmov = True Then
+                                If Amn(i).dntmov = True And Amn(i).trnar = True Then
                                     Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Amn(i).pos.X - exx + (Rover.xhi / 2) - 5, Amn(i).pos.Y + Height - 2, 6, 5), New Rectangle(281, 169, 6, 5), Amn(i).colour) 'SleepingSlow
-                                ElseIf Amn(i).trnar = True And Amn(i).dntmov = True Then
+                                ElseIf Amn(i).trnar = False And Amn(i).dntmov = True Then
                                     Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Amn(i).pos.X - exx + (Rover.xhi / 2) - 5, Amn(i).pos.Y + Height - 2, 6, 5), New Rectangle(281, 169, 6, 5), Amn(i).colour, 0, New Vector2(0, 0), SpriteEffects.FlipHorizontally, 0)
                                 ElseIf Amn(i).trnar = True Then
                                     If amnamin < 15 Then

@@ -137,6 +137,7 @@ Partial Public Class LoreBook
         Next
     End Sub
     Public Overrides Sub HandleInput()
+        Dim lineChosen As Boolean = False
         'All
         If Input.KeyPressed(Keys.Escape) Or Input.KeyPressed(Keys.L) Then
             Select Case menu
@@ -160,6 +161,8 @@ Partial Public Class LoreBook
                     idleanim = 0
                     talkingsides = New Point(0, 0)
                     talkalien = 0
+                    GUI.IncomingCall = False
+                    CommsNotif.Dialogue = ""
                     'End Reset
                 Case 11
                     ScreenManager.ResumeAll()
@@ -406,6 +409,7 @@ Partial Public Class LoreBook
                         End If
                         If Input.KeyPressed(Keys.Enter) Then
                             Comsc = 4
+                            lineChosen = True
                             talkingsides = New Point(1, 0)
                             Select Case ComDiOp
                                 Case 0
@@ -623,8 +627,11 @@ Partial Public Class LoreBook
                     End Select
                 Case 6
                     ' This runs after the Comsc-specific Enter handling above in the same update,
-                    ' so any Enter on the communicator leaves ComCD at 1.
-                    ComCD = 1
+                    ' so an Enter on the communicator leaves ComCD at 1, unless it has just chosen
+                    ' a line to say.
+                    If Not lineChosen Then
+                        ComCD = 1
+                    End If
                 Case 10
                     ' Each quest advances only from its exact current stage, so pressing Enter
                     ' again does nothing more. The alien index differs from the slot; for example,

@@ -116,6 +116,7 @@ Public Class MPS2
             End If
         Next
         For i = 0 To numchunk
+            If Chunks(i) IsNot Nothing AndAlso Chunks(i).Img IsNot Nothing Then Chunks(i).Img.Dispose()
             Chunks(i) = New TexChunk
             Chunks(i).Img = New Texture2D(Globals.Graphics.GraphicsDevice, 128, 1020)
             ' Chunk 0 starts one width off-screen at -128 and chunk 10 starts at 1152.
@@ -139,6 +140,7 @@ Public Class MPS2
             End If
             Chunks(i).DrawT()
         Next
+        hasocean = False
         If PCInfo.StarName = "Sun" Then
             If CB_SunSS(PCInfo.Body).hasocean = True Then hasocean = True
             oceanH = CB_SunSS(PCInfo.Body).oceanH
@@ -371,18 +373,18 @@ Public Class MPS2
                         Else
                             currch = CurrChunk + 1
                         End If
-                        If Chunks(currch).Terr(630 + i - Chunks(CurrChunk).Pos.X - 127) + Chunks(currch).Offset > highestpoint Then
-                            highestpoint = Chunks(currch).Terr(630 + i - Chunks(CurrChunk).Pos.X - 127) + Chunks(currch).Offset
+                        If Chunks(currch).Terr(630 + i - Chunks(CurrChunk).Pos.X - 128) + Chunks(currch).Offset > highestpoint Then
+                            highestpoint = Chunks(currch).Terr(630 + i - Chunks(CurrChunk).Pos.X - 128) + Chunks(currch).Offset
 
                         End If
-                        If Chunks(currch).Terr(630 + i - Chunks(CurrChunk).Pos.X - 127) + Chunks(currch).Offset < lowestpoint Then
-                            lowestpoint = Chunks(currch).Terr(630 + i - Chunks(CurrChunk).Pos.X - 127) + Chunks(currch).Offset
+                        If Chunks(currch).Terr(630 + i - Chunks(CurrChunk).Pos.X - 128) + Chunks(currch).Offset < lowestpoint Then
+                            lowestpoint = Chunks(currch).Terr(630 + i - Chunks(CurrChunk).Pos.X - 128) + Chunks(currch).Offset
 
                         End If
                         If i = 0 Then
-                            posesC.X = Chunks(currch).Terr(630 + i - Chunks(CurrChunk).Pos.X - 127) + Chunks(currch).Offset
+                            posesC.X = Chunks(currch).Terr(630 + i - Chunks(CurrChunk).Pos.X - 128) + Chunks(currch).Offset
                         End If
-                        If i = 20 Then posesC.Y = Chunks(currch).Terr(630 + i - Chunks(CurrChunk).Pos.X - 127) + Chunks(currch).Offset
+                        If i = 20 Then posesC.Y = Chunks(currch).Terr(630 + i - Chunks(CurrChunk).Pos.X - 128) + Chunks(currch).Offset
                     Else
                         If Chunks(CurrChunk).Terr(630 + i - Chunks(CurrChunk).Pos.X) + Chunks(CurrChunk).Offset > highestpoint Then
                             highestpoint = Chunks(CurrChunk).Terr(630 + i - Chunks(CurrChunk).Pos.X) + Chunks(CurrChunk).Offset
@@ -630,12 +632,12 @@ Public Class MPS2
                             Else
                                 currch = CurrChunk + 1
                             End If
-                            If Chunks(currch).Terr(630 + i - Chunks(CurrChunk).Pos.X - 127) + Chunks(currch).Offset > highestpoint Then
-                                highestpoint = Chunks(currch).Terr(630 + i - Chunks(CurrChunk).Pos.X - 127) + Chunks(currch).Offset
+                            If Chunks(currch).Terr(630 + i - Chunks(CurrChunk).Pos.X - 128) + Chunks(currch).Offset > highestpoint Then
+                                highestpoint = Chunks(currch).Terr(630 + i - Chunks(CurrChunk).Pos.X - 128) + Chunks(currch).Offset
 
                             End If
-                            If Chunks(currch).Terr(630 + i - Chunks(CurrChunk).Pos.X - 127) + Chunks(currch).Offset < lowestpoint Then
-                                lowestpoint = Chunks(currch).Terr(630 + i - Chunks(CurrChunk).Pos.X - 127) + Chunks(currch).Offset
+                            If Chunks(currch).Terr(630 + i - Chunks(CurrChunk).Pos.X - 128) + Chunks(currch).Offset < lowestpoint Then
+                                lowestpoint = Chunks(currch).Terr(630 + i - Chunks(CurrChunk).Pos.X - 128) + Chunks(currch).Offset
 
                             End If
                         Else

@@ -41,6 +41,10 @@ Namespace Stellaxy2
         ''' at 642 + Offset.
         ''' </summary>
         Dim Offset As Integer = 0
+        ''' <summary>
+        ''' Unrounded scroll, so sub-pixel steps add up. Offset is this value rounded.
+        ''' </summary>
+        Dim OffsetExact As Single = 0
 
         Dim shield As Boolean = True
         Dim shotpart(50) As Shotparts
@@ -182,7 +186,8 @@ Namespace Stellaxy2
                 ' survive from tick to tick.
                 If alive >= 0 Then alive = 0
                 ' The ship stays put on screen, and everything else shifts by -vel.X instead.
-                Offset -= vel.X
+                OffsetExact -= vel.X
+                Offset = OffsetExact
 
                 For x = 0 To Drones.Length - 1
                     If Drones(x).Dead = False Then
@@ -228,7 +233,7 @@ Namespace Stellaxy2
                     For y = 0 To Drones.Length - 1
 
                         'Collisions with Drones
-                        If Bullets(x).Pos.X - 1 < Drones(y).Pos.X + 12 And Bullets(x).Pos.X + 4 > Drones(y).Pos.X - 12 And
+                        If Drones(y).Dead = False And Bullets(x).Pos.X - 1 < Drones(y).Pos.X + 12 And Bullets(x).Pos.X + 4 > Drones(y).Pos.X - 12 And
                                 Bullets(x).Pos.Y - 1 < Drones(y).Pos.Y + 14 And Bullets(x).Pos.Y + 4 > Drones(y).Pos.Y - 9 Then
                             Drones(y).HP -= PlayerSettings.Damage
                             Bullets.RemoveAt(x)

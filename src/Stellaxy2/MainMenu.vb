@@ -61,7 +61,7 @@ Public Class MainMenu
     End Sub
 
     Public Overrides Sub HandleInput()
-        If Input.KeyPressed(Keys.Up) Or Input.KeyPressed(Keys.W) And slide >= 0 Then
+        If (Input.KeyPressed(Keys.Up) Or Input.KeyPressed(Keys.W)) And slide >= 0 Then
             MenuSelect -= 1
             If MenuSelect < 0 Then MenuSelect = Entries.Count - 1
             ' Skips disabled entries with wrap-around; this ends because entries 0, 2, 3 and 4 are
@@ -72,7 +72,7 @@ Public Class MainMenu
             Loop
             MenuBeep.Play(PlayerSettings.Sounds / 100, 0, 0)
         End If
-        If Input.KeyPressed(Keys.Down) Or Input.KeyPressed(Keys.S) And slide >= 0 Then
+        If (Input.KeyPressed(Keys.Down) Or Input.KeyPressed(Keys.S)) And slide >= 0 Then
             MenuSelect += 1
             If MenuSelect > Entries.Count - 1 Then MenuSelect = 0
             Do While Entries(MenuSelect).Enabled = False

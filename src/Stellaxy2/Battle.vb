@@ -69,6 +69,7 @@ Public Class Battle : Inherits BaseScreen
         Next
         ' For example, difficulty 2 gives 150 HP.
         MS_HP = 50 + PlayerSettings.Difficulty * 50
+        Bullet.roundlim = 100
         survivors = enemies.Length
         pos = New Vector2(640, 680)
 

@@ -28,7 +28,10 @@ Public Class Bullet
     Public rot As Single
     Public Inuse As Boolean = False
     Public Owner As Integer = 1
-    Dim roundlim As Integer = 100
+    ''' <summary>
+    ''' One threshold for every bullet of the battle; Battle's New sets it back to 100.
+    ''' </summary>
+    Public Shared roundlim As Integer = 100
     ''' <summary>
     ''' Moves one step per call and frees the bullet once it leaves the 0 to 1280 by 0 to 720 area.
     ''' Y is subtracted, so a positive vel.Y moves the bullet up the screen.
@@ -36,7 +39,7 @@ Public Class Bullet
     Sub Phys()
         loc.X += vel.X
         loc.Y -= vel.Y
-        rot = Math.Atan2(loc.Y, loc.X)
+        rot = Math.Atan2(vel.X, vel.Y)
         If loc.X < 0 Or loc.X > 1280 Or loc.Y < 0 Or loc.Y > 720 Then
             Inuse = False
 
@@ -513,8 +516,8 @@ Public Class SolarBody
         End If
     End Sub
     ''' <summary>
-    ''' Only non-fixed bodies move here, and only while their previous StartPOS lies left of Parent.
-    ''' There they advance four steps per call.
+    ''' Only non-fixed bodies move here. While their previous StartPOS lies left of Parent they
+    ''' advance four steps per call, elsewhere one.
     ''' </summary>
     Sub LOGIC_SCRN()
         If destroyed = True Then
@@ -532,6 +535,8 @@ Public Class SolarBody
                     orbit += Speed / Screensot.scale
                     orbit += Speed / Screensot.scale
                     orbit += Speed / Screensot.scale
+                    orbit += Speed / Screensot.scale
+                Else
                     orbit += Speed / Screensot.scale
                 End If
             End If

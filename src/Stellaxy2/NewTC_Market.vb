@@ -118,9 +118,9 @@ Public Class NewTC_Market
             Next
         End If
 
-        ' Backing out is only accepted once Y has dropped below 437, the last step into the
-        ' doorway. Negating keeps the door number for the draw.
-        If (Input.KeyPressed(Keys.S) Or Input.KeyPressed(Keys.Down)) And player.Y < 437 Then entering *= -1
+        ' Backing out is accepted at any point of the walk-in. Negating keeps the door number for
+        ' the draw.
+        If (Input.KeyPressed(Keys.S) Or Input.KeyPressed(Keys.Down)) And entering > 0 Then entering *= -1
         If Not (Input.KeyDown(Keys.A) Or Input.KeyDown(Keys.Left)) And Not (Input.KeyDown(Keys.D) Or Input.KeyDown(Keys.Right)) Then walking = 0
     End Sub
     Public Overrides Sub Update()
@@ -265,19 +265,19 @@ Public Class NewTC_Market
                     ' The ranges overlap at their edges, and VB takes the first matching Case. For
                     ' example, 10 draws the first frame. Above 60 the last frame holds.
                     Case 0 To 10
-                        .Draw(Textures.SS, New Rectangle(60 + (Math.Abs(entering - 1) * 200) - Scroll, 360, 150, 160), New Rectangle(134, 1105, 15, 16), Color.White)
+                        .Draw(Textures.SS, New Rectangle(60 + ((Math.Abs(entering) - 1) * 200) - Scroll, 360, 150, 160), New Rectangle(134, 1105, 15, 16), Color.White)
                     Case 10 To 20
-                        .Draw(Textures.SS, New Rectangle(60 + (Math.Abs(entering - 1) * 200) - Scroll, 360, 150, 160), New Rectangle(150, 1105, 15, 16), Color.White)
+                        .Draw(Textures.SS, New Rectangle(60 + ((Math.Abs(entering) - 1) * 200) - Scroll, 360, 150, 160), New Rectangle(150, 1105, 15, 16), Color.White)
                     Case 20 To 30
-                        .Draw(Textures.SS, New Rectangle(60 + (Math.Abs(entering - 1) * 200) - Scroll, 360, 150, 160), New Rectangle(166, 1105, 15, 16), Color.White)
+                        .Draw(Textures.SS, New Rectangle(60 + ((Math.Abs(entering) - 1) * 200) - Scroll, 360, 150, 160), New Rectangle(166, 1105, 15, 16), Color.White)
                     Case 30 To 40
-                        .Draw(Textures.SS, New Rectangle(60 + (Math.Abs(entering - 1) * 200) - Scroll, 360, 150, 160), New Rectangle(182, 1105, 15, 16), Color.White)
+                        .Draw(Textures.SS, New Rectangle(60 + ((Math.Abs(entering) - 1) * 200) - Scroll, 360, 150, 160), New Rectangle(182, 1105, 15, 16), Color.White)
                     Case 40 To 50
-                        .Draw(Textures.SS, New Rectangle(60 + (Math.Abs(entering - 1) * 200) - Scroll, 360, 150, 160), New Rectangle(198, 1105, 15, 16), Color.White)
+                        .Draw(Textures.SS, New Rectangle(60 + ((Math.Abs(entering) - 1) * 200) - Scroll, 360, 150, 160), New Rectangle(198, 1105, 15, 16), Color.White)
                     Case 50 To 60
-                        .Draw(Textures.SS, New Rectangle(60 + (Math.Abs(entering - 1) * 200) - Scroll, 360, 150, 160), New Rectangle(214, 1105, 15, 16), Color.White)
+                        .Draw(Textures.SS, New Rectangle(60 + ((Math.Abs(entering) - 1) * 200) - Scroll, 360, 150, 160), New Rectangle(214, 1105, 15, 16), Color.White)
                     Case Else
-                        .Draw(Textures.SS, New Rectangle(60 + (Math.Abs(entering - 1) * 200) - Scroll, 360, 150, 160), New Rectangle(230, 1105, 15, 16), Color.White)
+                        .Draw(Textures.SS, New Rectangle(60 + ((Math.Abs(entering) - 1) * 200) - Scroll, 360, 150, 160), New Rectangle(230, 1105, 15, 16), Color.White)
                 End Select
             End If
             .Draw(Textures.SS, New Rectangle(61 - Scroll, 297 - gap, 148, 60), New Rectangle(118, 1186, 37, 15), Color.White)

@@ -95,7 +95,7 @@ Public Class NewTC_Shop
                 walking = 0
             End If
 
-            If Input.KeyDown(Keys.S) Or Input.KeyDown(Keys.Down) Then
+            If Input.KeyPressed(Keys.S) Or Input.KeyPressed(Keys.Down) Then
                 If PlayerSettings.InInv("Quick-Sell Card") Then
                     For x As Integer = 0 To Moneys.Length - 1
                         Moneys(x) = New UP_Bubble()
@@ -104,8 +104,8 @@ Public Class NewTC_Shop
                     Sounds.SellBuy.Play(PlayerSettings.Sounds / 100, 0.0F, 0.0F)
                     For i = 0 To DataBase.OresINDEX.Length - 1
                         ' Each ore count is multiplied by its sale value, so 3 ores worth 10 each
-                        ' add 30. The counts are then zeroed, so while the key is held, later
-                        ' frames add nothing but still replay the sound and coins.
+                        ' add 30. The counts are then zeroed, so the sale runs once per key
+                        ' press.
                         PlayerSettings.Moneys += PlayerSettings.Ores(i) * DataBase.OresINDEX(i).SValue
                         PlayerSettings.Ores(i) = 0
                     Next

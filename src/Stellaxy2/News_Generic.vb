@@ -4,7 +4,7 @@ Public Class News_Generic
         ' Each value from RNG.Free maps to one fixed headline. Any value without a case, including
         ' anything outside 0 to 17, returns the last headline. Adding a headline means adding a
         ' case and widening the range passed to RNG.Free so the new value can occur.
-        Select Case RNG.Free(0, 15)
+        Select Case RNG.Free(0, 18)
             Case 0
                 Return "Top Scientists are questioning how we should handle our relationships with these new Extra Terrestrial Species."
             Case 1

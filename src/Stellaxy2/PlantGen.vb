@@ -250,9 +250,9 @@ Public Class PlantGen
                                                                                               PlantGen.leaf)
                 Next
             End If
-            ' Drawn after the branch step, so the trunk row stays at the start point, and part
-            ' keeps that point for the branches.
-            If T = 0 Then DrawLive.Modify(Textures.SS, New Rectangle(Lastpart.X, Lastpart.Y, Branchwidth, 1), New Rectangle(422, 424, 7, 7), Wood)
+            ' Drawn after the branch step, so the trunk row sits on the bottom row, just above the
+            ' start point, and part keeps that point for the branches.
+            If T = 0 Then DrawLive.Modify(Textures.SS, New Rectangle(Lastpart.X, Lastpart.Y - 1, Branchwidth, 1), New Rectangle(422, 424, 7, 7), Wood)
             If T = 0 Then part = Lastpart
 
         Next
@@ -326,7 +326,7 @@ Public Class PlantGen
                 Next
 
             End If
-            If T = 0 Then DrawLive.Modify(Textures.SS, New Rectangle(Lastpart.X, Lastpart.Y, Branchwidth, 1), New Rectangle(422, 424, 7, 7), Wood)
+            If T = 0 Then DrawLive.Modify(Textures.SS, New Rectangle(Lastpart.X, Lastpart.Y - 1, Branchwidth, 1), New Rectangle(422, 424, 7, 7), Wood)
 
             If T = 0 Then part = Lastpart
 
@@ -739,8 +739,8 @@ Public Class PlantGen
         Return Texture
     End Function
     ''' <summary>
-    ''' Every pass of this loop draws at the start point, so the stem is one Branchwidth-wide row at
-    ''' Y = 200. The cap rows go on rows 199 and 198, just above it.
+    ''' Each pass of this loop draws one row higher, so the stem climbs from a Branchwidth-wide base
+    ''' row at Y = 199. The cap rows go on the two rows just above the stem's top.
     ''' </summary>
     Public Shared Function bigShroom(Optional seed As Integer = 0)
         If seed = 0 Then seed = RNG.Free(-100000000, 100000000)
@@ -764,18 +764,18 @@ Public Class PlantGen
 
             Dim Lastpart As Point
             If T = 0 Then
-                Lastpart = New Point(texture.Width / 2, texture.Height)
+                Lastpart = New Point(texture.Width / 2, texture.Height - 1)
             End If
 
             If T > 0 Then
-                Lastpart = New Point(part.X, part.Y)
+                Lastpart = New Point(part.X, part.Y - 1)
 
             End If
 
             If T = 0 Then DrawLive.Modify(Textures.SS, New Rectangle(Lastpart.X, Lastpart.Y, Branchwidth, 1), New Rectangle(422, 424, 7, 7), Wood)
             If T > 0 Then DrawLive.Modify(Textures.SS, New Rectangle(Lastpart.X, Lastpart.Y, 1, 1), New Rectangle(422, 424, 7, 7), Wood)
 
-            If T = 0 Then part = Lastpart
+            part = Lastpart
 
         Next
 

@@ -197,7 +197,7 @@ Public Class PlayerSettings
     ''' </summary>
     Public Shared Function InInv(ByVal name As String) As Boolean
         Dim v As Boolean = False
-        For i As Integer = 0 To Inventory.Length - 2
+        For i As Integer = 0 To Inventory.Length - 1
             If Inventory(i).Name = name Then
                 v = True
                 Exit For
@@ -241,7 +241,7 @@ Public Class PlayerSettings
         'WEAPONS
         Weapon = 0
         'SKINSSSSSSS
-        Skins = "11000000000000001100000000000000110000000000000011000000000000001100000000000000110000000000000011000000000000000"
+        Skins = "11000000000000001100000000000000110000000000000011000000000000001100000000000000110000000000000000000000000000000"
         ShipType = 0
         SkinNum = 0
         ShipCol = Color.White
@@ -303,6 +303,7 @@ Public Class PlayerSettings
         Hints = True
         FactionCoords = New Vector2(0, 0)
         MechLevel = 0
+        MechDamage = 1
         DungeonLevel = 0
         ' All 101 base slots are rebuilt with Location -1 in every component and empty storage.
         For i As Integer = 0 To Bases.Length - 1

@@ -61,16 +61,16 @@ Public Class Pluxars
                 ' Example: sizes 2 and 3 at distance 4 give 6.674*6/8 ≈ 5.0. A distance of 0 gives
                 ' infinity, which is handled below.
                 Dim Total As Double = (6.674 * (Atoms.Bodies(I).Size * Size)) / Math.Pow(xaxis, 1.5)
-                Dim newxee As Double
-                Dim newyee As Double
+                Dim newxee As Double = 0
+                Dim newyee As Double = 0
 
                 '#3 obtain ratio of distances
                 If yaxy / xaxu < 1 Then
-                    newyee = (Total * yaxy) / xaxu
-                    newxee = Total - newyee
-                ElseIf yaxy / xaxu > 1 Then
-                    newxee = Total / (yaxy / xaxu)
+                    newxee = (Total * yaxy) / xaxu
                     newyee = Total - newxee
+                ElseIf yaxy / xaxu > 1 Then
+                    newyee = Total / (yaxy / xaxu)
+                    newxee = Total - newyee
                 End If
 
                 If LouX > Atoms.Bodies(I).LouX Then HVEL -= newxee Else HVEL += newxee
@@ -84,10 +84,10 @@ Public Class Pluxars
 
         '#5 update the moving bodies location
         If LouX < 0 Then LouX = 1 : HVEL = 1
-        ' Right and bottom walls use the fixed coordinates 1279 and 699, whatever GameSize is.
-        If LouX > GameSize.X - 20 Then LouX = 1279 : HVEL = -2
+        ' Right and bottom walls reset the body to GameSize minus 20 on that axis.
+        If LouX > GameSize.X - 20 Then LouX = GameSize.X - 20 : HVEL = -2
         If Louy < 0 Then Louy = 1 : VVEL = 1
-        If Louy > GameSize.Y - 20 Then Louy = 699 : VVEL = -2
+        If Louy > GameSize.Y - 20 Then Louy = GameSize.Y - 20 : VVEL = -2
         Location.X = CInt(LouX)
         Location.Y = CInt(Louy)
     End Sub

@@ -169,6 +169,8 @@ Public Class Pregen : Inherits BaseScreen
     Public Sub terrainlayeredfix()
         freedraw = Globals.Graphics
 
+        If Chunk IsNot Nothing Then Chunk.Dispose()
+        If livedraw IsNot Nothing Then livedraw.Dispose()
         Chunk = New RenderTarget2D(freedraw.GraphicsDevice, 1280, 720)
         ' Gen has to run first: it sets sl and refills Terrain, and both are read below. Ocean
         ' height always comes from CB_SunSS(3), whatever PCInfo.Body is.
@@ -228,6 +230,7 @@ Public Class Pregen : Inherits BaseScreen
             End If
         Next
         livedraw.End()
+        freedraw.GraphicsDevice.SetRenderTarget(Nothing)
 
     End Sub
 

@@ -67,7 +67,7 @@ Public Class RC_Main : Inherits BaseScreen
             End If
         End If
         ' Flipping the sign turns entering into backing out of the same door.
-        If (Input.KeyPressed(Keys.S) Or Input.KeyPressed(Keys.Down)) And player.Y < 437 Then entering *= -1
+        If (Input.KeyPressed(Keys.S) Or Input.KeyPressed(Keys.Down)) And entering > 0 Then entering *= -1
 
         ' walking is -1 only while a direction key is down. Draw uses it to choose between walk
         ' frames and the standing frame.
@@ -110,14 +110,14 @@ Public Class RC_Main : Inherits BaseScreen
                         Select Case entering
                             Case 1
                                 ScreenManager.AddScreen(New TC_Upgrade())
-                                ScreenManager.UnloadScreen("TC_Main")
+                                ScreenManager.UnloadScreen("RC_Main")
                             Case 2
                                 ScreenManager.AddScreen(New TC_Store)
-                                ScreenManager.UnloadScreen("TC_Main")
+                                ScreenManager.UnloadScreen("RC_Main")
                             Case 3
                             Case 4
                                 ScreenManager.AddScreen(New TC_Repair)
-                                ScreenManager.UnloadScreen("TC_Main")
+                                ScreenManager.UnloadScreen("RC_Main")
                             ' Only the exit door resets the shared state, so the street starts
                             ' fresh the next time. The other doors keep the player's position.
                             Case 5
@@ -127,7 +127,7 @@ Public Class RC_Main : Inherits BaseScreen
                                 amination = 0
                                 player = New Rectangle(0, 440, 44, 116)
                                 ScreenManager.AddScreen(New Exitin)
-                                ScreenManager.UnloadScreen("TC_Main")
+                                ScreenManager.UnloadScreen("RC_Main")
                         End Select
                     End If
                 End If

@@ -20,7 +20,7 @@ Public Class Racer
             Case 1
                 If Pos.Y > 0 Then Pos.Y -= 1
             Case 2
-                If Pos.X < 720 Then Pos.Y += 1
+                If Pos.Y < 720 Then Pos.Y += 1
         End Select
 
         cdtimer -= 1

@@ -95,7 +95,6 @@ Public Class Racing
         offsetRAW = New Point(0, 0)
 
         For i As Integer = 0 To DataBase.CB_StarModule(0).satts - 1
-            Planyets(i) = New Texture2D(Globals.Graphics.GraphicsDevice, 31, 31)
             Planyets(i) = DataBase.Photigropho(i)
         Next
 
@@ -142,7 +141,7 @@ Public Class Racing
             GEN_SolarSystem.ProceduralGen2(PCInfo.StarNo)
         End If
 
-        If freeze = False Then
+        If freeze = False And cooldown <= 0 Then
             ' Each held key adds 1 to velocity and burns fuel on every HandleInput call. Opposite
             ' keys cancel out but both still burn fuel.
             If Input.KeyDown(Keys.Up) Or Input.KeyDown(Keys.W) Then
@@ -237,6 +236,11 @@ Public Class Racing
             offset.Y += vvel
             offset.X -= hvel
 
+            ' Shifting the opponent by the player's motion keeps it fixed in the world while the
+            ' view scrolls.
+            Versus.X -= hvel
+            Versus.Y += vvel
+
             ' Drag of 0.5 per step. Velocity only ever changes in multiples of 0.5, so it settles
             ' at exactly zero.
             If vvel > 0 Then
@@ -251,11 +255,6 @@ Public Class Racing
 
                 hvel += 0.5
             End If
-
-            ' Shifting the opponent by the player's motion keeps it fixed in the world while the
-            ' view scrolls.
-            Versus.X -= hvel
-            Versus.Y += vvel
 
             Versus.X += VersusVel.X
             Versus.Y += VersusVel.Y
@@ -371,7 +370,7 @@ Public Class Racing
             End If
         ElseIf Math.Abs(offset.Y) > 49800 Then
             If offset.Y > 0 Then
-                vvel -= 5
+                vvel -= 10
             Else : vvel -= -10
 
             End If
@@ -397,7 +396,7 @@ Public Class Racing
 
         Globals.SpriteBatch.Draw(starfield, New Rectangle(0, 0, 1280, 720), Color.White)
 
-        For i As Integer = 1 To Dust.Length - 1
+        For i As Integer = 0 To Dust.Length - 1
             Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(Dust(i).Pos.X, Dust(i).Pos.Y, 1, 1), Color.Silver)
         Next
         ' The star is drawn 50 * scale px square around offset. With scale 30, that is 1500 px
@@ -547,7 +546,7 @@ Public Class Racing
 
         ' The sprite turns with its velocity, so it resets to angle 0 when the opponent is
         ' stopped.
-        Dim rotaz As Single = Math.Atan2(VersusVel.X, VersusVel.Y)
+        Dim rotaz As Single = Math.Atan2(VersusVel.X, -VersusVel.Y)
 
         Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Versus.X, Versus.Y, 40, 62), New Rectangle(511, 1, 20, 31), Color.White, rotaz, New Vector2(10, 15.5), SpriteEffects.None, 0)
 

@@ -88,6 +88,7 @@ Public Class Rover_Menu : Inherits BaseScreen
                         ' was built.
                         If Landing.released And Math.Abs(Rover.xhi + 14) < 40 Then
                             Rover.Battlow.Stop()
+                            Rover.mine.Stop()
                             Landing.released = False
                             ' The probe shifts by half the rover offset before xhi is cleared, so
                             ' xhi = 20 moves exx by 10. Clearing xhi first would lose the offset.

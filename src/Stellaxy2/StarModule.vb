@@ -135,7 +135,6 @@ Public Class StarModule
         offsetRAW = New Point(0, 0)
 
         For h = 0 To DataBase.CB_StarModule(0).satts - 1
-            Planyets(h) = New Texture2D(Globals.Graphics.GraphicsDevice, 31, 31)
             Planyets(h) = DataBase.Photigropho(h)
         Next
 
@@ -188,6 +187,10 @@ Public Class StarModule
             Dust(h).Pos = New Vector2(RNG.Free(0, 1280), RNG.Free(0, 720))
         Next
 
+        If Thrust IsNot Nothing Then
+            Thrust.Stop()
+            Thrust.Dispose()
+        End If
         Thrust = Sounds.Thrust.CreateInstance
         Thrust.IsLooped = True
         ' PlayerSettings.Sounds is a 0-100 percentage, and SoundEffectInstance.Volume takes 0-1.
@@ -626,7 +629,7 @@ Public Class StarModule
                     If h <> 0 Then
 
                         If DataBase.CB_StarModule(h).Life > 0 Then
-                            If Stars.Locations(h).QQ Then
+                            If Stars.Locations(PCInfo.StarNo).QQ Then
 
                                 DataBase.CB_StarModule(h).Qst = True
                             End If
@@ -777,7 +780,7 @@ Public Class StarModule
         ' PointClamp keeps pixel-art tiles sharp when scaled up.
         SpriteBatch.Begin(SpriteSortMode.Immediate, BlendState.AlphaBlend, SamplerState.PointClamp, DepthStencilState.Default, RasterizerState.CullNone)
         SpriteBatch.Draw(starfield, New Rectangle(0, 0, 1280, 720), Color.White)
-        For h = 1 To Dust.Length - 1
+        For h = 0 To Dust.Length - 1
             SpriteBatch.Draw(Textures.Null, New Rectangle(Dust(h).Pos.X, Dust(h).Pos.Y, 1, 1), Color.Silver)
         Next
         Dim value, value2 As Integer
@@ -896,7 +899,7 @@ Public Class StarModule
                             Case ("Ale")
                                 SpriteBatch.Draw(Textures.SS, New Rectangle(DataBase.CB_StarModule(h).Drawpt.X, DataBase.CB_StarModule(h).Drawpt.Y, DataBase.CB_StarModule(h).DrawSz.X, DataBase.CB_StarModule(h).DrawSz.Y), New Rectangle(1, 619, 31, 31), Color.White, DataBase.CB_StarModule(h).Rotation, New Vector2(31 / 2, 31 / 2), SpriteEffects.None, 0)
                             Case Else
-                                SpriteBatch.Draw(Textures.SS, New Rectangle(DataBase.CB_StarModule(h).Drawpt.X, DataBase.CB_StarModule(h).Drawpt.Y, DataBase.CB_StarModule(h).DrawSz.X, DataBase.CB_StarModule(h).DrawSz.Y), New Rectangle(3, 8, 21, 18), DataBase.CB_StarModule(h).Colour, DataBase.CB_StarModule(h).Rotation, New Vector2(10, 12), SpriteEffects.None, 0)
+                                SpriteBatch.Draw(Textures.SS, New Rectangle(DataBase.CB_StarModule(h).Drawpt.X, DataBase.CB_StarModule(h).Drawpt.Y, DataBase.CB_StarModule(h).DrawSz.X, DataBase.CB_StarModule(h).DrawSz.Y), New Rectangle(3, 8, 21, 18), DataBase.CB_StarModule(h).Colour, DataBase.CB_StarModule(h).Rotation, New Vector2(10.5, 9), SpriteEffects.None, 0)
                         End Select
 
                     Else

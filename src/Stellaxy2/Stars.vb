@@ -433,7 +433,8 @@ Public Class Stars
                 End If
             End If
             Dim B As Integer = Rnd.Next(0, 5)
-            Locations(I).Name = NameP.Create(I * galaxy + PCInfo.Seed, Rnd.Next(1, 2))
+            ' Galaxy 0 takes the name seed of LoadDefaults, I + Seed; galaxy g keeps g * I + Seed.
+            Locations(I).Name = NameP.Create(Math.Max(galaxy, 1) * I + PCInfo.Seed, Rnd.Next(1, 2))
             If Locations(I).Name.Count < 5 Then
                 For J = 0 To B
                     Locations(I).Name &= Rnd.Next(0, 9).ToString

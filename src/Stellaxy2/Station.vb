@@ -55,6 +55,10 @@ Public Class Station
     ''' </summary>
     Dim cscd As Integer = 50
     Dim TalkCD As Integer = 0
+    Public Shared Sub ReleaseDialogue()
+        Diogue.Dispose()
+        Transaltion.Dispose()
+    End Sub
     Public Overrides Sub HandleInput()
         ' While a TradeView screen exists, all keys are left to it. Enter is handled here again
         ' once it closes, which takes state 5 back to the main menu.
@@ -69,7 +73,6 @@ Public Class Station
                         DiologueTree = 2
                         menumax = 3
                         talkstate = RNG.Free(0, 1)
-                        MenuDraw = LanguageGen.DrawLang("Ask about species                                                                                             Ask for quest                                                                 Ask to trade                                                                  Nevermind", 0, Color.White)
                         MenuDraw = LanguageGen.DrawLang("Ask about species", 0, Color.White)
                         MenuDraw2 = LanguageGen.DrawLang("Ask for quest", 0, Color.White)
                         MenuDraw3 = LanguageGen.DrawLang("Ask to trade", 0, Color.White)
@@ -81,15 +84,18 @@ Public Class Station
                             Case 0
                                 DiologueTree = 3
                                 talkstate = RNG.Free(2, 3)
+                                ReleaseDialogue()
                                 Diogue = LanguageGen.DrawLang(LanguageGen.LangProcedural(Dialogue.GrabText(DataBase.Aliens(Species).Name, 7, Species), Species), Species, Color.White)
                                 Transaltion = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 7, Species), 0, Color.White)
                             Case 1
                                 DiologueTree = 4
+                                ReleaseDialogue()
                                 Diogue = LanguageGen.DrawLang(LanguageGen.LangProcedural(Dialogue.GrabText(DataBase.Aliens(Species).Name, 15, Species), Species), Species, Color.White)
                                 Transaltion = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 15, Species), 0, Color.White)
                                 talkstate = RNG.Free(2, 3)
                             Case 2
                                 DiologueTree = 5
+                                ReleaseDialogue()
                                 Diogue = LanguageGen.DrawLang(LanguageGen.LangProcedural(Dialogue.GrabText(DataBase.Aliens(Species).Name, 8, Species), Species), Species, Color.White)
                                 Transaltion = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 8, Species), 0, Color.White)
                                 talkstate = RNG.Free(2, 3)
@@ -112,7 +118,6 @@ Public Class Station
                         DiologueTree = 6
                         menumax = 3
                         talkstate = RNG.Free(0, 1)
-                        MenuDraw = LanguageGen.DrawLang("Economy                                                                       Religion                                                                      Government                                                                    Nevermind", 0, Color.White)
                         MenuDraw = LanguageGen.DrawLang("Economy", 0, Color.White)
                         MenuDraw2 = LanguageGen.DrawLang("Religion", 0, Color.White)
                         MenuDraw3 = LanguageGen.DrawLang("Government", 0, Color.White)
@@ -122,11 +127,13 @@ Public Class Station
                         talkstate = RNG.Free(0, 1)
                         ' Back to the main menu with text id 6 restored. The menu textures still
                         ' hold the main labels.
+                        ReleaseDialogue()
                         Diogue = LanguageGen.DrawLang(LanguageGen.LangProcedural(Dialogue.GrabText(DataBase.Aliens(Species).Name, 6, Species), Species), Species, Color.White)
                         Transaltion = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 6, Species), 0, Color.White)
                     Case 5
                         DiologueTree = 2
                         talkstate = RNG.Free(0, 1)
+                        ReleaseDialogue()
                         Diogue = LanguageGen.DrawLang(LanguageGen.LangProcedural(Dialogue.GrabText(DataBase.Aliens(Species).Name, 6, Species), Species), Species, Color.White)
                         Transaltion = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 6, Species), 0, Color.White)
                     Case 6
@@ -135,24 +142,27 @@ Public Class Station
                         Select Case Menuoption
                             Case 0
                                 DiologueTree = 7
+                                ReleaseDialogue()
                                 Diogue = LanguageGen.DrawLang(LanguageGen.LangProcedural(Dialogue.GrabText(DataBase.Aliens(Species).Name, 9, Species), Species), Species, Color.White)
                                 Transaltion = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 9, Species), 0, Color.White)
                                 talkstate = RNG.Free(2, 3)
                             Case 1
                                 DiologueTree = 8
+                                ReleaseDialogue()
                                 Diogue = LanguageGen.DrawLang(LanguageGen.LangProcedural(Dialogue.GrabText(DataBase.Aliens(Species).Name, 10, Species), Species), Species, Color.White)
                                 Transaltion = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 10, Species), 0, Color.White)
                                 talkstate = RNG.Free(2, 3)
                             Case 2
                                 DiologueTree = 9
+                                ReleaseDialogue()
                                 Diogue = LanguageGen.DrawLang(LanguageGen.LangProcedural(Dialogue.GrabText(DataBase.Aliens(Species).Name, 11, Species), Species), Species, Color.White)
                                 Transaltion = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 11, Species), 0, Color.White)
                                 talkstate = RNG.Free(2, 3)
                             Case 3
                                 DiologueTree = 2
+                                ReleaseDialogue()
                                 Diogue = LanguageGen.DrawLang(LanguageGen.LangProcedural(Dialogue.GrabText(DataBase.Aliens(Species).Name, 6, Species), Species), Species, Color.White)
                                 Transaltion = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 6, Species), 0, Color.White)
-                                MenuDraw = LanguageGen.DrawLang("Ask about species                                                             Ask for quest                                                                 Ask to trade                                                                  Nevermind", 0, Color.White)
                                 MenuDraw = LanguageGen.DrawLang("Ask about species", 0, Color.White)
                                 MenuDraw2 = LanguageGen.DrawLang("Ask for quest", 0, Color.White)
                                 MenuDraw3 = LanguageGen.DrawLang("Ask to trade", 0, Color.White)

@@ -53,7 +53,7 @@ Public Class Stories
             End If
             ' StoryProg.X picks the entry in DataBase.Aliens and Z is the story stage. A mission
             ' is dropped once that alien's progress has passed Z.
-            If DataBase.Aliens(CInt(STQ.Item(y).StoryProg.X)).StoryProg > STQ.Item(y).StoryProg.Z Then STQ.RemoveAt(y)
+            If DataBase.Aliens(CInt(STQ.Item(y).StoryProg.X)).StoryProg > STQ.Item(y).StoryProg.Z Then STQ.RemoveAt(y) : y -= 1
             ' The For bound was fixed before any RemoveAt, so this exit stops y from indexing past
             ' the shortened list.
             If y = STQ.Count - 1 Then Exit Sub

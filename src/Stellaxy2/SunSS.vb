@@ -92,6 +92,10 @@ Public Class SunSS
             Dust(c).Pos = New Vector2(RNG.Free(0, 1280), RNG.Free(0, 720))
         Next
         ' Thrust is Shared, so each new screen replaces the instance.
+        If Thrust IsNot Nothing Then
+            Thrust.Stop()
+            Thrust.Dispose()
+        End If
         Thrust = Sounds.Thrust.CreateInstance
         Thrust.IsLooped = True
         Thrust.Volume = PlayerSettings.Sounds / 100
@@ -603,7 +607,7 @@ Public Class SunSS
         ' Immediate mode draws in call order, so everything below is painted back to front.
         Globals.SpriteBatch.Begin(SpriteSortMode.Immediate, BlendState.AlphaBlend, SamplerState.PointClamp, Nothing, Nothing, Nothing, Nothing)
         Globals.SpriteBatch.Draw(starfield, New Rectangle(0, 0, 1280, 720), Color.White)
-        For c = 1 To Dust.Length - 1
+        For c = 0 To Dust.Length - 1
             Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(Dust(c).Pos.X, Dust(c).Pos.Y, 1, 1), Color.Silver)
         Next
         ' The sun is a 50*scale square centred on the screen centre plus offset. The second draw
@@ -716,8 +720,8 @@ Public Class SunSS
                         'Kakou
                     Case Else
                         ' Bodies without a dedicated sprite use a rock tinted with their Colour
-                        ' and a fixed origin near its centre.
-                        Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(DataBase.CB_SunSS(c).Drawpt.X, DataBase.CB_SunSS(c).Drawpt.Y, DataBase.CB_SunSS(c).DrawSz.X, DataBase.CB_SunSS(c).DrawSz.Y), New Rectangle(3, 8, 21, 18), DataBase.CB_SunSS(c).Colour, DataBase.CB_SunSS(c).Rotation, New Vector2(10, 12), SpriteEffects.None, 0)
+                        ' and pivoted at its centre.
+                        Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(DataBase.CB_SunSS(c).Drawpt.X, DataBase.CB_SunSS(c).Drawpt.Y, DataBase.CB_SunSS(c).DrawSz.X, DataBase.CB_SunSS(c).DrawSz.Y), New Rectangle(3, 8, 21, 18), DataBase.CB_SunSS(c).Colour, DataBase.CB_SunSS(c).Rotation, New Vector2(10.5, 9), SpriteEffects.None, 0)
                     'generic rock
                 End Select
             End If

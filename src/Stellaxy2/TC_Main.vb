@@ -319,21 +319,21 @@ Public Class TC_Main : Inherits BaseScreen
             ' From 61 upward the fully open frame is shown.
             Select Case openness
                 Case 0 To 10
-                    ' The door slot is Abs(entering - 1). Entering 3 gives slot 2 at x 460, while
-                    ' entering -3 gives Abs(-4) = 4 at x 860.
-                    SpriteBatch.Draw(Textures.SS, New Rectangle(60 + (Math.Abs(entering - 1) * 200), 360, 150, 160), New Rectangle(134, 1105, 15, 16), Color.White)
+                    ' The door slot is Abs(entering) - 1. Entering 3 gives slot 2 at x 460, and
+                    ' entering -3 gives the same slot.
+                    SpriteBatch.Draw(Textures.SS, New Rectangle(60 + ((Math.Abs(entering) - 1) * 200), 360, 150, 160), New Rectangle(134, 1105, 15, 16), Color.White)
                 Case 10 To 20
-                    SpriteBatch.Draw(Textures.SS, New Rectangle(60 + (Math.Abs(entering - 1) * 200), 360, 150, 160), New Rectangle(150, 1105, 15, 16), Color.White)
+                    SpriteBatch.Draw(Textures.SS, New Rectangle(60 + ((Math.Abs(entering) - 1) * 200), 360, 150, 160), New Rectangle(150, 1105, 15, 16), Color.White)
                 Case 20 To 30
-                    SpriteBatch.Draw(Textures.SS, New Rectangle(60 + (Math.Abs(entering - 1) * 200), 360, 150, 160), New Rectangle(166, 1105, 15, 16), Color.White)
+                    SpriteBatch.Draw(Textures.SS, New Rectangle(60 + ((Math.Abs(entering) - 1) * 200), 360, 150, 160), New Rectangle(166, 1105, 15, 16), Color.White)
                 Case 30 To 40
-                    SpriteBatch.Draw(Textures.SS, New Rectangle(60 + (Math.Abs(entering - 1) * 200), 360, 150, 160), New Rectangle(182, 1105, 15, 16), Color.White)
+                    SpriteBatch.Draw(Textures.SS, New Rectangle(60 + ((Math.Abs(entering) - 1) * 200), 360, 150, 160), New Rectangle(182, 1105, 15, 16), Color.White)
                 Case 40 To 50
-                    SpriteBatch.Draw(Textures.SS, New Rectangle(60 + (Math.Abs(entering - 1) * 200), 360, 150, 160), New Rectangle(198, 1105, 15, 16), Color.White)
+                    SpriteBatch.Draw(Textures.SS, New Rectangle(60 + ((Math.Abs(entering) - 1) * 200), 360, 150, 160), New Rectangle(198, 1105, 15, 16), Color.White)
                 Case 50 To 60
-                    SpriteBatch.Draw(Textures.SS, New Rectangle(60 + (Math.Abs(entering - 1) * 200), 360, 150, 160), New Rectangle(214, 1105, 15, 16), Color.White)
+                    SpriteBatch.Draw(Textures.SS, New Rectangle(60 + ((Math.Abs(entering) - 1) * 200), 360, 150, 160), New Rectangle(214, 1105, 15, 16), Color.White)
                 Case Else
-                    SpriteBatch.Draw(Textures.SS, New Rectangle(60 + (Math.Abs(entering - 1) * 200), 360, 150, 160), New Rectangle(230, 1105, 15, 16), Color.White)
+                    SpriteBatch.Draw(Textures.SS, New Rectangle(60 + ((Math.Abs(entering) - 1) * 200), 360, 150, 160), New Rectangle(230, 1105, 15, 16), Color.White)
             End Select
         End If
         SpriteBatch.Draw(Textures.SS, New Rectangle(61, 290, 148, 60), New Rectangle(118, 1122, 37, 15), Color.White)

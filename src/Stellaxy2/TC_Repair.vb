@@ -51,6 +51,7 @@ Public Class TC_Repair : Inherits BaseScreen
     End Sub
 
     Dim rotation As Single = 0
+    Dim PrevStart As ButtonState = ButtonState.Pressed
 
     Sub AddEntry(ByVal text As String, ByVal enabled As Boolean)
 
@@ -61,6 +62,12 @@ Public Class TC_Repair : Inherits BaseScreen
         End With
         Entries.Add(Me1)
 
+    End Sub
+
+    Private Sub DisableUnaffordable()
+        If PlayerSettings.Moneys < 10 * (PlayerSettings.HPmax - PlayerSettings.HP) Then Entries(0).Enabled = False
+        If PlayerSettings.Moneys < 100 Then Entries(1).Enabled = False
+        If PlayerSettings.Moneys < (600 - (PlayerSettings.probes * 100)) Then Entries(2).Enabled = False
     End Sub
 
 #End Region
@@ -89,7 +96,9 @@ Public Class TC_Repair : Inherits BaseScreen
 
         Dim gamePadState As GamePadState = GamePad.GetState(PlayerIndex.One)
         Dim gamePadButtons As GamePadButtons = gamePadState.Buttons
-        If Input.KeyPressed(Keys.Enter) Or gamePadButtons.Start = ButtonState.Pressed Then
+        Dim startPressed As Boolean = gamePadButtons.Start = ButtonState.Pressed And PrevStart = ButtonState.Released
+        PrevStart = gamePadButtons.Start
+        If Input.KeyPressed(Keys.Enter) Or startPressed Then
             Select Case MenuSelect
                 Case 0
                     ' Charge before restoring HP, since the price comes from the missing HP and
@@ -99,17 +108,20 @@ Public Class TC_Repair : Inherits BaseScreen
                     ' Each purchase disables its own entry and moves the selection to Exit, so a
                     ' second Enter does not buy again.
                     Entries(0).Enabled = False
+                    DisableUnaffordable()
                     MenuSelect = 3
                 Case 1
                     PlayerSettings.ShipFuel = PlayerSettings.ShipFuelmax
                     PlayerSettings.Moneys -= 100
                     Entries(1).Enabled = False
+                    DisableUnaffordable()
                     MenuSelect = 3
                 Case 2
                     ' Charge before setting probes to 6, for the same reason as the repair.
                     PlayerSettings.Moneys -= (600 - (PlayerSettings.probes * 100))
                     PlayerSettings.probes = 6
                     Entries(2).Enabled = False
+                    DisableUnaffordable()
                     MenuSelect = 3
                 Case 3
                     ScreenManager.AddScreen(New TC_Main())
@@ -182,7 +194,7 @@ Public Class TC_Repair : Inherits BaseScreen
         'Player health bar
         SpriteBatch.Draw(Textures.SS, New Rectangle(828, 5, 350, 20), New Rectangle(183, 1, 1, 5), Color.Black)                                   'Fill
         ' Bar width scales HP over a 350 px track; HP 50 of 100 draws 175 px.
-        SpriteBatch.Draw(Textures.SS, New Rectangle(828, 5, (PlayerSettings.HP / PlayerSettings.HPmax * 350), 20), New Rectangle(183, 1, 1, 5), New Color(PlayerSettings.HPmax - PlayerSettings.HP * 2, PlayerSettings.HP * 2, 0))
+        SpriteBatch.Draw(Textures.SS, New Rectangle(828, 5, (PlayerSettings.HP / PlayerSettings.HPmax * 350), 20), New Rectangle(183, 1, 1, 5), New Color(CInt((PlayerSettings.HPmax - PlayerSettings.HP) * 2), CInt(PlayerSettings.HP * 2), 0))
         SpriteBatch.Draw(Textures.SS, New Rectangle(800, 1, 52, 28), New Rectangle(170, 0, 13, 7), Color.White)                                   'overlay
         'Fuel Bar
         SpriteBatch.Draw(Textures.SS, New Rectangle(828, 30, 350, 28), New Rectangle(183, 1, 1, 5), Color.Black)                                   'Fill

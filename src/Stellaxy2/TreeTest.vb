@@ -33,8 +33,6 @@ Public Class TreeTest
         ScreenManager.ShowGUI = False
 
         GEN_SolarSystem.ProceduralGen2(420)
-        ' This blank 80x80 texture is replaced by the next line's result.
-        mun = New Texture2D(Globals.Graphics.GraphicsDevice, 80, 80)
         mun = PlanetMaker.createmoon(1, 34, 3)
     End Sub
 

@@ -10,10 +10,10 @@ Public Class Weather : Inherits BaseScreen
   Sub New()
         Name = "Weather"
         State = ScreenState.Active
+        Type = 0
         If DateTime.Now.Month = 12 And DateTime.Now.Day > 20 Then
             Type = 6
         End If
-        Type = 0
         ran = Sounds.Rain.CreateInstance
         snw = Sounds.Snow.CreateInstance
         ' Looped instances keep playing until Stop, so a weather change only needs Play or Stop.
@@ -106,6 +106,16 @@ Public Class Weather : Inherits BaseScreen
                     'Weather from previous landing
                     If Randomz.GetRandom(0, 100) > 80 Then
                         Type = Landing.weathert
+                        If Type = 2 Or Type = 4 Or Type = 5 Then
+                            ran.Play()
+                            snw.Stop()
+                        ElseIf Type > 5 Then
+                            snw.Play()
+                            ran.Stop()
+                        Else
+                            ran.Stop()
+                            snw.Stop()
+                        End If
                     Else
                         Type = 0
                         ran.Stop()
@@ -113,7 +123,9 @@ Public Class Weather : Inherits BaseScreen
                     End If
                 End If
                 If DateTime.Now.Month = 12 And DateTime.Now.Day > 20 Then
-                    Type = 4
+                    Type = 6
+                    snw.Play()
+                    ran.Stop()
                 End If
                 weatherclock = RNG.Free(500, 5000000)
             End If

@@ -21,7 +21,7 @@ Public Class WreckedShip
     Dim amination, walking As Integer
     Dim talking As Boolean = False
     Dim Textbox, playertex, playertexb As Texture2D
-    Dim itemname As String = "NOTHING"
+    Dim itemname As String = ""
     Dim OGitemname As String
     Dim itemam As Integer
 
@@ -184,8 +184,8 @@ Public Class WreckedShip
                 itemname = ""
                 itemam = 0
         End Select
-        ' HandleInput clears itemname when the textbox closes, so later Enter presses grant
-        ' nothing. This copy keeps the rolled name for the message drawn in room 2.
+        ' HandleInput clears itemname when the textbox in room 2 closes, so later Enter presses
+        ' grant nothing. This copy keeps the rolled name for the message drawn in room 2.
         OGitemname = itemname
         ' player is Shared, so it outlives any one screen. Resetting it here starts every visit at
         ' the hall's left end with hall size 54 by 136, not wherever the last visit ended.
@@ -288,10 +288,10 @@ Public Class WreckedShip
                 talking = False
                 ' Clearing the name makes the find one-shot: the next open skips the grant block
                 ' because itemname is empty.
-                itemname = ""
+                If Room = 2 Then itemname = ""
             Else
                 talking = True
-                If itemname <> "" Then
+                If itemname <> "" AndAlso Room = 2 Then
                     If itemname = "Organic Material" Then
                         PlayerSettings.AddToInv("Organic Material", 1)
                     ElseIf itemname = "Advanced Diode" Then
@@ -304,10 +304,10 @@ Public Class WreckedShip
                             Case 1
                                 PlayerSettings.AddToInv("Photograph of Maeji Soldier", 1)
                             Case 2
-                                If RNG.Free(0, 5) > 3 Then
+                                If itemname = "Vladle" Then
                                     PlayerSettings.AddToInv("Vladle", itemam)
                                 Else
-                                    PlayerSettings.AddToInv("Staluble", itemam)
+                                    PlayerSettings.AddToInv(itemname, itemam)
                                 End If
                             Case 3
                             Case 4
@@ -700,7 +700,7 @@ Public Class WreckedShip
                     If OGitemname = "" Then
                         Globals.SpriteBatch.DrawString(Fonts.Arial_16, "Nothing here.", New Vector2(640 - Fonts.Arial_16.MeasureString("Nothing here.").X / 2, 50), Color.Black)
                     Else
-                        Globals.SpriteBatch.DrawString(Fonts.Arial_16, "Found " & itemam & " " + OGitemname + ".", New Vector2(640 - Fonts.Arial_16.MeasureString("Found one " + OGitemname + ".").X / 2, 50), Color.Black)
+                        Globals.SpriteBatch.DrawString(Fonts.Arial_16, "Found " & itemam & " " + OGitemname + ".", New Vector2(640 - Fonts.Arial_16.MeasureString("Found " & itemam & " " + OGitemname + ".").X / 2, 50), Color.Black)
                     End If
 
                 Case 3

@@ -110,12 +110,11 @@ Public Class ModAPI
                                                 Next
                                             End If
                                         End If
-                                        ' Any line with a lowercase "p" anywhere counts as a
-                                        ' planet line, so characters 1-2 must be the planet index.
+                                        ' A line that begins with a lowercase "p" is a planet
+                                        ' line, so characters 1-2 must be the planet index.
                                         ' "p03 Gr:1.2" gives p = 3 and reads "1.2" from position
-                                        ' 7. Star names and other star values must avoid a
-                                        ' lowercase "p".
-                                        If A1(C).Contains("p") Then
+                                        ' 7.
+                                        If A1(C).StartsWith("p", StringComparison.Ordinal) Then
                                             Dim p As Integer = CInt(A1(C).Substring(1, 2))
                                             ' Co: is stored in the star data at stages 0 and 1
                                             ' alike; at stage 1, for the current star, it also

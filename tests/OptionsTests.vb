@@ -88,6 +88,20 @@ Public Class OptionsTests
     End Sub
 
     <Fact>
+    Public Sub SystemFileNamesAStarWithALowercaseP()
+        WithMod("test_SS.SGM", {"Gx:0", "#:7", "N:Alpha Pavo"},
+                Sub()
+                    PCInfo.Galaxy = 0
+                    GameHost.Run(Sub()
+                                     PlayerSettings.Reset()
+                                     DataBase.ALIENSLOAD()
+                                 End Sub)
+                    GameHost.Start(Function() {New Galaxy_Map})
+                    Assert.Equal("Alpha Pavo", Stars.Locations(7).Name)
+                End Sub)
+    End Sub
+
+    <Fact>
     Public Sub RaceFileSetsTheRaceItNumbers()
         WithMod("test_AL.SGM", {"##:30", "Nm:Modders", "He:2.5", "TC:  255  128  064", "IN:Y"},
                 Sub()

@@ -153,6 +153,22 @@ Public Class NewGameTests
     End Sub
 
     <Fact>
+    Public Sub ContinueDropsEveryStoryMissionTheLoadedStoryHasPassed()
+        ' Continue runs Stories.Init after Save.Load. Here the first alien's story is past Earth and
+        ' both Mars missions, and alien 12's past both drone pick-ups.
+        GameHost.Start(Function() {New TitleScreen, New MainMenu})
+        Dim left = GameHost.Run(Function()
+                                    DataBase.ALIENSLOAD()
+                                    DataBase.Aliens(0).StoryProg = 5
+                                    DataBase.Aliens(12).StoryProg = 4
+                                    Stories.Init()
+                                    DataBase.ALIENSLOAD()
+                                    Return Stories.STQ.Select(Function(q) q.Name).ToArray()
+                                End Function)
+        Assert.Equal({"Visit the Ryz"}, left)
+    End Sub
+
+    <Fact>
     Public Sub TheNameGivesTheUniverse()
         Dim universe = Function() GameHost.Run(Function()
                                                    Stars.LoadDefaults() ' as the Galaxy Map builds it

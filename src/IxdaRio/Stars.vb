@@ -404,8 +404,9 @@ Public Class Stars
                 End If
             End If
             Dim lal = RT.Next(0, 5)
-            ' Name seed example: galaxy 2, star 100 gives 200 + PCInfo.Seed.
-            Locations(i).Name = NameP.Create(i * galaxy + PCInfo.Seed, RT.Next(1, 2))
+            ' Name seed example: galaxy 2, star 100 gives 200 + PCInfo.Seed. Galaxy 0 counts as 1,
+            ' the seed LoadDefaults names its stars with.
+            Locations(i).Name = NameP.Create(Math.Max(galaxy, 1) * i + PCInfo.Seed, RT.Next(1, 2))
             If Locations(i).Name.Count < 5 Then
                 For t = 0 To lal
                     Locations(i).Name &= RT.Next(0, 9).ToString

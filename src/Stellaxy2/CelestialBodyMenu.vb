@@ -110,6 +110,7 @@ Public Class CelestialBodyMenu
             SunSS.freeze = False
             StarModule.freeze = False
             DarkStarModule.freeze = False
+            Supernova.freeze = False
             ScreenManager.UnloadScreen("CBMenu")
         End If
         ' Cont triggers the current selection without a key press.
@@ -200,7 +201,6 @@ Public Class CelestialBodyMenu
                     Else
                         infoshow = False
                     End If
-                ' Exit also unfreezes Supernova, which Escape does not touch.
                 Case 2
                     SunSS.freeze = False
                     StarModule.freeze = False

@@ -99,6 +99,27 @@ Public Class FlightTests
     End Sub
 
     <Fact>
+    Public Sub EscapeFromTheMenuLetsASupernovaFieldFlyOn()
+        GalaxyTests.NewGame()
+        GameHost.Run(Sub() PCInfo.POS_GM = New Point(614, 368))
+        GameHost.Start(Function() {New Galaxy_Map})
+        GameHost.Run(Sub() Stars.Locations(1).Name &= " Quasar")
+        GameHost.Frames(3)
+        GameHost.Press(Keys.Enter)
+        Assert.Equal("Supernova", GameHost.Screens().Last())
+        GameHost.Frames(130)
+        GameHost.Press(Keys.Enter)
+        Assert.Equal("CBMenu", GameHost.Screens().Last())
+        ' Escape closes the menu as Exit does, and the field takes input again.
+        GameHost.Press(Keys.Escape)
+        Assert.DoesNotContain("CBMenu", GameHost.Screens())
+        Assert.False(GameHost.Run(Function() Supernova.freeze))
+        Dim fuel = GameHost.Run(Function() PlayerSettings.ShipFuel)
+        GameHost.Hold(Keys.W, 3)
+        Assert.True(GameHost.Run(Function() PlayerSettings.ShipFuel) < fuel)
+    End Sub
+
+    <Fact>
     Public Sub CometPickupGivesItsItem()
         FlySun()
         Assert.False(PlayerSettings.InInv("Comet Ice"))

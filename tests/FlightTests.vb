@@ -143,6 +143,25 @@ Public Class FlightTests
     End Sub
 
     <Fact>
+    Public Sub AGreyCometOnABandEdgeGivesItsOre()
+        FlySun()
+        Dim ores = PlayerSettings.Ores(3)
+        GameHost.Run(Sub()
+                         SunSS.offset = New Point(30000, 30000)
+                         Dim c = CType(ScreenManager.FindSc("SunSS"), SunSS).cmts(0)
+                         c.Pos = New Vector2(640 - 30000, 360 - 30000)
+                         c.Vel = Vector2.Zero
+                         c.Config = New Point(5, 5) : c.Sizeme()
+                         ' Each channel scales to 50 / 25 = 2, where two grey bands meet.
+                         c.tail = New Color(50, 50, 50, 128)
+                     End Sub)
+        GameHost.Frames(3)
+        Assert.Equal("Comet*", PCInfo.BodyName)
+        GameHost.Press(Keys.Enter)
+        Assert.True(PlayerSettings.Ores(3) > ores)
+    End Sub
+
+    <Fact>
     Public Sub TheEdgeOffersToLeave()
         FlySun()
         GameHost.Run(Sub() SunSS.offset = New Point(49900, 0))

@@ -112,6 +112,7 @@ Public Class TradeView : Inherits BaseScreen
         ' Escape leaves without exchanging anything.
         If Input.KeyPressed(Keys.Escape) Then
             Station.DiologueTree = 2
+            Station.ReleaseDialogue()
             Station.Diogue = LanguageGen.DrawLang(LanguageGen.LangProcedural(Dialogue.GrabText(DataBase.Aliens(Station.Species).Name, 6, Station.Species), Station.Species), Station.Species, Color.White)
             Station.Transaltion = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Station.Species).Name, 6, Station.Species), 0, Color.White)
             ScreenManager.UnloadScreen("TradeView")
@@ -120,6 +121,8 @@ Public Class TradeView : Inherits BaseScreen
             Select Case statei
                 Case 0
                     statei = 1
+                    Station.ReleaseDialogue()
+                    Station.Transaltion2.Dispose()
                     Station.Diogue = LanguageGen.DrawLang("", 0, Color.White)
                     Station.Transaltion = LanguageGen.DrawLang("Use W and S to scroll through your inventory. Use A and D to add or remove", 0, Color.White)
                     Station.Transaltion2 = LanguageGen.DrawLang("items.", 0, Color.White)
@@ -139,10 +142,12 @@ Public Class TradeView : Inherits BaseScreen
                     ' portraits in Draw.
                     If value >= Alvalue Then
                         Station.talkstate = 5
+                        Station.ReleaseDialogue()
                         Station.Diogue = LanguageGen.DrawLang(LanguageGen.LangProcedural(Dialogue.GrabText(DataBase.Aliens(Station.Species).Name, 13, Station.Species), Station.Species), Station.Species, Color.White)
                         Station.Transaltion = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Station.Species).Name, 13, Station.Species), 0, Color.White)
                     Else
                         Station.talkstate = 4
+                        Station.ReleaseDialogue()
                         Station.Diogue = LanguageGen.DrawLang(LanguageGen.LangProcedural(Dialogue.GrabText(DataBase.Aliens(Station.Species).Name, 12, Station.Species), Station.Species), Station.Species, Color.White)
                         Station.Transaltion = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Station.Species).Name, 12, Station.Species), 0, Color.White)
 
@@ -155,6 +160,8 @@ Public Class TradeView : Inherits BaseScreen
                         For i = 0 To TradeItems.Length - 1
                             If TradeItems(i).Name = "Rover Flotation Device" Or TradeItems(i).Name = "Quest Finder" Then
                                 statei = 1
+                                Station.ReleaseDialogue()
+                                Station.Transaltion2.Dispose()
                                 Station.Diogue = LanguageGen.DrawLang("", 0, Color.White)
                                 Station.Transaltion = LanguageGen.DrawLang("You can not sell 'Quest Finder' or 'Rover FLoatation Device' as they are", 0, Color.White)
                                 Station.Transaltion2 = LanguageGen.DrawLang("crucial to your ship.", 0, Color.White)
@@ -175,12 +182,15 @@ Public Class TradeView : Inherits BaseScreen
                                 End If
                             Next
                             Station.DiologueTree = 2
+                            Station.ReleaseDialogue()
                             Station.Diogue = LanguageGen.DrawLang(LanguageGen.LangProcedural(Dialogue.GrabText(DataBase.Aliens(Station.Species).Name, 6, Station.Species), Station.Species), Station.Species, Color.White)
                             Station.Transaltion = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Station.Species).Name, 6, Station.Species), 0, Color.White)
                             ScreenManager.UnloadScreen("TradeView")
                         End If
                     ElseIf Station.talkstate = 4 Then
                         statei = 1
+                        Station.ReleaseDialogue()
+                        Station.Transaltion2.Dispose()
                         Station.Diogue = LanguageGen.DrawLang("", 0, Color.White)
                         Station.Transaltion = LanguageGen.DrawLang("Use W and S to scroll through your inventory. Use A and D to add or remove", 0, Color.White)
                         Station.Transaltion2 = LanguageGen.DrawLang("items.", 0, Color.White)

@@ -133,6 +133,23 @@ Public Class GalaxyTests
     End Sub
 
     <Fact>
+    Public Sub MapMenuWithoutAnFtlEngineCannotGoFtl()
+        NewGame()
+        GameHost.Run(Sub()
+                         PlayerSettings.EngineType = 3
+                         PCInfo.Galaxy = 1
+                     End Sub)
+        OpenMap(New Point(635, 655))
+        Assert.Equal("None Selected", GameHost.Run(Function() PCInfo.StarName))
+        GameHost.Press(Keys.Enter)
+        Assert.Contains("GMmenu", GameHost.Screens())
+        ' Outside the Milky Way only Exit is enabled, so Enter closes the menu.
+        GameHost.Press(Keys.Enter)
+        Assert.Equal({"Galaxy Map"}, GameHost.Screens())
+        Assert.Equal(1, GameHost.Run(Function() PCInfo.Galaxy))
+    End Sub
+
+    <Fact>
     Public Sub StationBarterRefusesTooLittleAndSwapsForEnough()
         NewGame()
         GameHost.Run(Sub()

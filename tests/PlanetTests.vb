@@ -370,4 +370,18 @@ Public Class PlanetTests
         Assert.Equal(money + 200, GameHost.Run(Function() PlayerSettings.Moneys))
         Assert.DoesNotContain("Racing", GameHost.Screens())
     End Sub
+
+    <Fact>
+    Public Sub ThrustHeldThroughTheRaceCountdownBurnsNoFuelAndBuildsNoSpeed()
+        NewGame()
+        OtherStar()
+        GameHost.Start(Function() {New Racing})
+        Dim race = GameHost.Run(Function() ScreenManager.FindSc("Racing"))
+        Dim fuel = GameHost.Run(Function() PlayerSettings.ShipFuel)
+        ' The countdown drops 5 a frame from 1000; W is held for most of it.
+        GameHost.Hold(Keys.W, 150)
+        Assert.True(GameHost.Run(Function() CInt(GetType(Racing).GetField("cooldown", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(race))) > 0)
+        Assert.Equal(fuel, GameHost.Run(Function() PlayerSettings.ShipFuel))
+        Assert.Equal(0.0F, GameHost.Run(Function() CSng(GetType(Racing).GetField("vvel", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(race))))
+    End Sub
 End Class

@@ -76,6 +76,24 @@ Public Class GalaxyTests
     End Sub
 
     <Fact>
+    Public Sub TripToAQuestWreckCostsFuelForItsDistance()
+        NewGame()
+        GameHost.Run(Sub()
+                         Quest_Menu.Items.Clear()
+                         Quest_Menu.Items.Add(New Quest With {.Name = "We require any assistance available to save us!", .Description = "An SOS recieved from (100,200)",
+                                              .Objective = 0, .Goal = 24, .Destination = "A Ship", .Destination2 = "N/a", .RewardNam = "StQ", .galaxy = 0})
+                     End Sub)
+        OpenMap(New Point(535, 155))
+        Assert.Equal("Wrecked Ship!", GameHost.Run(Function() PCInfo.StarName))
+        Dim cost = GameHost.Run(Function() Maths.Distance(Stars.Locations(PCInfo.StarNoNe).loca, New Vector2(100, 200)) * PlayerSettings.consumption)
+        Assert.True(cost > 1)
+        Dim fuel = GameHost.Run(Function() PlayerSettings.ShipFuel)
+        GameHost.Press(Keys.Enter)
+        Assert.Equal("WreckedShip", GameHost.Screens().Last())
+        Assert.Equal(fuel - cost, GameHost.Run(Function() PlayerSettings.ShipFuel), 0.01)
+    End Sub
+
+    <Fact>
     Public Sub WormholeMovesTheMapToItsExit()
         NewGame()
         OpenMap(New Point(635, 655))

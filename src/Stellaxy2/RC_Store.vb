@@ -48,16 +48,15 @@ Public Class RC_Store : Inherits BaseScreen
         End If
         If (Input.KeyPressed(Keys.A) Or Input.KeyPressed(Keys.Left)) Then
             If PlayerSettings.Ores(Math.Abs(push / 31)) > 0 Then
-                ' A sale credits Value, the same amount a purchase charges. SValue is only
-                ' displayed.
-                PlayerSettings.Moneys += DataBase.OresINDEX(Math.Abs(push / 31)).Value
+                ' A sale credits SValue, the sell price shown in the list.
+                PlayerSettings.Moneys += DataBase.OresINDEX(Math.Abs(push / 31)).SValue
                 PlayerSettings.Ores(Math.Abs(push / 31)) -= 1
             End If
         End If
         If (Input.KeyPressed(Keys.W) Or Input.KeyPressed(Keys.Up)) And push < 0 Then : push += 31 : End If
-        ' The lowest reachable row is Entries.Count - 4. With 10 entries, selection stops at row
-        ' 6.
-        If (Input.KeyPressed(Keys.S) Or Input.KeyPressed(Keys.Down)) And push > 31 * -(Entries.Count - 4) Then : push -= 31 : End If
+        ' The lowest reachable row is Entries.Count - 1. With 10 entries, selection stops at row
+        ' 9.
+        If (Input.KeyPressed(Keys.S) Or Input.KeyPressed(Keys.Down)) And push > 31 * -(Entries.Count - 1) Then : push -= 31 : End If
 
 
         If Input.KeyPressed(Keys.Escape) Then

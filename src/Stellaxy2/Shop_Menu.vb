@@ -552,7 +552,7 @@ Public Class Shop_Menu
                                     PlayerSettings.consumption *= DataBase.Upgrades(selecteditem).Consumption
                                     PlayerSettings.fuelmax *= DataBase.Upgrades(selecteditem).FuelMax
                                     PlayerSettings.ShipFuelmax *= DataBase.Upgrades(selecteditem).FuelMax
-                                    PlayerSettings.fueltype *= DataBase.Upgrades(selecteditem).FuelType
+                                    PlayerSettings.fueltype = DataBase.Upgrades(selecteditem).FuelType
                                     DataBase.Upgrades(selecteditem).Uses -= 1
                                     ' EngineType only rises. Buying a lower engine after a higher
                                     ' one keeps the higher type, while its multipliers are still
@@ -825,14 +825,12 @@ Public Class Shop_Menu
                                 Sounds.MenuBeep.Play(PlayerSettings.Sounds / 100, 0, 0)
                                 tempprice.X = Items(selecteditem).Price.X 'to buy 1  'price is only 1 for upgrades.
                                 staite = 1
-                                PlayerSettings.Upgrades(3) = True
                                 tempprice.Y = tempprice.X 'purchase total
                             Else
                                 If PlayerSettings.EngineType = 3 Then
                                     Sounds.MenuBeep.Play(PlayerSettings.Sounds / 100, 0, 0)
                                     tempprice.X = Items(selecteditem).Price.X 'to buy 1  'price is only 1 for upgrades.
                                     staite = 1
-                                    PlayerSettings.Upgrades(3) = True
                                     tempprice.Y = tempprice.X 'purchase total
                                 End If
                             End If
@@ -852,7 +850,7 @@ Public Class Shop_Menu
                             PlayerSettings.consumption *= DataBase.Upgrades(3).Consumption
                             PlayerSettings.fuelmax *= DataBase.Upgrades(3).FuelMax
                             PlayerSettings.ShipFuelmax *= DataBase.Upgrades(3).FuelMax
-                            PlayerSettings.fueltype *= DataBase.Upgrades(3).FuelType
+                            PlayerSettings.fueltype = DataBase.Upgrades(3).FuelType
                             DataBase.Upgrades(3).Uses -= 1
                             ' EngineType is set straight to 4 rather than index + 1 as in the
                             ' upgrade shop.

@@ -195,6 +195,17 @@ Public Class TradeCentreTests
     End Sub
 
     <Fact>
+    Public Sub ShipyardTakesATintThatMatchesTheKeyColour()
+        NewPlayer()
+        EnterDoor(4)
+        Keys_(Keys.Enter, Keys.Enter, Keys.D) ' hull 0, skin 0, green
+        GameHost.Hold(Keys.S, 260) ' white down to magenta, the colour Assemble makes transparent
+        Keys_(Keys.Enter)
+        Assert.Contains("TC_Main", GameHost.Screens())
+        Assert.NotEqual(Color.Magenta, PlayerSettings.ShipCol)
+    End Sub
+
+    <Fact>
     Public Sub TabletOpensEveryTabAndSettingsSetTheMusicVolume()
         NewPlayer()
         PlayerSettings.AddToInv("Value-o-metre", 1)

@@ -206,6 +206,22 @@ Public Class TradeCentreTests
     End Sub
 
     <Fact>
+    Public Sub ShipyardLetsAnUnlockedHullBeChosenAfterASkinOnlyAnotherHullHas()
+        NewPlayer()
+        PlayerSettings.Skins = "111" & PlayerSettings.Skins.Substring(3) ' skin 2 bought for hull 0 only
+        EnterDoor(4)
+        Keys_(Keys.Enter, Keys.D, Keys.D, Keys.Enter, Keys.Enter) ' hull 0, skin 2, white
+        Assert.Equal({0, 2}, {PlayerSettings.ShipType, PlayerSettings.SkinNum})
+        ' Back in through door 4: the shipyard opens on hull 0 and skin 2 again.
+        GameHost.Frames(20)
+        Keys_(Keys.W)
+        GameHost.Frames(100)
+        Assert.Contains("ModularShips", GameHost.Screens())
+        Keys_(Keys.D, Keys.Enter, Keys.A, Keys.A, Keys.Enter, Keys.Enter) ' hull 1, skin 0, white
+        Assert.Equal({1, 0}, {PlayerSettings.ShipType, PlayerSettings.SkinNum})
+    End Sub
+
+    <Fact>
     Public Sub TabletOpensEveryTabAndSettingsSetTheMusicVolume()
         NewPlayer()
         PlayerSettings.AddToInv("Value-o-metre", 1)

@@ -1000,15 +1000,15 @@ Partial Public Class GUIX : Inherits BaseScreen
 					Dim i As Integer
 					For i = 0 To OreNames.length - 1 Step 1
 						' GUI.Changing from 1 to 9 fades the highlight to Changing / 10 opacity,
-						' so 4 gives 0.4. Above 10 it is fully opaque. Exactly 10, zero or
-						' negative draws no highlight.
+						' so 4 gives 0.4. From 10 up it is fully opaque. Zero or negative draws
+						' no highlight.
 						If GUI.Changing(i) > 0 And GUI.Changing(i) < 10 Then
 							' The ore panel is eight rows per column. Column = Floor(i / 8) steps
 							' 96 px and row = i Mod 8 steps 14 px. Example: i = 11 is column 1,
 							' row 3, so its highlight starts at (732, 644) and its count at (798,
 							' 642).
 							Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(CInt(636 + (96 * Math.Floor(i / 8))), CInt(602 + (14 * (i Mod 8))), 93, 12), OresINDEX(i).Colour * CSng(GUI.Changing(i) / 10))
-						ElseIf GUI.Changing(i) > 10 Then
+						ElseIf GUI.Changing(i) >= 10 Then
 							Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(CInt(636 + (96 * Math.Floor(i / 8))), CInt(602 + (14 * (i Mod 8))), 93, 12), OresINDEX(i).Colour)
 						End If
 						Globals.SpriteBatch.DrawString(Fonts.Arial_8, ":" + PlayerSettings.Ores(i).ToString("0000"), New Vector2(CSng(702 + (96 * Math.Floor(i / 8))), CSng(600 + (14 * (i Mod 8)))), Microsoft.Xna.Framework.Color.White)
@@ -1018,7 +1018,7 @@ Partial Public Class GUIX : Inherits BaseScreen
 					For i = 0 To OreNames.length - 1 Step 1
 						If GUI.Changing(i) > 0 And GUI.Changing(i) < 10 Then
 							Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(CInt(636 + (96 * Math.Floor(i / 8))), CInt(602 + (14 * (i Mod 8))), 93, 12), OresINDEX(i).Colour * CSng(GUI.Changing(i) / 10))
-						ElseIf GUI.Changing(i) > 10 Then
+						ElseIf GUI.Changing(i) >= 10 Then
 							Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(CInt(636 + (96 * Math.Floor(i / 8))), CInt(602 + (14 * (i Mod 8))), 93, 12), OresINDEX(i).Colour)
 						End If
 
@@ -1032,7 +1032,7 @@ Partial Public Class GUIX : Inherits BaseScreen
 					For i = 0 To OreNames.length - 1 Step 1
 						If GUI.Changing(i) > 0 And GUI.Changing(i) < 10 Then
 							Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(CInt(636 + (96 * Math.Floor(i / 8))), CInt(602 + (14 * (i Mod 8))), 93, 12), OresINDEX(i).Colour * CSng(GUI.Changing(i) / 10))
-						ElseIf GUI.Changing(i) > 10 Then
+						ElseIf GUI.Changing(i) >= 10 Then
 							Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(CInt(636 + (96 * Math.Floor(i / 8))), CInt(602 + (14 * (i Mod 8))), 93, 12), OresINDEX(i).Colour)
 						End If
 						Globals.SpriteBatch.DrawString(Fonts.Arial_8, ":" + PlayerSettings.Ores(i).ToString("0000"), New Vector2(CSng(702 + (96 * Math.Floor(i / 8))), CSng(600 + (14 * (i Mod 8)))), Microsoft.Xna.Framework.Color.White)
@@ -1042,7 +1042,7 @@ Partial Public Class GUIX : Inherits BaseScreen
 					For i = 0 To OreNames.length - 1 Step 1
 						If GUI.Changing(i) > 0 And GUI.Changing(i) < 10 Then
 							Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(CInt(636 + (96 * Math.Floor(i / 8))), CInt(602 + (14 * (i Mod 8))), 93, 12), OresINDEX(i).Colour * CSng(GUI.Changing(i) / 10))
-						ElseIf GUI.Changing(i) > 10 Then
+						ElseIf GUI.Changing(i) >= 10 Then
 							Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(CInt(636 + (96 * Math.Floor(i / 8))), CInt(602 + (14 * (i Mod 8))), 93, 12), OresINDEX(i).Colour)
 						End If
 						Globals.SpriteBatch.DrawString(Fonts.Arial_8, ":" + Rover.Ores(i).ToString("0000"), New Vector2(CSng(702 + (96 * Math.Floor(i / 8))), CSng(600 + (14 * (i Mod 8)))), Microsoft.Xna.Framework.Color.White)
@@ -1192,7 +1192,7 @@ Partial Public Class GUIX : Inherits BaseScreen
 					For i = 0 To OreNames.length - 1 Step 1
 						If GUI.Changing(i) > 0 And GUI.Changing(i) < 10 Then
 							Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(CInt(636 + (96 * Math.Floor(i / 8))), CInt(602 + (14 * (i Mod 8))), 93, 12), OresINDEX(i).Colour * CSng(GUI.Changing(i) / 10))
-						ElseIf GUI.Changing(i) > 10 Then
+						ElseIf GUI.Changing(i) >= 10 Then
 							Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(CInt(636 + (96 * Math.Floor(i / 8))), CInt(602 + (14 * (i Mod 8))), 93, 12), OresINDEX(i).Colour)
 						End If
 						Globals.SpriteBatch.DrawString(Fonts.Arial_8, ":" + PlayerSettings.Ores(i).ToString("0000"), New Vector2(CSng(702 + (96 * Math.Floor(i / 8))), CSng(600 + (14 * (i Mod 8)))), Microsoft.Xna.Framework.Color.White)

@@ -961,11 +961,12 @@ Public Class Quest_Menu : Inherits BaseScreen
                 End If
 
                 ' After RemoveAt the list is one shorter, but the For bound was fixed on entry, so
-                ' this check ends the loop before it indexes past the end. Example: with 3
-                ' entries, removing r=1 leaves 2, and r=1 equals Count-1, so the loop stops.
-                ' Removing r=0 instead lets the loop go on to r=1, which is now the former third
-                ' entry, so the former second entry is not checked until the next tick.
-                If r = QSTS.Count - 1 Then
+                ' this check ends the loop when r reaches or passes the last index, before it
+                ' indexes past the end. Example: with 3 entries, removing r=1 leaves 2, and r=1
+                ' equals Count-1, so the loop stops. Removing r=0 instead lets the loop go on to
+                ' r=1, which is now the former third entry, so the former second entry is not
+                ' checked until the next tick; removing that one too leaves r=1 past the end.
+                If r >= QSTS.Count - 1 Then
                     Exit For
                 End If
             Next
@@ -1044,7 +1045,7 @@ Public Class Quest_Menu : Inherits BaseScreen
         Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(posx - 2, 129, 86, 20), New Rectangle(414, 476, 43, 10), Color.White) 'TopLeft
         Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(posx + 286, 129, 18, 20), New Rectangle(493, 476, 9, 10), Color.White) 'TopRight
         Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(posx - 2, 505, 86, 20), New Rectangle(414, 465, 43, 10), Color.White)  'BottomLeft
-        Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(posx + 286, 505, 18, 20), New Rectangle(414, 465, 43, 10), Color.White)  'BottomRight
+        Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(posx + 286, 505, 18, 20), New Rectangle(493, 465, 9, 10), Color.White)  'BottomRight
 
         ' Five rows are shown, 71 px apart (70 tall plus a 1 px gap), starting at selecteditem.
         ' Rows outside 0 to 4 are skipped.

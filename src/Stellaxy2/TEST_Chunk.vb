@@ -23,15 +23,13 @@ Public Class TEST_Chunk
             ElseIf no < 70 Then
                 b -= Math.Log(x + 1)
             ElseIf no < 80 Then
-                ' Mod binds tighter than +, and no is at least 50, so this evaluates as Sin(x +
-                ' 1).
-                b += Math.Sin(x + 1 Mod no)
+                b += Math.Sin((x + 1) Mod no)
             ElseIf no < 90 Then
-                b -= Math.Sin(x + 1 Mod no)
+                b -= Math.Sin((x + 1) Mod no)
             ElseIf no < 100 Then
-                b += Math.Cos(x + 1 Mod no)
+                b += Math.Cos((x + 1) Mod no)
             ElseIf no < 110 Then
-                b -= Math.Cos(x + 1 Mod no)
+                b -= Math.Cos((x + 1) Mod no)
             ElseIf no < 120 Then
                 b += Math.Sin(x + 1)
             ElseIf no < 130 Then

@@ -53,6 +53,25 @@ Public Class ScreenTests
     End Sub
 
     <Fact>
+    Public Sub ThreeSosCallsForTheOpenWreckAllCompleteAndPay()
+        GalaxyTests.NewGame()
+        Dim money = GameHost.Run(Function()
+                                     ' Taken by calls from Alpha Centauri A (star 1).
+                                     PCInfo.StarNo = 1
+                                     Quest_Menu.QSTS.Clear()
+                                     For i = 1 To 3
+                                         Quest_Menu.RNGQuest("SOS", 2)
+                                     Next
+                                     WreckedShip.alientype = 2
+                                     Return PlayerSettings.Moneys
+                                 End Function)
+        GameHost.Start(Function() {New WreckedShip})
+        GameHost.Frames(3)
+        Assert.Empty(GameHost.Run(Function() Quest_Menu.QSTS.ToArray()))
+        Assert.True(GameHost.Run(Function() PlayerSettings.Moneys) > money)
+    End Sub
+
+    <Fact>
     Public Sub ScreensAddedOrUnloadedDuringAnUpdateChangeTheStackAfterThePass()
         Dim b As New Probe("B")
         Dim a As New Probe("A")

@@ -330,7 +330,7 @@ Public Class Battle : Inherits BaseScreen
 
         spritebatch.draw(Textures.SS, New Rectangle(398, 24, 500, 20), New Rectangle(183, 1, 1, 5), New Color(50, 50, 50))
         ' The width scales to 500 px, so 50 of 100 HP fills 250 px.
-        spritebatch.draw(Textures.SS, New Rectangle(398, 24, HP / HPmax * 500, 20), New Rectangle(183, 1, 1, 5), New Color(HPmax - (HP * 2), HP * 2, 0))
+        spritebatch.draw(Textures.SS, New Rectangle(398, 24, HP / HPmax * 500, 20), New Rectangle(183, 1, 1, 5), New Color(CInt((HPmax - HP) * 2), CInt(HP * 2), 0))
         spritebatch.draw(Textures.SS, New Rectangle(370, 20, 52, 28), New Rectangle(170, 0, 13, 7), Color.White)
 
         If oktogo = True Then

@@ -241,8 +241,9 @@ Public Class Fight_Drone
                             ' Removing shifts the later indices, so the loop exits. Only one dead
                             ' drone is paid out and removed per tick.
                             Emenies.RemoveAt(i)
-                            GUI.moneyschange += RNG.Free(50, 400)
-                            PlayerSettings.Moneys += GUI.moneyschange
+                            Dim reward As Integer = RNG.Free(50, 400)
+                            GUI.moneyschange += reward
+                            PlayerSettings.Moneys += reward
                             PlayerSettings.Ores(RNG.Free(0, 3)) += RNG.Free(5, 20)
                             Exit For
                         End If

@@ -87,7 +87,7 @@ Public Class InsideArm : Inherits BaseScreen
             For i = 0 To Panels.Length - 1
                 Panels(i).X -= 15
                 If (Panels(i).X < -720) Then
-                    Panels(i).X += 2880
+                    Panels(i).X += 720 * Panels.Length
                     Panels(i).Y = RNG.Free(0, 3)
                 End If
             Next
@@ -183,8 +183,9 @@ Public Class InsideArm : Inherits BaseScreen
                         ' The loop exits after a removal because later indexes have shifted. Only
                         ' one destroyed drone pays out per tick.
                         Emenies.RemoveAt(i)
-                        GUI.moneyschange += RNG.Free(50, 400)
-                        PlayerSettings.Moneys += GUI.moneyschange
+                        Dim reward As Integer = RNG.Free(50, 400)
+                        GUI.moneyschange += reward
+                        PlayerSettings.Moneys += reward
                         PlayerSettings.Ores(RNG.Free(0, 3)) += RNG.Free(5, 20)
                         Exit For
                     End If

@@ -94,8 +94,8 @@ Public Class InsideArm
                 Panels(q).X -= 15
                 If Panels(q).X < -720 Then
                     ' A panel is moved right when it leaves on the left, for example from -735 to
-                    ' 2145.
-                    Panels(q).X += 2880
+                    ' 3585.
+                    Panels(q).X += 720 * Panels.Length
                     ' Y holds the tile index used in Draw. Values outside 0 to 3 draw nothing.
                     Panels(q).Y = RNG.Free(0, 3)
                 End If
@@ -193,8 +193,9 @@ Public Class InsideArm
                         ' Removing the drone shifts the list, so the loop stops here. Only one
                         ' drone is paid out per step.
                         Emenies.RemoveAt(w)
-                        GUI.moneyschange += RNG.Free(50, 400)
-                        PlayerSettings.Moneys += GUI.moneyschange
+                        Dim reward As Integer = RNG.Free(50, 400)
+                        GUI.moneyschange += reward
+                        PlayerSettings.Moneys += reward
                         PlayerSettings.Ores(RNG.Free(0, 3)) += RNG.Free(5, 20)
                         Exit For
                     End If

@@ -124,7 +124,7 @@ Public Class Drone_Chase : Inherits BaseScreen
                     Exit For
                 End If
                 For j = 0 To Drones.Length - 1
-                    If Bullets(i).Pos.X - 3 < Drones(j).Pos.X + 12 And Bullets(i).Pos.X + 3 > Drones(j).Pos.X - 1 And Bullets(i).Pos.Y - 1 < Drones(j).Pos.Y + 14 And Bullets(i).Pos.Y + 4 > Drones(j).Pos.Y - 9 Then
+                    If Not Drones(j).Dead And Bullets(i).Pos.X - 3 < Drones(j).Pos.X + 12 And Bullets(i).Pos.X + 3 > Drones(j).Pos.X - 12 And Bullets(i).Pos.Y - 1 < Drones(j).Pos.Y + 14 And Bullets(i).Pos.Y + 4 > Drones(j).Pos.Y - 9 Then
                         Drones(j).HP -= PlayerSettings.Damage
                         Bullets.RemoveAt(i)
                         dead = True

@@ -297,7 +297,7 @@ Public Class Supernova
                 End If
             ElseIf Math.Abs(offset.Y) > 49800 Then
                 If offset.Y > 0 Then
-                    vvel -= 5
+                    vvel -= 10
                 Else
                     vvel -= -10
                 End If

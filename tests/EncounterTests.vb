@@ -112,6 +112,25 @@ Public Class EncounterTests
     End Sub
 
     <Fact>
+    Public Sub ADroneShotDownWhileAnEarlierRewardStillShowsPaysOnlyItsOwnReward()
+        GalaxyTests.NewGame()
+        GameHost.Start(Function() {New Fight_Drone})
+        ' One drone is left, just shot down.
+        GameHost.Run(Sub()
+                         Fight_Drone.Emenies.RemoveRange(1, Fight_Drone.Emenies.Count - 1)
+                         Fight_Drone.Emenies(0).HP = 0
+                         Fight_Drone.Emenies(0).Explode()
+                         Fight_Drone.Bulletz.Clear()
+                         ' A reward of 1000 paid a moment ago is still counting down on the HUD.
+                         GUI.moneyschange = 1000
+                     End Sub)
+        Dim money = GameHost.Run(Function() PlayerSettings.Moneys)
+        GameHost.Frames(60)
+        Assert.Equal(0, GameHost.Run(Function() Fight_Drone.Emenies.Count))
+        Assert.InRange(GameHost.Run(Function() PlayerSettings.Moneys) - money, 50, 400)
+    End Sub
+
+    <Fact>
     Public Sub MothershipBattleAtEimajAddsACoreMissilesAndOres()
         GalaxyTests.NewGame()
         MapOnStar1(Sub(s) s.Name = "Eimaj")

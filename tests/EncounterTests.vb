@@ -263,6 +263,33 @@ Public Class EncounterTests
         Assert.Equal(999, GameHost.Run(Function() PlayerSettings.StoryProg))
     End Sub
     <Fact>
+    Public Sub EscapeRunDoorsHitOnlyWhereTheyAreDrawn()
+        GalaxyTests.NewGame()
+        ' The chain's Intro makes the starfield that the later stages draw.
+        GameHost.Start(Function() {New Intro})
+        GameHost.Start(Function() {New FlyingThroughFS})
+        ' In the escape, one door sits at the given X (moved 10 left per step) over the ship's row.
+        Dim doorAt = Sub(x As Integer)
+                         GameHost.Run(Sub()
+                                          Dim sc = ScreenManager.FindSc("FlyingThroughFS")
+                                          SetField(sc, "leaving", True)
+                                          SetField(sc, "outdist", 3000)
+                                          FlyingThroughFS.player = New Vector2(400, 360)
+                                          Dim doors = Field(Of Array)(sc, "Doors")
+                                          For Each d In doors : d.Pos = New Vector2(5000, 300) : Next
+                                          doors(0).Pos = New Vector2(x + 10, 300)
+                                      End Sub)
+                         GameHost.Frames(1)
+                     End Sub
+        ' A 25 px wide door passing 115 px behind the ship misses it.
+        doorAt(260)
+        Assert.Equal("FlyingThroughFS", GameHost.Screens().Last())
+        Assert.True(GameHost.Run(Function() PlayerSettings.HP) > 0)
+        ' A door on the ship ends the run.
+        doorAt(400)
+        Assert.Equal({"Game Over"}, GameHost.Screens())
+    End Sub
+    <Fact>
     Public Sub WreckOnTheSosMarkerGivesOneFindAndTheStoryStep()
         GalaxyTests.NewGame()
         GameHost.Run(Sub()

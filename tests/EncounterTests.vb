@@ -323,6 +323,30 @@ Public Class EncounterTests
     End Sub
 
     <Fact>
+    Public Sub WreckFindIsTakenInTheSecondRoomWhereItIsShown()
+        GalaxyTests.NewGame()
+        GameHost.Run(Sub() WreckedShip.alientype = 2)
+        GameHost.Start(Function() {New WreckedShip})
+        ' A Djelv wreck that rolled two Food Notes.
+        GameHost.Run(Sub()
+                         Dim sc = ScreenManager.FindSc("WreckedShip")
+                         SetField(sc, "itemname", "Food Note")
+                         SetField(sc, "OGitemname", "Food Note")
+                         SetField(sc, "itemam", 2)
+                     End Sub)
+        Dim notes = Count("Food Note")
+        ' Looking around the hall finds nothing.
+        GameHost.Press(Keys.Enter)
+        GameHost.Press(Keys.Enter)
+        Assert.Equal(notes, Count("Food Note"))
+        ' Through the second door, the box reports the find and the find is taken.
+        GameHost.Run(Sub() WreckedShip.player = New Rectangle(560, 460, 54, 136))
+        GameHost.Press(Keys.W)
+        GameHost.Press(Keys.Enter)
+        Assert.Equal(notes + 2, Count("Food Note"))
+    End Sub
+
+    <Fact>
     Public Sub QuasarRadiatesScienceItemsGivesOresAndIsLeftByWarpTo()
         GalaxyTests.NewGame()
         GameHost.Run(Sub() PlayerSettings.AddToInv("Science Sheets", 1))

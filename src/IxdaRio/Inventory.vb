@@ -65,7 +65,7 @@ Public Class Inventory
         Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(398, 24 - offset, 500, 20), New Rectangle(183, 1, 1, 5), Color.Black)
         ' Width scales HP/HPmax to 500 px, so HP 50 of HPmax 100 gives 250 px. HPmax must not be
         ' zero. The red part falls and the green part rises as HP goes up.
-        Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(398, 24 - offset, CInt(PlayerSettings.HP / PlayerSettings.HPmax * 500), 20), New Rectangle(183, 1, 1, 5), New Color(PlayerSettings.HPmax - (PlayerSettings.HP * 2), PlayerSettings.HP * 2, 0))
+        Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(398, 24 - offset, CInt(PlayerSettings.HP / PlayerSettings.HPmax * 500), 20), New Rectangle(183, 1, 1, 5), New Color(CInt((PlayerSettings.HPmax - PlayerSettings.HP) * 2), CInt(PlayerSettings.HP * 2), 0))
         'Sattellite
         Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(370, 20 - offset, 52, 28), New Rectangle(170, 0, 13, 7), Color.White)
         ' The origin (10.5, 9) is the centre of the 21x18 source rectangle, so the sprite spins in

@@ -80,6 +80,7 @@ Public Class Rover_Menu
                     If MPS2.deathtype = 0 Then
                         ' Re-checked because state may have changed since the menu was built.
                         If Landing.released And Math.Abs(Rover.xhi + 14) < 40 Then
+                            Rover.mine.Stop()
                             Landing.released = False
                             ' The probe moves by half the rover's offset, and the rover's position
                             ' resets to 0.

@@ -59,8 +59,9 @@ Public Class Rover
                 If stait = 1 Or stait = 7 Then
                     Landing.exx += 1
                     countdown += 1
-                    ' gloffset shifts one step per 25 movement steps. The motor adds a second step
-                    ' per frame, doubling speed for the same 0.07 energy.
+                    ' Both directions share countdown as a signed tally, so gloffset shifts one step
+                    ' per 25 steps of net movement. The motor adds a second step per frame, doubling
+                    ' speed for the same 0.07 energy.
                     If countdown = 25 Then
                         gloffset += 1 : countdown = 0
                     End If
@@ -85,15 +86,15 @@ Public Class Rover
                 attmpt = False
                 If stait = 1 Or stait = 7 Then
                     Landing.exx -= 1
-                    countdown += 1
-                    If countdown = 25 Then
+                    countdown -= 1
+                    If countdown = -25 Then
                         gloffset -= 1 : countdown = 0
                     End If
                     xhi += 2
                     If PlayerSettings.InInv("Hefty Rover Motor") Then
                         Landing.exx -= 1
-                        countdown += 1
-                        If countdown = 25 Then
+                        countdown -= 1
+                        If countdown = -25 Then
                             gloffset -= 1 : countdown = 0
                         End If
                         xhi += 2

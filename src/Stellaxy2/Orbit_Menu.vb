@@ -87,7 +87,7 @@ Public Class Orbit_Menu
 
         'Sattelite menu
         Sattmy("Back To Parent", True)
-        Sattmy("Send Probe", True)
+        Sattmy("Send Probe", Entries(2).Enabled)
         Sattmy("Info", True)
         Sattmy("Continue", True)
 
@@ -229,7 +229,7 @@ Public Class Orbit_Menu
                                             MenuSelect = 1
                                         End If
                                         'and 2 = check for land
-                                        If DataBase.CB_SunSS(PCInfo.Body).landable = True Then
+                                        If DataBase.CB_SunSS(PCInfo.Body).landable = True And PlayerSettings.probes > 0 Then
                                             Entries(2).Enabled = True
                                             MenuSelect = 0
                                         Else
@@ -248,7 +248,7 @@ Public Class Orbit_Menu
                                             MenuSelect = 1
                                         End If
                                         'and 2 = check for land
-                                        If DataBase.CB_StarModule(PCInfo.Body).landable = True Then
+                                        If DataBase.CB_StarModule(PCInfo.Body).landable = True And PlayerSettings.probes > 0 Then
                                             Entries(2).Enabled = True
                                             MenuSelect = 0
                                         Else
@@ -352,6 +352,7 @@ Public Class Orbit_Menu
                                 PCInfo.Body = i
                                 PCInfo.BodyName = DataBase.CB_SunSS(i).Name
                                 naame = tmp
+                                SattMenu(1).Enabled = DataBase.CB_SunSS(i).landable And PlayerSettings.probes > 0
                                 which = 2
                                 MenuSelect = 0
                                 Exit For
@@ -364,6 +365,7 @@ Public Class Orbit_Menu
                                 PCInfo.Body = i
                                 PCInfo.BodyName = DataBase.CB_StarModule(i).Name
                                 naame = tmp
+                                SattMenu(1).Enabled = DataBase.CB_StarModule(i).landable And PlayerSettings.probes > 0
                                 which = 2
                                 MenuSelect = 0
                                 Exit For
@@ -416,9 +418,7 @@ Public Class Orbit_Menu
 
                                 'Update Sattelites
                                 loadsatts()
-                                ' Only landability is checked here. The constructor's check also
-                                ' requires a probe in stock.
-                                If DataBase.CB_SunSS(newpar).landable = True Then
+                                If DataBase.CB_SunSS(newpar).landable = True And PlayerSettings.probes > 0 Then
                                     Entries(2).Enabled = True
                                     MenuSelect = 0
                                 Else
@@ -438,7 +438,7 @@ Public Class Orbit_Menu
 
                                 'Update Sattelites
                                 loadsatts()
-                                If DataBase.CB_StarModule(newpar).landable = True Then
+                                If DataBase.CB_StarModule(newpar).landable = True And PlayerSettings.probes > 0 Then
                                     Entries(2).Enabled = True
                                     MenuSelect = 0
                                 Else
@@ -449,6 +449,8 @@ Public Class Orbit_Menu
 
 
                     Case 1 'Probe sendy
+                        ' A satellite's menu can open on this entry while it is disabled.
+                        If Not SattMenu(1).Enabled Then Exit Select
                         MPS2.deathtype = 0
                         ScreenManager.AddScreen(New Descend())
                         GUI.Format = 6

@@ -208,6 +208,26 @@ Public Class PlanetTests
     End Sub
 
     <Fact>
+    Public Sub TheLastProbeLostOnAMoonLeavesNoProbeToSend()
+        NewGame()
+        Descend(10)
+        GameHost.Press(Keys.Enter)
+        GameHost.Run(Sub() PlayerSettings.probes = 1)
+        GameHost.Run(Sub() PlayerSettings.Difficulty = 1)
+        For i = 0 To 100
+            If State().dead > 0 Then Exit For
+            GameHost.Frames(20)
+        Next
+        GameHost.Frames(60)
+        Assert.Equal({"Orbit", "Omenu"}, GameHost.Screens())
+        Assert.Equal(0, GameHost.Run(Function() PlayerSettings.probes))
+        ' The Moon's menu opens on its satellite actions with Send Probe selected.
+        GameHost.Press(Keys.Enter)
+        Assert.Equal({"Orbit", "Omenu"}, GameHost.Screens())
+        Assert.Equal(0, GameHost.Run(Function() PlayerSettings.probes))
+    End Sub
+
+    <Fact>
     Public Sub MiningCapsEachOreAndAnEmptyBatteryRecallsTheRover()
         LandAndRelease(4)
         GameHost.Run(Sub()

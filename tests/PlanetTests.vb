@@ -228,6 +228,17 @@ Public Class PlanetTests
     End Sub
 
     <Fact>
+    Public Sub ADryBodyLandedAfterAnOceanWorldHasNoOcean()
+        NewGame()
+        Descend(3)
+        GameHost.Press(Keys.Enter)
+        Assert.True(GameHost.Run(Function() MPS2.hasocean))
+        Descend(4)
+        GameHost.Press(Keys.Enter)
+        Assert.False(GameHost.Run(Function() MPS2.hasocean))
+    End Sub
+
+    <Fact>
     Public Sub MiningCapsEachOreAndAnEmptyBatteryRecallsTheRover()
         LandAndRelease(4)
         GameHost.Run(Sub()

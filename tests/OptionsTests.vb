@@ -141,7 +141,8 @@ Public Class OptionsTests
     <Fact>
     Public Sub QuitEndsTheProgram()
         Dim dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "quit" & Guid.NewGuid().ToString("N"))).FullName
-        Dim said = PlayGame(dir, "Return Return Up Return", "for i in $(seq 40); do kill -0 $g 2>/dev/null || break; sleep 0.5; done; kill -0 $g 2>/dev/null || echo ended")
+        ' The menu slides in for about 3 s and moves its cursor only once it is shown, so Up waits.
+        Dim said = PlayGame(dir, "Return Return sleep 4 key --delay 500 Up Return", "for i in $(seq 40); do kill -0 $g 2>/dev/null || break; sleep 0.5; done; kill -0 $g 2>/dev/null || echo ended")
         Assert.Contains("ended", said)
     End Sub
 
@@ -153,7 +154,7 @@ Public Class OptionsTests
         File.WriteAllText(dir & "\Save\Sav.evraro", "")
         File.WriteAllText(Path.Combine(dir & "\Save\Mods", "bad", "bad_AL.SGM"), "##:x")
         ' The message box is a window of the game's name with no class, unlike the game window.
-        Dim said = PlayGame(dir, "Return Return Return", "for i in $(seq 60); do xwininfo -root -children | grep -q '"": ()' && break; sleep 0.25; done; xwininfo -root -children")
+        Dim said = PlayGame(dir, "Return Return sleep 4 key --delay 500 Return", "for i in $(seq 60); do xwininfo -root -children | grep -q '"": ()' && break; sleep 0.25; done; xwininfo -root -children")
         Dim text = File.ReadAllText(dir & "\Save\Crash.txt")
         Assert.Contains("**Advanced Info**", text)
         Assert.Contains("InvalidCastException", text)

@@ -112,6 +112,25 @@ Public Class EncounterTests
     End Sub
 
     <Fact>
+    Public Sub ADroneShotDownWhileAnEarlierRewardStillShowsPaysOnlyItsOwnReward()
+        GalaxyTests.NewGame()
+        GameHost.Start(Function() {New Fight_Drone})
+        ' One drone is left, just shot down.
+        GameHost.Run(Sub()
+                         Fight_Drone.Emenies.RemoveRange(1, Fight_Drone.Emenies.Count - 1)
+                         Fight_Drone.Emenies(0).HP = 0
+                         Fight_Drone.Emenies(0).Explode()
+                         Fight_Drone.Bulletz.Clear()
+                         ' A reward of 1000 paid a moment ago is still counting down on the HUD.
+                         GUI.moneyschange = 1000
+                     End Sub)
+        Dim money = GameHost.Run(Function() PlayerSettings.Moneys)
+        GameHost.Frames(60)
+        Assert.Equal(0, GameHost.Run(Function() Fight_Drone.Emenies.Count))
+        Assert.InRange(GameHost.Run(Function() PlayerSettings.Moneys) - money, 50, 400)
+    End Sub
+
+    <Fact>
     Public Sub MothershipBattleAtEimajAddsACoreMissilesAndOres()
         GalaxyTests.NewGame()
         MapOnStar1(Sub(s) s.Name = "Eimaj")
@@ -244,6 +263,33 @@ Public Class EncounterTests
         Assert.Equal(999, GameHost.Run(Function() PlayerSettings.StoryProg))
     End Sub
     <Fact>
+    Public Sub EscapeRunDoorsHitOnlyWhereTheyAreDrawn()
+        GalaxyTests.NewGame()
+        ' The chain's Intro makes the starfield that the later stages draw.
+        GameHost.Start(Function() {New Intro})
+        GameHost.Start(Function() {New FlyingThroughFS})
+        ' In the escape, one door sits at the given X (moved 10 left per step) over the ship's row.
+        Dim doorAt = Sub(x As Integer)
+                         GameHost.Run(Sub()
+                                          Dim sc = ScreenManager.FindSc("FlyingThroughFS")
+                                          SetField(sc, "leaving", True)
+                                          SetField(sc, "outdist", 3000)
+                                          FlyingThroughFS.player = New Vector2(400, 360)
+                                          Dim doors = Field(Of Array)(sc, "Doors")
+                                          For Each d In doors : d.Pos = New Vector2(5000, 300) : Next
+                                          doors(0).Pos = New Vector2(x + 10, 300)
+                                      End Sub)
+                         GameHost.Frames(1)
+                     End Sub
+        ' A 25 px wide door passing 115 px behind the ship misses it.
+        doorAt(260)
+        Assert.Equal("FlyingThroughFS", GameHost.Screens().Last())
+        Assert.True(GameHost.Run(Function() PlayerSettings.HP) > 0)
+        ' A door on the ship ends the run.
+        doorAt(400)
+        Assert.Equal({"Game Over"}, GameHost.Screens())
+    End Sub
+    <Fact>
     Public Sub WreckOnTheSosMarkerGivesOneFindAndTheStoryStep()
         GalaxyTests.NewGame()
         GameHost.Run(Sub()
@@ -274,6 +320,30 @@ Public Class EncounterTests
         GameHost.Hold(Keys.A, 20)
         GameHost.Hold(Keys.A, 70)
         Assert.Equal("Galaxy Map", GameHost.Screens().Last())
+    End Sub
+
+    <Fact>
+    Public Sub WreckFindIsTakenInTheSecondRoomWhereItIsShown()
+        GalaxyTests.NewGame()
+        GameHost.Run(Sub() WreckedShip.alientype = 2)
+        GameHost.Start(Function() {New WreckedShip})
+        ' A Djelv wreck that rolled two Food Notes.
+        GameHost.Run(Sub()
+                         Dim sc = ScreenManager.FindSc("WreckedShip")
+                         SetField(sc, "itemname", "Food Note")
+                         SetField(sc, "OGitemname", "Food Note")
+                         SetField(sc, "itemam", 2)
+                     End Sub)
+        Dim notes = Count("Food Note")
+        ' Looking around the hall finds nothing.
+        GameHost.Press(Keys.Enter)
+        GameHost.Press(Keys.Enter)
+        Assert.Equal(notes, Count("Food Note"))
+        ' Through the second door, the box reports the find and the find is taken.
+        GameHost.Run(Sub() WreckedShip.player = New Rectangle(560, 460, 54, 136))
+        GameHost.Press(Keys.W)
+        GameHost.Press(Keys.Enter)
+        Assert.Equal(notes + 2, Count("Food Note"))
     End Sub
 
     <Fact>

@@ -99,6 +99,27 @@ Public Class FlightTests
     End Sub
 
     <Fact>
+    Public Sub EscapeFromTheMenuLetsASupernovaFieldFlyOn()
+        GalaxyTests.NewGame()
+        GameHost.Run(Sub() PCInfo.POS_GM = New Point(614, 368))
+        GameHost.Start(Function() {New Galaxy_Map})
+        GameHost.Run(Sub() Stars.Locations(1).Name &= " Quasar")
+        GameHost.Frames(3)
+        GameHost.Press(Keys.Enter)
+        Assert.Equal("Supernova", GameHost.Screens().Last())
+        GameHost.Frames(130)
+        GameHost.Press(Keys.Enter)
+        Assert.Equal("CBMenu", GameHost.Screens().Last())
+        ' Escape closes the menu as Exit does, and the field takes input again.
+        GameHost.Press(Keys.Escape)
+        Assert.DoesNotContain("CBMenu", GameHost.Screens())
+        Assert.False(GameHost.Run(Function() Supernova.freeze))
+        Dim fuel = GameHost.Run(Function() PlayerSettings.ShipFuel)
+        GameHost.Hold(Keys.W, 3)
+        Assert.True(GameHost.Run(Function() PlayerSettings.ShipFuel) < fuel)
+    End Sub
+
+    <Fact>
     Public Sub CometPickupGivesItsItem()
         FlySun()
         Assert.False(PlayerSettings.InInv("Comet Ice"))
@@ -119,6 +140,25 @@ Public Class FlightTests
         GameHost.Press(Keys.Enter)
         Assert.True(PlayerSettings.InInv("Comet Ice"))
         Assert.Equal("None", PCInfo.BodyName)
+    End Sub
+
+    <Fact>
+    Public Sub AGreyCometOnABandEdgeGivesItsOre()
+        FlySun()
+        Dim ores = PlayerSettings.Ores(3)
+        GameHost.Run(Sub()
+                         SunSS.offset = New Point(30000, 30000)
+                         Dim c = CType(ScreenManager.FindSc("SunSS"), SunSS).cmts(0)
+                         c.Pos = New Vector2(640 - 30000, 360 - 30000)
+                         c.Vel = Vector2.Zero
+                         c.Config = New Point(5, 5) : c.Sizeme()
+                         ' Each channel scales to 50 / 25 = 2, where two grey bands meet.
+                         c.tail = New Color(50, 50, 50, 128)
+                     End Sub)
+        GameHost.Frames(3)
+        Assert.Equal("Comet*", PCInfo.BodyName)
+        GameHost.Press(Keys.Enter)
+        Assert.True(PlayerSettings.Ores(3) > ores)
     End Sub
 
     <Fact>

@@ -76,6 +76,24 @@ Public Class GalaxyTests
     End Sub
 
     <Fact>
+    Public Sub TripToAQuestWreckCostsFuelForItsDistance()
+        NewGame()
+        GameHost.Run(Sub()
+                         Quest_Menu.Items.Clear()
+                         Quest_Menu.Items.Add(New Quest With {.Name = "We require any assistance available to save us!", .Description = "An SOS recieved from (100,200)",
+                                              .Objective = 0, .Goal = 24, .Destination = "A Ship", .Destination2 = "N/a", .RewardNam = "StQ", .galaxy = 0})
+                     End Sub)
+        OpenMap(New Point(535, 155))
+        Assert.Equal("Wrecked Ship!", GameHost.Run(Function() PCInfo.StarName))
+        Dim cost = GameHost.Run(Function() Maths.Distance(Stars.Locations(PCInfo.StarNoNe).loca, New Vector2(100, 200)) * PlayerSettings.consumption)
+        Assert.True(cost > 1)
+        Dim fuel = GameHost.Run(Function() PlayerSettings.ShipFuel)
+        GameHost.Press(Keys.Enter)
+        Assert.Equal("WreckedShip", GameHost.Screens().Last())
+        Assert.Equal(fuel - cost, GameHost.Run(Function() PlayerSettings.ShipFuel), 0.01)
+    End Sub
+
+    <Fact>
     Public Sub WormholeMovesTheMapToItsExit()
         NewGame()
         OpenMap(New Point(635, 655))
@@ -127,6 +145,23 @@ Public Class GalaxyTests
         GameHost.Press(Keys.Enter)
         Assert.Equal({"Galaxy View"}, GameHost.Screens())
         GameHost.Frames(3)
+        GameHost.Press(Keys.Enter)
+        Assert.Equal({"Galaxy Map"}, GameHost.Screens())
+        Assert.Equal(1, GameHost.Run(Function() PCInfo.Galaxy))
+    End Sub
+
+    <Fact>
+    Public Sub MapMenuWithoutAnFtlEngineCannotGoFtl()
+        NewGame()
+        GameHost.Run(Sub()
+                         PlayerSettings.EngineType = 3
+                         PCInfo.Galaxy = 1
+                     End Sub)
+        OpenMap(New Point(635, 655))
+        Assert.Equal("None Selected", GameHost.Run(Function() PCInfo.StarName))
+        GameHost.Press(Keys.Enter)
+        Assert.Contains("GMmenu", GameHost.Screens())
+        ' Outside the Milky Way only Exit is enabled, so Enter closes the menu.
         GameHost.Press(Keys.Enter)
         Assert.Equal({"Galaxy Map"}, GameHost.Screens())
         Assert.Equal(1, GameHost.Run(Function() PCInfo.Galaxy))

@@ -208,6 +208,37 @@ Public Class PlanetTests
     End Sub
 
     <Fact>
+    Public Sub TheLastProbeLostOnAMoonLeavesNoProbeToSend()
+        NewGame()
+        Descend(10)
+        GameHost.Press(Keys.Enter)
+        GameHost.Run(Sub() PlayerSettings.probes = 1)
+        GameHost.Run(Sub() PlayerSettings.Difficulty = 1)
+        For i = 0 To 100
+            If State().dead > 0 Then Exit For
+            GameHost.Frames(20)
+        Next
+        GameHost.Frames(60)
+        Assert.Equal({"Orbit", "Omenu"}, GameHost.Screens())
+        Assert.Equal(0, GameHost.Run(Function() PlayerSettings.probes))
+        ' The Moon's menu opens on its satellite actions with Send Probe selected.
+        GameHost.Press(Keys.Enter)
+        Assert.Equal({"Orbit", "Omenu"}, GameHost.Screens())
+        Assert.Equal(0, GameHost.Run(Function() PlayerSettings.probes))
+    End Sub
+
+    <Fact>
+    Public Sub ADryBodyLandedAfterAnOceanWorldHasNoOcean()
+        NewGame()
+        Descend(3)
+        GameHost.Press(Keys.Enter)
+        Assert.True(GameHost.Run(Function() MPS2.hasocean))
+        Descend(4)
+        GameHost.Press(Keys.Enter)
+        Assert.False(GameHost.Run(Function() MPS2.hasocean))
+    End Sub
+
+    <Fact>
     Public Sub MiningCapsEachOreAndAnEmptyBatteryRecallsTheRover()
         LandAndRelease(4)
         GameHost.Run(Sub()
@@ -369,5 +400,19 @@ Public Class PlanetTests
         GameHost.Press(Keys.Enter)
         Assert.Equal(money + 200, GameHost.Run(Function() PlayerSettings.Moneys))
         Assert.DoesNotContain("Racing", GameHost.Screens())
+    End Sub
+
+    <Fact>
+    Public Sub ThrustHeldThroughTheRaceCountdownBurnsNoFuelAndBuildsNoSpeed()
+        NewGame()
+        OtherStar()
+        GameHost.Start(Function() {New Racing})
+        Dim race = GameHost.Run(Function() ScreenManager.FindSc("Racing"))
+        Dim fuel = GameHost.Run(Function() PlayerSettings.ShipFuel)
+        ' The countdown drops 5 a frame from 1000; W is held for most of it.
+        GameHost.Hold(Keys.W, 150)
+        Assert.True(GameHost.Run(Function() CInt(GetType(Racing).GetField("cooldown", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(race))) > 0)
+        Assert.Equal(fuel, GameHost.Run(Function() PlayerSettings.ShipFuel))
+        Assert.Equal(0.0F, GameHost.Run(Function() CSng(GetType(Racing).GetField("vvel", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(race))))
     End Sub
 End Class

@@ -1,7 +1,7 @@
 Namespace Stellaxy2
 ''' <summary>
-''' Empty in the first commit, where it stood in Ship.2.vb beside that file's copies of Shop and
-''' Taking_Off; it has its own file so it builds without them.
+''' Empty in the first commit, where it stood beside the copies of Shop and Taking_Off now in
+''' Taking_Off.vb; it has its own file so it builds without them.
 ''' </summary>
 Public Class Docked
 

@@ -323,7 +323,7 @@ Public Class PlanetTests
     ''' <summary>CityView's residents (private), the one index that holds a quest or -1.</summary>
     Private Shared Function QuestGiver() As (x As Integer, i As Integer)
         Return GameHost.Run(Function()
-                                Dim r = CType(GetType(CityView).GetField("Reisdents", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(ScreenManager.FindSc("CityView")), Entity())
+                                Dim r = CType(GetType(CityView).GetField("Residents", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(ScreenManager.FindSc("CityView")), Entity())
                                 ' The last resident within 20 px of the player is the one selected.
                                 For i = 0 To r.Length - 1
                                     Dim x = r(i).Location.X

@@ -34,7 +34,7 @@ Public Class CityView
     ''' <summary>
     ''' Upper bound 10, so 11 residents unless the constructor shrinks the array.
     ''' </summary>
-    Private Reisdents(10) As Entity
+    Private Residents(10) As Entity
     Private atshop As Boolean = False
     Private FoundTXT As String = ""
     ''' <summary>
@@ -224,7 +224,7 @@ Public Class CityView
                     Hasshop = 1
                     ' Species 13 has exactly one resident, placed at X 660 below. That puts the
                     ' resident in front of the single shop drawn at 640–732.
-                    ReDim Reisdents(0)
+                    ReDim Residents(0)
                 Case 14
                     Hasshop = RNG.Free(0, 6)
                 Case 15
@@ -234,45 +234,45 @@ Public Class CityView
                 Case Else
                     Hasshop = -1
             End Select
-            For I = 0 To Reisdents.Length - 1
-                Reisdents(I) = New Entity
-                Reisdents(I).Location = New Vector2(RNG.Free(100, 1150), 490)
+            For I = 0 To Residents.Length - 1
+                Residents(I) = New Entity
+                Residents(I).Location = New Vector2(RNG.Free(100, 1150), 490)
                 ' Species 7 residents stand in a fixed row 110 px apart, from 50 to 1150, instead
                 ' of at random spots.
-                If DBalien = 7 Then Reisdents(I).Location = New Vector2(50 + (I * 110), 490)
+                If DBalien = 7 Then Residents(I).Location = New Vector2(50 + (I * 110), 490)
                 Select Case DBalien
                     Case 0
-                        Reisdents(I).Speech = Human_Speech.Sellin()
+                        Residents(I).Speech = Human_Speech.Sellin()
                     Case 2
-                        Reisdents(I).Speech = Djelv_Speech.Sellin()
+                        Residents(I).Speech = Djelv_Speech.Sellin()
                     Case 3
-                        Reisdents(I).Speech = Ourti_Speech.Sellin()
+                        Residents(I).Speech = Ourti_Speech.Sellin()
                     Case 4
-                        Reisdents(I).Speech = Blob_Speech.Sellin()
+                        Residents(I).Speech = Blob_Speech.Sellin()
                     Case 13
-                        Reisdents(I).Speech = Smokg_Speech.Sellin()
-                        Reisdents(I).Location.X = 660
+                        Residents(I).Speech = Smokg_Speech.Sellin()
+                        Residents(I).Location.X = 660
                     Case 10
-                        Reisdents(I).Speech = Ryz_Speech.Sellin()
+                        Residents(I).Speech = Ryz_Speech.Sellin()
                     Case Else
-                        Reisdents(I).Speech = Speech_Module.Sellin(DBalien)
+                        Residents(I).Speech = Speech_Module.Sellin(DBalien)
                 End Select
                 ' The String/CBool round trip gives the same result as Contains("race"). Only
                 ' species 10 turns such lines into quests, and for that species a quest starts a
                 ' race in HandleInput.
-                If CBool(Reisdents(I).Speech.Contains("race").ToString.ToLower) And DBalien = 10 Then
-                    Reisdents(I).Quest = True
+                If CBool(Residents(I).Speech.Contains("race").ToString.ToLower) And DBalien = 10 Then
+                    Residents(I).Quest = True
                 Else
-                    Reisdents(I).Quest = False
+                    Residents(I).Quest = False
                 End If
                 ' Any resident of any species may also get a quest from this separate roll (values
                 ' above 290).
-                If RNG.Free(0, 300) > 290 Then Reisdents(I).Quest = True
+                If RNG.Free(0, 300) > 290 Then Residents(I).Quest = True
             Next
         Else
             ' A ruined city keeps one slot so the array is never empty, but the slot is left
-            ' Nothing. Code that reads Reisdents has to check destroyed first.
-            ReDim Reisdents(0)
+            ' Nothing. Code that reads Residents has to check destroyed first.
+            ReDim Residents(0)
             Select Case DBalien
                 Case 0
                     Hasshop = RNG.Free(0, 8)
@@ -346,17 +346,17 @@ Public Class CityView
                     Case 10
                         ' The quest flag is cleared so the same resident cannot start a second
                         ' race.
-                        If Reisdents(sel).Quest = True Then
-                            Reisdents(sel).Quest = False
+                        If Residents(sel).Quest = True Then
+                            Residents(sel).Quest = False
                             DataBase.Aliens(DBalien).Interacted = True
                             ScreenManager.AddScreen(New Racing)
                         End If
                     Case Else
 
-                        If Reisdents(sel).Quest = True Then
-                            Reisdents(sel).Speech = "I gave you a quest!"
+                        If Residents(sel).Quest = True Then
+                            Residents(sel).Speech = "I gave you a quest!"
                             Quest_Menu.RNGQ("Destination", -1)
-                            Reisdents(sel).Quest = False
+                            Residents(sel).Quest = False
                         End If
                         DataBase.Aliens(DBalien).Interacted = True
 
@@ -487,8 +487,8 @@ Public Class CityView
             ' 110, so the resident is selected.
             sel = -1
             If destroyed = False Then
-                For I = 0 To Reisdents.Length - 1
-                    If player.X < (Reisdents(I).Location.X + 20) And (player.X + 20) > (Reisdents(I).Location.X) Then
+                For I = 0 To Residents.Length - 1
+                    If player.X < (Residents(I).Location.X + 20) And (player.X + 20) > (Residents(I).Location.X) Then
                         sel = I
                         ' Walking up to a resident marks the species as interacted with, even
                         ' without pressing Enter.
@@ -946,7 +946,7 @@ Public Class CityView
         If Not destroyed Then
             Dim Vertiador = 30
             Dim Horiator = 0
-            For I = 0 To Reisdents.Length - 1
+            For I = 0 To Residents.Length - 1
                 Select Case DBalien
 
                     Case 0 'Human
@@ -954,15 +954,15 @@ Public Class CityView
                         Vertiador = 25
                         Select Case I Mod 3
                             Case 0
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y, 22, 58), New Rectangle(314, 121, 11, 28), Color.White)
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y + 12, 22, 24), New Rectangle(314, 149, 11, 11), New Color(RNG.Fixed(0, 255, extrng + I, True), RNG.Fixed(0, 255, 0, False), RNG.Fixed(0, 255, 0, False)))
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y, 22, 58), New Rectangle(314, 121, 11, 28), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y + 12, 22, 24), New Rectangle(314, 149, 11, 11), New Color(RNG.Fixed(0, 255, extrng + I, True), RNG.Fixed(0, 255, 0, False), RNG.Fixed(0, 255, 0, False)))
                             Case 1
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y, 22, 58), New Rectangle(325, 121, 11, 28), Color.White)
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y + 12, 22, 24), New Rectangle(325, 149, 11, 11), New Color(RNG.Fixed(0, 255, extrng + I, True), RNG.Fixed(0, 255, 0, False), RNG.Fixed(0, 255, 0, False)))
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y, 22, 58), New Rectangle(325, 121, 11, 28), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y + 12, 22, 24), New Rectangle(325, 149, 11, 11), New Color(RNG.Fixed(0, 255, extrng + I, True), RNG.Fixed(0, 255, 0, False), RNG.Fixed(0, 255, 0, False)))
                             Case Else
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y, 22, 58), New Rectangle(336, 121, 11, 28), Color.White)
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y + 12, 22, 24), New Rectangle(336, 149, 11, 11), New Color(RNG.Fixed(0, 255, extrng + I, True), RNG.Fixed(0, 255, 0, False), RNG.Fixed(0, 255, 0, False)))
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y + 32, 22, 24), New Rectangle(336, 159, 11, 11), New Color(RNG.Fixed(0, 255, 0, False), RNG.Fixed(0, 255, 0, False), RNG.Fixed(0, 255, 0, False)))
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y, 22, 58), New Rectangle(336, 121, 11, 28), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y + 12, 22, 24), New Rectangle(336, 149, 11, 11), New Color(RNG.Fixed(0, 255, extrng + I, True), RNG.Fixed(0, 255, 0, False), RNG.Fixed(0, 255, 0, False)))
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y + 32, 22, 24), New Rectangle(336, 159, 11, 11), New Color(RNG.Fixed(0, 255, 0, False), RNG.Fixed(0, 255, 0, False), RNG.Fixed(0, 255, 0, False)))
                         End Select
                     Case 2
                         Horiator = -1
@@ -971,41 +971,41 @@ Public Class CityView
 
 
                             Case 0
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y, 22, 60), New Rectangle(302, 55, 11, 29), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y, 22, 60), New Rectangle(302, 55, 11, 29), Color.White)
                             Case 1
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y, 22, 60), New Rectangle(385, 145, 11, 29), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y, 22, 60), New Rectangle(385, 145, 11, 29), Color.White)
                             Case Else
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y, 22, 60), New Rectangle(397, 145, 11, 29), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y, 22, 60), New Rectangle(397, 145, 11, 29), Color.White)
                         End Select
                     Case 3 'Ourti
                         Vertiador = 26
                         Horiator = 5
                         Select Case I Mod 3
                             Case 0
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y, 32, 56), New Rectangle(314, 56, 16, 28), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y, 32, 56), New Rectangle(314, 56, 16, 28), Color.White)
                             Case 1
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y, 32, 56), New Rectangle(409, 145, 16, 28), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y, 32, 56), New Rectangle(409, 145, 16, 28), Color.White)
                             Case Else
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y, 32, 56), New Rectangle(426, 145, 16, 28), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y, 32, 56), New Rectangle(426, 145, 16, 28), Color.White)
                         End Select
                     Case 4 'Blebbing
                         Vertiador = -9
                         Horiator = -5
                         Select Case I Mod 3
                             Case 0
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y + 35, 16, 20), New Rectangle(331, 64, 8, 10), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y + 35, 16, 20), New Rectangle(331, 64, 8, 10), Color.White)
                             Case 1
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y + 35, 16, 20), New Rectangle(443, 152, 8, 10), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y + 35, 16, 20), New Rectangle(443, 152, 8, 10), Color.White)
                             Case Else
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y + 35, 16, 20), New Rectangle(443, 163, 8, 10), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y + 35, 16, 20), New Rectangle(443, 163, 8, 10), Color.White)
                         End Select
                     Case 1
                         Vertiador = 44
                         Select Case I Mod 2
                             Case 0
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y, 32, 60), New Rectangle(395, 54, 16, 30), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y, 32, 60), New Rectangle(395, 54, 16, 30), Color.White)
                             Case Else
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y, 32, 60), New Rectangle(510, 60, 16, 30), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y, 32, 60), New Rectangle(510, 60, 16, 30), Color.White)
                         End Select
 
                     Case 5
@@ -1013,90 +1013,90 @@ Public Class CityView
                         Horiator = 7
                         Select Case I Mod 3
                             Case 0
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y - 25, 42, 90), New Rectangle(340, 39, 21, 45), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y - 25, 42, 90), New Rectangle(340, 39, 21, 45), Color.White)
                             Case 1
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y - 25, 42, 90), New Rectangle(384, 175, 21, 45), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y - 25, 42, 90), New Rectangle(384, 175, 21, 45), Color.White)
                             Case Else
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y - 25, 42, 90), New Rectangle(406, 175, 21, 45), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y - 25, 42, 90), New Rectangle(406, 175, 21, 45), Color.White)
                         End Select
                     Case 6
                         Vertiador = 26
                         Horiator = 1
                         Select Case I Mod 3
                             Case 0
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y, 26, 58), New Rectangle(412, 55, 13, 29), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y, 26, 58), New Rectangle(412, 55, 13, 29), Color.White)
                             Case 1
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y, 26, 58), New Rectangle(427, 191, 13, 29), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y, 26, 58), New Rectangle(427, 191, 13, 29), Color.White)
                             Case Else
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y, 26, 58), New Rectangle(441, 191, 13, 29), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y, 26, 58), New Rectangle(441, 191, 13, 29), Color.White)
                         End Select
                     Case 7
                         Vertiador = 61
                         Horiator = 9
-                        Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y - 35, 56, 102), New Rectangle(510, 91, 28, 51), Color.White)
+                        Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y - 35, 56, 102), New Rectangle(510, 91, 28, 51), Color.White)
                         If amination > 50 Then
-                            Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X + 2, Reisdents(I).Location.Y - 27, 38, 92), New Rectangle(539, 95, 19, 46), Color.White)
+                            Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X + 2, Residents(I).Location.Y - 27, 38, 92), New Rectangle(539, 95, 19, 46), Color.White)
                         Else
-                            Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X + 2, Reisdents(I).Location.Y - 27, 38, 92), New Rectangle(559, 95, 19, 46), Color.White)
+                            Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X + 2, Residents(I).Location.Y - 27, 38, 92), New Rectangle(559, 95, 19, 46), Color.White)
                         End If
                     Case 9
                         Vertiador = 26
                         Horiator = -1
                         Select Case I Mod 3
                             Case 0
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y, 22, 60), New Rectangle(486, 60, 11, 30), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y, 22, 60), New Rectangle(486, 60, 11, 30), Color.White)
                             Case 1
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y, 22, 60), New Rectangle(486, 145, 11, 30), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y, 22, 60), New Rectangle(486, 145, 11, 30), Color.White)
                             Case Else
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y, 22, 60), New Rectangle(498, 145, 11, 30), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y, 22, 60), New Rectangle(498, 145, 11, 30), Color.White)
                         End Select
                     Case 8
                         Vertiador = 28
                         Horiator = -1
                         Select Case I Mod 3
                             Case 0
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y, 22, 58), New Rectangle(498, 61, 11, 29), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y, 22, 58), New Rectangle(498, 61, 11, 29), Color.White)
                             Case 1
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y, 22, 58), New Rectangle(510, 145, 11, 29), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y, 22, 58), New Rectangle(510, 145, 11, 29), Color.White)
                             Case Else
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y, 22, 58), New Rectangle(522, 145, 11, 29), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y, 22, 58), New Rectangle(522, 145, 11, 29), Color.White)
                         End Select
                     Case 12
                         Vertiador = 54
-                        Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y, 52, 70), New Rectangle(449, 55, 26, 35), Color.White)
+                        Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y, 52, 70), New Rectangle(449, 55, 26, 35), Color.White)
                     Case 11
                         Vertiador = -4
                         Horiator = -3
-                        Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y + 30, 19, 32), New Rectangle(178, 251, 19, 32), Color.White)
+                        Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y + 30, 19, 32), New Rectangle(178, 251, 19, 32), Color.White)
                     Case 13 'Smokg
                         Vertiador = 50
                         Horiator = -1
-                        Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y - 20, 24, 68), New Rectangle(302, 115, 12, 34), Color.White)
+                        Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y - 20, 24, 68), New Rectangle(302, 115, 12, 34), Color.White)
                     Case 14
                         Vertiador = -4
                         Horiator = 9
-                        Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y + 30, 42, 36), New Rectangle(557, 72, 21, 18), Color.White)
+                        Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y + 30, 42, 36), New Rectangle(557, 72, 21, 18), Color.White)
                     Case 15
                         Vertiador = 26
                         Horiator = 1
                         Select Case I Mod 3
                             Case 0
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y, 26, 60), New Rectangle(579, 60, 13, 30), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y, 26, 60), New Rectangle(579, 60, 13, 30), Color.White)
                             Case 1
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y, 26, 60), New Rectangle(455, 177, 13, 30), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y, 26, 60), New Rectangle(455, 177, 13, 30), Color.White)
                             Case Else
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y, 26, 60), New Rectangle(469, 177, 13, 30), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y, 26, 60), New Rectangle(469, 177, 13, 30), Color.White)
                         End Select
                     Case 10 'Donk
                         Vertiador = 9
                         Horiator = -3
                         Select Case I Mod 3
                             Case 0
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y, 24, 46), New Rectangle(348, 118, 16, 31), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y, 24, 46), New Rectangle(348, 118, 16, 31), Color.White)
                             Case 1
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y, 24, 46), New Rectangle(452, 145, 16, 31), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y, 24, 46), New Rectangle(452, 145, 16, 31), Color.White)
                             Case Else
-                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y, 24, 46), New Rectangle(469, 145, 16, 31), Color.White)
+                                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y, 24, 46), New Rectangle(469, 145, 16, 31), Color.White)
                         End Select
                     Case Else
                         Horiator = DataBase.Aliens(DBalien).alidth
@@ -1104,17 +1104,17 @@ Public Class CityView
                         Select Case DataBase.Aliens(DBalien).Modsheet
                             Case 0
                                 ' The rectangle takes hit as its width and wid as its height.
-                                Globals.SpriteBatch.Draw(Textures.ModSS0, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y, DataBase.Aliens(DBalien).hit, DataBase.Aliens(DBalien).wid), DataBase.Aliens(DBalien).Alimage, Color.White)
+                                Globals.SpriteBatch.Draw(Textures.ModSS0, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y, DataBase.Aliens(DBalien).hit, DataBase.Aliens(DBalien).wid), DataBase.Aliens(DBalien).Alimage, Color.White)
                             Case 1
-                                Globals.SpriteBatch.Draw(Textures.ModSS1, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y, DataBase.Aliens(DBalien).hit, DataBase.Aliens(DBalien).wid), DataBase.Aliens(DBalien).Alimage, Color.White)
+                                Globals.SpriteBatch.Draw(Textures.ModSS1, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y, DataBase.Aliens(DBalien).hit, DataBase.Aliens(DBalien).wid), DataBase.Aliens(DBalien).Alimage, Color.White)
                             Case 2
-                                Globals.SpriteBatch.Draw(Textures.ModSS2, New Rectangle(Reisdents(I).Location.X, Reisdents(I).Location.Y, DataBase.Aliens(DBalien).hit, DataBase.Aliens(DBalien).wid), DataBase.Aliens(DBalien).Alimage, Color.White)
+                                Globals.SpriteBatch.Draw(Textures.ModSS2, New Rectangle(Residents(I).Location.X, Residents(I).Location.Y, DataBase.Aliens(DBalien).hit, DataBase.Aliens(DBalien).wid), DataBase.Aliens(DBalien).Alimage, Color.White)
                         End Select
                 End Select
                 ' Vertiador lifts the quest marker above the head, and Horiator shifts it
                 ' sideways, per species. Both are declared outside the loop. Species 1 and 12
                 ' never set Horiator, so for them it stays at 0.
-                If Reisdents(I).Quest Then Globals.SpriteBatch.Draw(Textures.SS, New Rectangle((Reisdents(I).Location.X) + 8 + Horiator, Reisdents(I).Location.Y - Vertiador, 8, 24), New Rectangle(174, 33, 4, 12), Color.White)
+                If Residents(I).Quest Then Globals.SpriteBatch.Draw(Textures.SS, New Rectangle((Residents(I).Location.X) + 8 + Horiator, Residents(I).Location.Y - Vertiador, 8, 24), New Rectangle(174, 33, 4, 12), Color.White)
             Next
         End If
         ' The speech bubble is centred on the resident: X minus half the text width, plus a few
@@ -1122,14 +1122,14 @@ Public Class CityView
         ' lifts. The white box is 3 px wider than the text, and the text starts 2 px inside it.
         If sel > -1 Then
             If DBalien = 13 Then
-                Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(Reisdents(sel).Location.X - (Fonts.Arial_8.MeasureString(Reisdents(sel).Speech).X / 2) + 8, Reisdents(sel).Location.Y - Fonts.Arial_8.MeasureString(Reisdents(sel).Speech).Y - 25, Fonts.Arial_8.MeasureString(Reisdents(sel).Speech).X + 3, Fonts.Arial_8.MeasureString(Reisdents(sel).Speech).Y), Color.White)
-                Globals.SpriteBatch.DrawString(Fonts.Arial_8, Reisdents(sel).Speech, New Vector2(Reisdents(sel).Location.X - (Fonts.Arial_8.MeasureString(Reisdents(sel).Speech).X / 2) + 10, Reisdents(sel).Location.Y - Fonts.Arial_8.MeasureString(Reisdents(sel).Speech).Y - 25), Color.Black)
+                Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(Residents(sel).Location.X - (Fonts.Arial_8.MeasureString(Residents(sel).Speech).X / 2) + 8, Residents(sel).Location.Y - Fonts.Arial_8.MeasureString(Residents(sel).Speech).Y - 25, Fonts.Arial_8.MeasureString(Residents(sel).Speech).X + 3, Fonts.Arial_8.MeasureString(Residents(sel).Speech).Y), Color.White)
+                Globals.SpriteBatch.DrawString(Fonts.Arial_8, Residents(sel).Speech, New Vector2(Residents(sel).Location.X - (Fonts.Arial_8.MeasureString(Residents(sel).Speech).X / 2) + 10, Residents(sel).Location.Y - Fonts.Arial_8.MeasureString(Residents(sel).Speech).Y - 25), Color.Black)
             ElseIf (DBalien = 5 Or DBalien = 7) Then
-                Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(Reisdents(sel).Location.X - (Fonts.Arial_8.MeasureString(Reisdents(sel).Speech).X / 2) + 18, Reisdents(sel).Location.Y - Fonts.Arial_8.MeasureString(Reisdents(sel).Speech).Y - 30, Fonts.Arial_8.MeasureString(Reisdents(sel).Speech).X + 3, Fonts.Arial_8.MeasureString(Reisdents(sel).Speech).Y), Color.White)
-                Globals.SpriteBatch.DrawString(Fonts.Arial_8, Reisdents(sel).Speech, New Vector2(Reisdents(sel).Location.X - (Fonts.Arial_8.MeasureString(Reisdents(sel).Speech).X / 2) + 20, Reisdents(sel).Location.Y - Fonts.Arial_8.MeasureString(Reisdents(sel).Speech).Y - 30), Color.Black)
+                Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(Residents(sel).Location.X - (Fonts.Arial_8.MeasureString(Residents(sel).Speech).X / 2) + 18, Residents(sel).Location.Y - Fonts.Arial_8.MeasureString(Residents(sel).Speech).Y - 30, Fonts.Arial_8.MeasureString(Residents(sel).Speech).X + 3, Fonts.Arial_8.MeasureString(Residents(sel).Speech).Y), Color.White)
+                Globals.SpriteBatch.DrawString(Fonts.Arial_8, Residents(sel).Speech, New Vector2(Residents(sel).Location.X - (Fonts.Arial_8.MeasureString(Residents(sel).Speech).X / 2) + 20, Residents(sel).Location.Y - Fonts.Arial_8.MeasureString(Residents(sel).Speech).Y - 30), Color.Black)
             Else
-                Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(Reisdents(sel).Location.X - (Fonts.Arial_8.MeasureString(Reisdents(sel).Speech).X / 2) + 8, Reisdents(sel).Location.Y - Fonts.Arial_8.MeasureString(Reisdents(sel).Speech).Y - 5, Fonts.Arial_8.MeasureString(Reisdents(sel).Speech).X + 3, Fonts.Arial_8.MeasureString(Reisdents(sel).Speech).Y), Color.White)
-                Globals.SpriteBatch.DrawString(Fonts.Arial_8, Reisdents(sel).Speech, New Vector2(Reisdents(sel).Location.X - (Fonts.Arial_8.MeasureString(Reisdents(sel).Speech).X / 2) + 10, Reisdents(sel).Location.Y - Fonts.Arial_8.MeasureString(Reisdents(sel).Speech).Y - 5), Color.Black)
+                Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(Residents(sel).Location.X - (Fonts.Arial_8.MeasureString(Residents(sel).Speech).X / 2) + 8, Residents(sel).Location.Y - Fonts.Arial_8.MeasureString(Residents(sel).Speech).Y - 5, Fonts.Arial_8.MeasureString(Residents(sel).Speech).X + 3, Fonts.Arial_8.MeasureString(Residents(sel).Speech).Y), Color.White)
+                Globals.SpriteBatch.DrawString(Fonts.Arial_8, Residents(sel).Speech, New Vector2(Residents(sel).Location.X - (Fonts.Arial_8.MeasureString(Residents(sel).Speech).X / 2) + 10, Residents(sel).Location.Y - Fonts.Arial_8.MeasureString(Residents(sel).Speech).Y - 5), Color.Black)
             End If
         End If
 

@@ -21,9 +21,9 @@ Public Class EasterEggs
     ''' read the star's satts and AirFriction. The array must be long enough for the fixed indices
     ''' each case writes; Kerbol writes up to 16.
     ''' </summary>
-    Public Shared Sub LoadPlanets(ByVal starnamse As String)
+    Public Shared Sub LoadPlanets(ByVal starname As String)
         ' The star name must match a Case exactly. A name with no Case here changes nothing.
-        Select Case starnamse
+        Select Case starname
             Case "Bellatrix"
                 ' This raises the star's count to at least 1, so body 1, overwritten below, is
                 ' part of the system; a higher count is left alone. Unlike the later cases, no

@@ -26,7 +26,7 @@ Public Class Galaxy_Map : Inherits BaseScreen
     ''' </summary>
     Dim EC As Integer = 3
     Dim TradeCentre As New Point(-60, 60)
-    Dim tcsiz3e As Integer = 23
+    Dim tcsize As Integer = 23
     Dim WHnum As Integer = -1
     Dim qloc As New Vector2(-1, -1)
     Dim zoomg As Single = 1
@@ -288,13 +288,13 @@ Public Class Galaxy_Map : Inherits BaseScreen
             ' The trade centre and wormholes can be selected only in galaxy 0.
             If PCInfo.Galaxy = 0 Then
 
-                If TradeCentre.X + loc.X < GameSize.X / 2 + EC And TradeCentre.X + loc.X + tcsiz3e > GameSize.X / 2 - EC And TradeCentre.Y + loc.Y < GameSize.Y / 2 + EC And TradeCentre.Y + loc.Y + tcsiz3e > GameSize.Y / 2 - EC Then
+                If TradeCentre.X + loc.X < GameSize.X / 2 + EC And TradeCentre.X + loc.X + tcsize > GameSize.X / 2 - EC And TradeCentre.Y + loc.Y < GameSize.Y / 2 + EC And TradeCentre.Y + loc.Y + tcsize > GameSize.Y / 2 - EC Then
                     PCInfo.StarName = "TradeCentre*"
                     goingto = -1
                 End If
                 For a = 0 To Wrmholes.Length - 1
                     ' The wormhole hit box uses the trade centre size of 23.
-                    If Wrmholes(a).Entry.X + loc.X < GameSize.X / 2 + EC And Wrmholes(a).Entry.X + loc.X + tcsiz3e > GameSize.X / 2 - EC And Wrmholes(a).Entry.Y + loc.Y < GameSize.Y / 2 + EC And Wrmholes(a).Entry.Y + loc.Y + tcsiz3e > GameSize.Y / 2 - EC Then
+                    If Wrmholes(a).Entry.X + loc.X < GameSize.X / 2 + EC And Wrmholes(a).Entry.X + loc.X + tcsize > GameSize.X / 2 - EC And Wrmholes(a).Entry.Y + loc.Y < GameSize.Y / 2 + EC And Wrmholes(a).Entry.Y + loc.Y + tcsize > GameSize.Y / 2 - EC Then
                         PCInfo.StarName = "Wormhole*"
                         WHnum = a
                         goingto = -1
@@ -377,7 +377,7 @@ Public Class Galaxy_Map : Inherits BaseScreen
             Next
         End If
         If PCInfo.Galaxy = 0 Then
-            spriteBatch.Draw(Textures.SS, New Rectangle(TradeCentre.X * zoom + loc.X * zoom, TradeCentre.Y * zoom + loc.Y * zoom, tcsiz3e * zoom, tcsiz3e * zoom), New Rectangle(193, 396, 23, 23), Color.White)
+            spriteBatch.Draw(Textures.SS, New Rectangle(TradeCentre.X * zoom + loc.X * zoom, TradeCentre.Y * zoom + loc.Y * zoom, tcsize * zoom, tcsize * zoom), New Rectangle(193, 396, 23, 23), Color.White)
         End If
 
         If PCInfo.Galaxy = WrShip.Galaxy Then

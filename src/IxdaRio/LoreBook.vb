@@ -294,7 +294,7 @@ Partial Public Class LoreBook
                     invsel = New Point(0, 0)
                     ' Progress and Objectives are recomputed every time a menu is opened from
                     ' home.
-                    progrs = FindPorgress()
+                    progrs = FindProgress()
                 Case 1
                     ' Only contacts already interacted with can be opened.
                     If lbsel.Y = -1 And Aliens(lbsel.X).Interacted Then lbsel.Y = 0
@@ -336,7 +336,7 @@ Partial Public Class LoreBook
             End Select
         End If
     End Sub
-    Shared Function FindPorgress() As Integer
+    Shared Function FindProgress() As Integer
         ' Objectives is rebuilt on every call, one character per objective in scoring order: "1"
         ' for met and "0" for not met. A loop that ends without reaching its Exit For or its
         ' scoring index appends nothing, which shifts every later character.

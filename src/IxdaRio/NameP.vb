@@ -4,14 +4,14 @@ Namespace Stellaxy2
 ''' same PCInfo.Seed plus seed always gives the same text.
 ''' </summary>
 Public Class NameP
-    Public Shared Function Create(ByVal seed As Integer, ByVal nmaes As Integer)
+    Public Shared Function Create(ByVal seed As Integer, ByVal names As Integer)
         Dim rand As New Random(PCInfo.Seed + seed)
         ' Next excludes its upper bound, so this is 3 to 7. The loop below runs 0 To lettercount,
         ' giving 4 to 8 letters, and every name in one call has that same length.
         Dim lettercount As Integer = rand.Next(3, 8) 'length of each name
-        ' With nmaes of 0 or less the loop never runs, and an empty string comes back without
+        ' With names of 0 or less the loop never runs, and an empty string comes back without
         ' going through the word check.
-        Dim namecount As Integer = nmaes - 1 'how many names
+        Dim namecount As Integer = names - 1 'how many names
         '
         Dim vowels As String = "aeiou"
         Dim consonants As String = "bcdfghjklmnpqrstvwxyz"

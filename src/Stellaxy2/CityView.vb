@@ -127,58 +127,58 @@ Public Class CityView : Inherits BaseScreen
                 ' Species 13 shrinks the street to a single resident. Its shop value is fixed
                 ' because Update tests the asteroid shop at fixed coordinates rather than by
                 ' index.
-                Case 13 : Hasshop = 1 : ReDim Reisdents(0)
+                Case 13 : Hasshop = 1 : ReDim Residents(0)
                 Case 14 : Hasshop = RNG.Free(0, 6)
                 Case 15 : Hasshop = RNG.Free(0, 6)
                 Case 10 : Hasshop = RNG.Free(0, 15)
                 Case Else : Hasshop = -1
             End Select
-            ' Reisdents(10) holds 11 entries unless species 13 shrank it to one. The loop covers
+            ' Residents(10) holds 11 entries unless species 13 shrank it to one. The loop covers
             ' whatever length is current.
-            For A As Integer = 0 To Reisdents.Length - 1
-                Reisdents(A) = New Entity
+            For A As Integer = 0 To Residents.Length - 1
+                Residents(A) = New Entity
                 ' Residents stand at a random X between 100 and 1150. Every species branch below
                 ' then adjusts Y or X to fit its sprite.
-                Reisdents(A).Location = New Vector2(RNG.Free(100, 1150), 490)
+                Residents(A).Location = New Vector2(RNG.Free(100, 1150), 490)
                 ' Species 7 lines its residents up 110 px apart instead of placing them at random.
                 ' Resident 10 lands at 50 + 1100 = 1150.
-                If DBalien = 7 Then Reisdents(A).Location = New Vector2(50 + (A * 110), 490)
+                If DBalien = 7 Then Residents(A).Location = New Vector2(50 + (A * 110), 490)
                 ' A "COLONY" city uses human speech and switches the species to 0 for drawing and
                 ' shops, whatever the body's own species was. It skips the quest rolls, so colony
                 ' residents start without quests.
                 If CityName = "COLONY" Then
-                    Reisdents(A).Speech = Human_Speech.Sellin()
+                    Residents(A).Speech = Human_Speech.Sellin()
                     DBalien = 0
                 Else
                     Select Case DBalien
-                        Case 0 : Reisdents(A).Speech = Human_Speech.Sellin()
-                        Case 2 : Reisdents(A).Speech = Djelv_Speech.Sellin()
-                        Case 3 : Reisdents(A).Speech = Ourti_Speech.Sellin()
-                        Case 4 : Reisdents(A).Speech = Blob_Speech.Sellin()
-                        Case 13 : Reisdents(A).Speech = Smokg_Speech.Sellin() : Reisdents(A).Location.X = 660
-                        Case 10 : Reisdents(A).Speech = Ryz_Speech.Sellin()
+                        Case 0 : Residents(A).Speech = Human_Speech.Sellin()
+                        Case 2 : Residents(A).Speech = Djelv_Speech.Sellin()
+                        Case 3 : Residents(A).Speech = Ourti_Speech.Sellin()
+                        Case 4 : Residents(A).Speech = Blob_Speech.Sellin()
+                        Case 13 : Residents(A).Speech = Smokg_Speech.Sellin() : Residents(A).Location.X = 660
+                        Case 10 : Residents(A).Speech = Ryz_Speech.Sellin()
                         ' Generic species stand their sprite on Y = 548. A sprite with hit = 60 is
                         ' placed at Y 488.
-                        Case Else : Reisdents(A).Speech = Speech_Module.Sellin(DBalien) : Reisdents(A).Location.Y = 548 - DataBase.Aliens(DBalien).hit
+                        Case Else : Residents(A).Speech = Speech_Module.Sellin(DBalien) : Residents(A).Location.Y = 548 - DataBase.Aliens(DBalien).hit
                     End Select
                     ' Only species 10 hands out races. A resident becomes a race giver when their
                     ' speech mentions "race" and story progress is past 4.
-                    If Reisdents(A).Speech.Contains("race").ToString.ToLower And DBalien = 10 And PlayerSettings.StoryProg > 4 Then
-                        Reisdents(A).Quest = True
+                    If Residents(A).Speech.Contains("race").ToString.ToLower And DBalien = 10 And PlayerSettings.StoryProg > 4 Then
+                        Residents(A).Quest = True
                     Else
-                        Reisdents(A).Quest = False
+                        Residents(A).Quest = False
                     End If
                     ' This rare roll runs after the race test, so it can only add a quest and
                     ' never clears one. It also requires story progress past 4.
                     If RNG.Free(0, 300) > 290 And PlayerSettings.StoryProg > 4 Then
-                        Reisdents(A).Quest = True
+                        Residents(A).Quest = True
                     End If
                 End If
             Next
         Else
             ' A ruined city keeps one empty resident slot. Update and Draw skip residents while
             ' destroyed, and sel stays -1, so the slot is never read.
-            ReDim Reisdents(0)
+            ReDim Residents(0)
             Select Case DBalien
                 Case 0 : Hasshop = RNG.Free(0, 8)
                 Case 2 : Hasshop = RNG.Free(0, 5)
@@ -252,8 +252,8 @@ Public Class CityView : Inherits BaseScreen
             If sel <> -1 And destroyed = False Then
                 Select Case DBalien
                     Case 10
-                        If Reisdents(sel).Quest Then
-                            Reisdents(sel).Quest = False
+                        If Residents(sel).Quest Then
+                            Residents(sel).Quest = False
                             DataBase.Aliens(DBalien).Interacted = True
                             If RNG.Free(0, 100) > -5 Then
                                 ScreenManager.AddScreen(New Racing)
@@ -262,10 +262,10 @@ Public Class CityView : Inherits BaseScreen
                             End If
                         End If
                     Case Else
-                        If Reisdents(sel).Quest Then
-                            Reisdents(sel).Speech = "I gave you a quest!"
+                        If Residents(sel).Quest Then
+                            Residents(sel).Speech = "I gave you a quest!"
                             Quest_Menu.RNGQ("Destination", -1)
-                            Reisdents(sel).Quest = False
+                            Residents(sel).Quest = False
                         End If
                         ' Talking to any resident marks the species as met, even when no quest was
                         ' handed out.
@@ -284,7 +284,7 @@ Public Class CityView : Inherits BaseScreen
                         ' that neither holds a quest nor has already handed one out. A resident
                         ' who gave a quest keeps blocking the shop for the rest of the visit while
                         ' the player stands next to them.
-                        If Reisdents(sel).Speech <> "I gave you a quest!" And Reisdents(sel).Quest = False Then
+                        If Residents(sel).Speech <> "I gave you a quest!" And Residents(sel).Quest = False Then
                             canban = True
                         Else
                             canban = False
@@ -405,9 +405,9 @@ Public Class CityView : Inherits BaseScreen
     End Sub
     Dim amination As Integer = 0
     ''' <summary>
-    ''' Reisdents(10) declares 11 entries, because VB array bounds are inclusive.
+    ''' Residents(10) declares 11 entries, because VB array bounds are inclusive.
     ''' </summary>
-    Dim Reisdents(10) As Entity
+    Dim Residents(10) As Entity
     Dim atshop As Boolean = False
     Dim FoundTXT As String = ""
     Dim circolour As Integer = 0
@@ -431,10 +431,10 @@ Public Class CityView : Inherits BaseScreen
             ' the player, the last one in the array wins.
             sel = -1
             If destroyed = False Then
-                For A As Integer = 0 To Reisdents.Length - 1
+                For A As Integer = 0 To Residents.Length - 1
                     ' A resident is selected when their X is within 20 px of player.X on either
                     ' side. Standing near them also marks the species as met.
-                    If player.X < Reisdents(A).Location.X + 20 And player.X + 20 > Reisdents(A).Location.X Then
+                    If player.X < Residents(A).Location.X + 20 And player.X + 20 > Residents(A).Location.X Then
                         sel = A
                         DataBase.Aliens(DBalien).Interacted = True
                     End If
@@ -885,7 +885,7 @@ Public Class CityView : Inherits BaseScreen
             ' sideways. These defaults apply only to species whose case below sets neither value.
             Dim questalien As Integer = 30
             Dim questden As Integer = 0
-            For A As Integer = 0 To Reisdents.Length - 1
+            For A As Integer = 0 To Residents.Length - 1
                 Select Case DBalien
                     Case 0
                         questden = -1 : questalien = 25
@@ -893,115 +893,115 @@ Public Class CityView : Inherits BaseScreen
                         ' uses Mod 2 for two variants.
                         Select Case A Mod 3
                             Case 0
-                                SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, 22, 58), New Rectangle(314, 121, 11, 28), Color.White)
+                                SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, 22, 58), New Rectangle(314, 121, 11, 28), Color.White)
                                 ' Reseeding with extrng + A gives each resident their own colour
                                 ' sequence. A resident's colours therefore stay put from frame to
                                 ' frame and do not depend on how many residents come before them.
-                                SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y + 12, 22, 24), New Rectangle(314, 149, 11, 11),
+                                SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y + 12, 22, 24), New Rectangle(314, 149, 11, 11),
                                              New Color(RNG.Fixed(0, 255, extrng + A, True), RNG.Fixed(0, 255, 0, False), RNG.Fixed(0, 255, 0, False)))
                             Case 1
-                                SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, 22, 58), New Rectangle(325, 121, 11, 28), Color.White)
-                                SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y + 12, 22, 24), New Rectangle(325, 149, 11, 11),
+                                SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, 22, 58), New Rectangle(325, 121, 11, 28), Color.White)
+                                SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y + 12, 22, 24), New Rectangle(325, 149, 11, 11),
                                              New Color(RNG.Fixed(0, 255, extrng + A, True), RNG.Fixed(0, 255, 0, False), RNG.Fixed(0, 255, 0, False)))
                             Case Else
-                                SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, 22, 58), New Rectangle(336, 121, 11, 28), Color.White)
-                                SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y + 12, 22, 24), New Rectangle(336, 149, 11, 11),
+                                SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, 22, 58), New Rectangle(336, 121, 11, 28), Color.White)
+                                SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y + 12, 22, 24), New Rectangle(336, 149, 11, 11),
                                              New Color(RNG.Fixed(0, 255, extrng + A, True), RNG.Fixed(0, 255, 0, False), RNG.Fixed(0, 255, 0, False)))
-                                SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y + 32, 22, 24), New Rectangle(336, 159, 11, 11),
+                                SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y + 32, 22, 24), New Rectangle(336, 159, 11, 11),
                                              New Color(RNG.Fixed(0, 255, 0, False), RNG.Fixed(0, 255, 0, False), RNG.Fixed(0, 255, 0, False)))
                         End Select
                     Case 2
                         questden = -1 : questalien = 26
                         Select Case A Mod 3
-                            Case 0 : SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, 22, 60), New Rectangle(302, 55, 11, 29), Color.White)
-                            Case 1 : SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, 22, 60), New Rectangle(385, 145, 11, 29), Color.White)
-                            Case Else : SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, 22, 60), New Rectangle(397, 145, 11, 29), Color.White)
+                            Case 0 : SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, 22, 60), New Rectangle(302, 55, 11, 29), Color.White)
+                            Case 1 : SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, 22, 60), New Rectangle(385, 145, 11, 29), Color.White)
+                            Case Else : SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, 22, 60), New Rectangle(397, 145, 11, 29), Color.White)
                         End Select
                     Case 3
                         questalien = 26 : questden = 5
                         Select Case A Mod 3
-                            Case 0 : SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, 32, 56), New Rectangle(314, 56, 16, 28), Color.White)
-                            Case 1 : SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, 32, 56), New Rectangle(409, 145, 16, 28), Color.White)
-                            Case Else : SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, 32, 56), New Rectangle(426, 145, 16, 28), Color.White)
+                            Case 0 : SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, 32, 56), New Rectangle(314, 56, 16, 28), Color.White)
+                            Case 1 : SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, 32, 56), New Rectangle(409, 145, 16, 28), Color.White)
+                            Case Else : SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, 32, 56), New Rectangle(426, 145, 16, 28), Color.White)
                         End Select
                     Case 4
                         ' Species 4 is drawn 35 px below its Location, so its marker needs a
                         ' negative lift to sit just above the sprite.
                         questalien = -9 : questden = -5
                         Select Case A Mod 3
-                            Case 0 : SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y + 35, 16, 20), New Rectangle(331, 64, 8, 10), Color.White)
-                            Case 1 : SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y + 35, 16, 20), New Rectangle(443, 152, 8, 10), Color.White)
-                            Case Else : SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y + 35, 16, 20), New Rectangle(443, 163, 8, 10), Color.White)
+                            Case 0 : SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y + 35, 16, 20), New Rectangle(331, 64, 8, 10), Color.White)
+                            Case 1 : SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y + 35, 16, 20), New Rectangle(443, 152, 8, 10), Color.White)
+                            Case Else : SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y + 35, 16, 20), New Rectangle(443, 163, 8, 10), Color.White)
                         End Select
                     Case 1
                         questalien = 44
                         Select Case A Mod 2
                             Case 0
-                                SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, 32, 60), New Rectangle(395, 54, 16, 30), Color.White)
+                                SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, 32, 60), New Rectangle(395, 54, 16, 30), Color.White)
                             Case Else
-                                SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, 32, 60), New Rectangle(510, 60, 16, 30), Color.White)
+                                SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, 32, 60), New Rectangle(510, 60, 16, 30), Color.White)
                         End Select
                     Case 5
                         questalien = 51 : questden = 7
                         Select Case A Mod 3
-                            Case 0 : SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y - 25, 42, 90), New Rectangle(340, 39, 21, 45), Color.White)
-                            Case 1 : SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y - 25, 42, 90), New Rectangle(384, 175, 21, 45), Color.White)
-                            Case Else : SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y - 25, 42, 90), New Rectangle(406, 175, 21, 45), Color.White)
+                            Case 0 : SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y - 25, 42, 90), New Rectangle(340, 39, 21, 45), Color.White)
+                            Case 1 : SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y - 25, 42, 90), New Rectangle(384, 175, 21, 45), Color.White)
+                            Case Else : SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y - 25, 42, 90), New Rectangle(406, 175, 21, 45), Color.White)
                         End Select
                     Case 6
                         questalien = 26 : questden = 1
                         Select Case A Mod 3
-                            Case 0 : SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, 26, 58), New Rectangle(412, 55, 13, 29), Color.White)
-                            Case 1 : SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, 26, 58), New Rectangle(427, 191, 13, 29), Color.White)
-                            Case Else : SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, 26, 58), New Rectangle(441, 191, 13, 29), Color.White)
+                            Case 0 : SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, 26, 58), New Rectangle(412, 55, 13, 29), Color.White)
+                            Case 1 : SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, 26, 58), New Rectangle(427, 191, 13, 29), Color.White)
+                            Case Else : SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, 26, 58), New Rectangle(441, 191, 13, 29), Color.White)
                         End Select
                     Case 7
                         questalien = 61 : questden = 9
-                        SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y - 35, 56, 102), New Rectangle(510, 91, 28, 51), Color.White)
+                        SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y - 35, 56, 102), New Rectangle(510, 91, 28, 51), Color.White)
                         If amination > 50 Then
-                            SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X + 2, Reisdents(A).Location.Y - 27, 38, 92), New Rectangle(539, 95, 19, 46), Color.White)
+                            SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X + 2, Residents(A).Location.Y - 27, 38, 92), New Rectangle(539, 95, 19, 46), Color.White)
                         Else
-                            SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X + 2, Reisdents(A).Location.Y - 27, 38, 92), New Rectangle(559, 95, 19, 46), Color.White)
+                            SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X + 2, Residents(A).Location.Y - 27, 38, 92), New Rectangle(559, 95, 19, 46), Color.White)
                         End If
                     Case 9
                         questalien = 26 : questden = -1
                         Select Case A Mod 3
-                            Case 0 : SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, 22, 60), New Rectangle(486, 60, 11, 30), Color.White)
-                            Case 1 : SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, 22, 60), New Rectangle(486, 145, 11, 30), Color.White)
-                            Case Else : SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, 22, 60), New Rectangle(498, 145, 11, 30), Color.White)
+                            Case 0 : SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, 22, 60), New Rectangle(486, 60, 11, 30), Color.White)
+                            Case 1 : SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, 22, 60), New Rectangle(486, 145, 11, 30), Color.White)
+                            Case Else : SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, 22, 60), New Rectangle(498, 145, 11, 30), Color.White)
                         End Select
                     Case 8
                         questalien = 28 : questden = -1
                         Select Case A Mod 3
-                            Case 0 : SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, 22, 58), New Rectangle(498, 61, 11, 29), Color.White)
-                            Case 1 : SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, 22, 58), New Rectangle(510, 145, 11, 29), Color.White)
-                            Case Else : SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, 22, 58), New Rectangle(522, 145, 11, 29), Color.White)
+                            Case 0 : SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, 22, 58), New Rectangle(498, 61, 11, 29), Color.White)
+                            Case 1 : SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, 22, 58), New Rectangle(510, 145, 11, 29), Color.White)
+                            Case Else : SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, 22, 58), New Rectangle(522, 145, 11, 29), Color.White)
                         End Select
                     Case 12
                         questalien = 54
-                        SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, 52, 70), New Rectangle(449, 55, 26, 35), Color.White)
+                        SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, 52, 70), New Rectangle(449, 55, 26, 35), Color.White)
                     Case 11
                         questalien = -4 : questden = -3
-                        SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y + 30, 19, 32), New Rectangle(178, 251, 19, 32), Color.White)
+                        SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y + 30, 19, 32), New Rectangle(178, 251, 19, 32), Color.White)
                     Case 13
                         questalien = 50 : questden = -1
-                        SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y - 20, 24, 68), New Rectangle(302, 115, 12, 34), Color.White)
+                        SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y - 20, 24, 68), New Rectangle(302, 115, 12, 34), Color.White)
                     Case 14
                         questalien = -4 : questden = 9
-                        SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y + 30, 42, 36), New Rectangle(557, 72, 21, 18), Color.White)
+                        SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y + 30, 42, 36), New Rectangle(557, 72, 21, 18), Color.White)
                     Case 15
                         questalien = 26 : questden = 1
                         Select Case A Mod 3
-                            Case 0 : SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, 26, 60), New Rectangle(579, 60, 13, 30), Color.White)
-                            Case 1 : SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, 26, 60), New Rectangle(455, 177, 13, 30), Color.White)
-                            Case Else : SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, 26, 60), New Rectangle(469, 177, 13, 30), Color.White)
+                            Case 0 : SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, 26, 60), New Rectangle(579, 60, 13, 30), Color.White)
+                            Case 1 : SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, 26, 60), New Rectangle(455, 177, 13, 30), Color.White)
+                            Case Else : SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, 26, 60), New Rectangle(469, 177, 13, 30), Color.White)
                         End Select
                     Case 10
                         questalien = 25 : questden = -3
                         Select Case A Mod 3
-                            Case 0 : SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, 24, 46), New Rectangle(348, 118, 16, 31), Color.White)
-                            Case 1 : SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, 24, 46), New Rectangle(452, 145, 16, 31), Color.White)
-                            Case Else : SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, 24, 46), New Rectangle(469, 145, 16, 31), Color.White)
+                            Case 0 : SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, 24, 46), New Rectangle(348, 118, 16, 31), Color.White)
+                            Case 1 : SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, 24, 46), New Rectangle(452, 145, 16, 31), Color.White)
+                            Case Else : SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, 24, 46), New Rectangle(469, 145, 16, 31), Color.White)
                         End Select
                     Case Else
                         ' Generic species take both marker offsets from their database entry,
@@ -1009,19 +1009,19 @@ Public Class CityView : Inherits BaseScreen
                         questalien = DataBase.Aliens(DBalien).Alight : questden = DataBase.Aliens(DBalien).alidth
                         Select Case DataBase.Aliens(DBalien).Modsheet
                             Case -1
-                                SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, DataBase.Aliens(DBalien).wid, DataBase.Aliens(DBalien).hit), DataBase.Aliens(DBalien).Alimage, Color.White)
+                                SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, DataBase.Aliens(DBalien).wid, DataBase.Aliens(DBalien).hit), DataBase.Aliens(DBalien).Alimage, Color.White)
                             Case 0
-                                SpriteBatch.Draw(Textures.ModSS0, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, DataBase.Aliens(DBalien).wid, DataBase.Aliens(DBalien).hit), DataBase.Aliens(DBalien).Alimage, Color.White)
+                                SpriteBatch.Draw(Textures.ModSS0, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, DataBase.Aliens(DBalien).wid, DataBase.Aliens(DBalien).hit), DataBase.Aliens(DBalien).Alimage, Color.White)
                             Case 1
-                                SpriteBatch.Draw(Textures.ModSS1, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, DataBase.Aliens(DBalien).wid, DataBase.Aliens(DBalien).hit), DataBase.Aliens(DBalien).Alimage, Color.White)
+                                SpriteBatch.Draw(Textures.ModSS1, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, DataBase.Aliens(DBalien).wid, DataBase.Aliens(DBalien).hit), DataBase.Aliens(DBalien).Alimage, Color.White)
                             Case 2
-                                SpriteBatch.Draw(Textures.ModSS2, New Rectangle(Reisdents(A).Location.X, Reisdents(A).Location.Y, DataBase.Aliens(DBalien).wid, DataBase.Aliens(DBalien).hit), DataBase.Aliens(DBalien).Alimage, Color.White)
+                                SpriteBatch.Draw(Textures.ModSS2, New Rectangle(Residents(A).Location.X, Residents(A).Location.Y, DataBase.Aliens(DBalien).wid, DataBase.Aliens(DBalien).hit), DataBase.Aliens(DBalien).Alimage, Color.White)
                         End Select
                 End Select
-                If Reisdents(A).Quest Then
+                If Residents(A).Quest Then
                     ' The marker is drawn at X + 8 + questden and Y - questalien. For humans that
                     ' is X + 7 and Y - 25.
-                    SpriteBatch.Draw(Textures.SS, New Rectangle(Reisdents(A).Location.X + 8 + questden, Reisdents(A).Location.Y - questalien, 8, 24), New Rectangle(174, 33, 4, 12), Color.White)
+                    SpriteBatch.Draw(Textures.SS, New Rectangle(Residents(A).Location.X + 8 + questden, Residents(A).Location.Y - questalien, 8, 24), New Rectangle(174, 33, 4, 12), Color.White)
                 End If
             Next
         End If
@@ -1029,15 +1029,15 @@ Public Class CityView : Inherits BaseScreen
         ' than their Location (13, 17, 5 and 7) get a bigger lift so the bubble clears their head.
         If sel > -1 Then
             If DBalien = 13 Or DBalien = 17 Then
-                SpriteBatch.Draw(Textures.Null, New Rectangle(Reisdents(sel).Location.X - Arial_8.MeasureString(Reisdents(sel).Speech).X / 2 + 8, Reisdents(sel).Location.Y - Arial_8.MeasureString(Reisdents(sel).Speech).Y - 25, Arial_8.MeasureString(Reisdents(sel).Speech).X + 3, Arial_8.MeasureString(Reisdents(sel).Speech).Y), Color.White)
-                SpriteBatch.DrawString(Arial_8, Reisdents(sel).Speech, New Vector2((Reisdents(sel).Location.X - Arial_8.MeasureString(Reisdents(sel).Speech).X / 2) + 10, Reisdents(sel).Location.Y - Arial_8.MeasureString(Reisdents(sel).Speech).Y - 25), Color.Black)
+                SpriteBatch.Draw(Textures.Null, New Rectangle(Residents(sel).Location.X - Arial_8.MeasureString(Residents(sel).Speech).X / 2 + 8, Residents(sel).Location.Y - Arial_8.MeasureString(Residents(sel).Speech).Y - 25, Arial_8.MeasureString(Residents(sel).Speech).X + 3, Arial_8.MeasureString(Residents(sel).Speech).Y), Color.White)
+                SpriteBatch.DrawString(Arial_8, Residents(sel).Speech, New Vector2((Residents(sel).Location.X - Arial_8.MeasureString(Residents(sel).Speech).X / 2) + 10, Residents(sel).Location.Y - Arial_8.MeasureString(Residents(sel).Speech).Y - 25), Color.Black)
             Else
                 If DBalien = 5 Or DBalien = 7 Then
-                    SpriteBatch.Draw(Textures.Null, New Rectangle(Reisdents(sel).Location.X - Arial_8.MeasureString(Reisdents(sel).Speech).X / 2 + 18, Reisdents(sel).Location.Y - Arial_8.MeasureString(Reisdents(sel).Speech).Y - 30, Arial_8.MeasureString(Reisdents(sel).Speech).X + 3, Arial_8.MeasureString(Reisdents(sel).Speech).Y), Color.White)
-                    SpriteBatch.DrawString(Arial_8, Reisdents(sel).Speech, New Vector2((Reisdents(sel).Location.X - Arial_8.MeasureString(Reisdents(sel).Speech).X / 2) + 20, Reisdents(sel).Location.Y - Arial_8.MeasureString(Reisdents(sel).Speech).Y - 30), Color.Black)
+                    SpriteBatch.Draw(Textures.Null, New Rectangle(Residents(sel).Location.X - Arial_8.MeasureString(Residents(sel).Speech).X / 2 + 18, Residents(sel).Location.Y - Arial_8.MeasureString(Residents(sel).Speech).Y - 30, Arial_8.MeasureString(Residents(sel).Speech).X + 3, Arial_8.MeasureString(Residents(sel).Speech).Y), Color.White)
+                    SpriteBatch.DrawString(Arial_8, Residents(sel).Speech, New Vector2((Residents(sel).Location.X - Arial_8.MeasureString(Residents(sel).Speech).X / 2) + 20, Residents(sel).Location.Y - Arial_8.MeasureString(Residents(sel).Speech).Y - 30), Color.Black)
                 Else
-                    SpriteBatch.Draw(Textures.Null, New Rectangle(Reisdents(sel).Location.X - Arial_8.MeasureString(Reisdents(sel).Speech).X / 2 + 8, Reisdents(sel).Location.Y - Arial_8.MeasureString(Reisdents(sel).Speech).Y - 5, Arial_8.MeasureString(Reisdents(sel).Speech).X + 3, Arial_8.MeasureString(Reisdents(sel).Speech).Y), Color.White)
-                    SpriteBatch.DrawString(Arial_8, Reisdents(sel).Speech, New Vector2((Reisdents(sel).Location.X - Arial_8.MeasureString(Reisdents(sel).Speech).X / 2) + 10, Reisdents(sel).Location.Y - Arial_8.MeasureString(Reisdents(sel).Speech).Y - 5), Color.Black)
+                    SpriteBatch.Draw(Textures.Null, New Rectangle(Residents(sel).Location.X - Arial_8.MeasureString(Residents(sel).Speech).X / 2 + 8, Residents(sel).Location.Y - Arial_8.MeasureString(Residents(sel).Speech).Y - 5, Arial_8.MeasureString(Residents(sel).Speech).X + 3, Arial_8.MeasureString(Residents(sel).Speech).Y), Color.White)
+                    SpriteBatch.DrawString(Arial_8, Residents(sel).Speech, New Vector2((Residents(sel).Location.X - Arial_8.MeasureString(Residents(sel).Speech).X / 2) + 10, Residents(sel).Location.Y - Arial_8.MeasureString(Residents(sel).Speech).Y - 5), Color.Black)
                 End If
             End If
         End If

@@ -13,16 +13,16 @@ Public Class EasterEggs
     Public Shared Djelv() As String = {"Novosibirsk", "Nizhny", "Novgorod", "Rostov", "Samara", "Krasnoyarsk"}
     Public Shared Ryz() As String = {"Hendo", "Doje", "Toiote", "Oudi", "Nazta", "Nizam"}
     ''' <summary>
-    ''' Applies the hand-made layout for the star named starnamse to CB_StarModule. Index 0 is the
+    ''' Applies the hand-made layout for the star named starname to CB_StarModule. Index 0 is the
     ''' star and the higher indices are its bodies. A star name with no Case here leaves the array
     ''' untouched. The array must already hold a body at every index a case writes: up to 16 for
     ''' Kerbol and up to 15 for Thanatos, each with at least 11 Colous entries. Some cases rebuild
     ''' bodies with New SolarBody. The rest only overwrite a few fields, so whatever they leave
     ''' unset keeps the value from earlier generation.
     ''' </summary>
-    Public Shared Sub LoadPlanets(starnamse As String)
+    Public Shared Sub LoadPlanets(starname As String)
 
-        Select Case starnamse
+        Select Case starname
             Case "Rootbeer"
                 ' Nothing here creates bodies, so every index must already hold one. All bodies
                 ' from index 1 on get the white-to-grey palette and a new distance. Body 1 is then

@@ -46,7 +46,7 @@ Public Class Galaxy_Map
     ''' <summary>
     ''' Hit box size for the trade centre, wormhole entries and events.
     ''' </summary>
-    Dim tcsiz3e As Integer = 25
+    Dim tcsize As Integer = 25
     Dim WHnum As Integer = -1
     ''' <summary>
     ''' (-1, -1) means no quest arrow. qloc is filled only while it still has this value.
@@ -566,12 +566,12 @@ Public Class Galaxy_Map
             Next
             ' The trade centre and wormholes can be selected, and are drawn, only in galaxy 0.
             If PCInfo.Galaxy = 0 Then
-                If TradeCentre.X + loc.X < (Globals.GameSize.X / 2) + EC And TradeCentre.X + loc.X + tcsiz3e > (Globals.GameSize.X / 2) - EC And TradeCentre.Y + loc.Y < (Globals.GameSize.Y / 2) + EC And TradeCentre.Y + loc.Y + tcsiz3e > (Globals.GameSize.Y / 2) - EC Then
+                If TradeCentre.X + loc.X < (Globals.GameSize.X / 2) + EC And TradeCentre.X + loc.X + tcsize > (Globals.GameSize.X / 2) - EC And TradeCentre.Y + loc.Y < (Globals.GameSize.Y / 2) + EC And TradeCentre.Y + loc.Y + tcsize > (Globals.GameSize.Y / 2) - EC Then
                     PCInfo.StarName = "TradeCentre*"
                     goingto = -1
                 End If
                 For i = 0 To Wrmholes.Length - 1
-                    If Wrmholes(i).Entry.X + loc.X < (Globals.GameSize.X / 2) + EC And Wrmholes(i).Entry.X + loc.X + tcsiz3e > (Globals.GameSize.X / 2) - EC And Wrmholes(i).Entry.Y + loc.Y < (Globals.GameSize.Y / 2) + EC And Wrmholes(i).Entry.Y + loc.Y + tcsiz3e > (Globals.GameSize.Y / 2) - EC Then
+                    If Wrmholes(i).Entry.X + loc.X < (Globals.GameSize.X / 2) + EC And Wrmholes(i).Entry.X + loc.X + tcsize > (Globals.GameSize.X / 2) - EC And Wrmholes(i).Entry.Y + loc.Y < (Globals.GameSize.Y / 2) + EC And Wrmholes(i).Entry.Y + loc.Y + tcsize > (Globals.GameSize.Y / 2) - EC Then
                         PCInfo.StarName = "Wormhole*"
                         WHnum = i
                         goingto = -1
@@ -579,7 +579,7 @@ Public Class Galaxy_Map
                 Next
             End If
             For i = 0 To Cevents.Length - 1
-                If Cevents(i).Pos.X + loc.X < (Globals.GameSize.X / 2) + EC And Cevents(i).Pos.X + loc.X + tcsiz3e > (Globals.GameSize.X / 2) - EC And Cevents(i).Pos.Y + loc.Y < (Globals.GameSize.Y / 2) + EC And Cevents(i).Pos.Y + loc.Y + tcsiz3e > (Globals.GameSize.Y / 2) - EC Then
+                If Cevents(i).Pos.X + loc.X < (Globals.GameSize.X / 2) + EC And Cevents(i).Pos.X + loc.X + tcsize > (Globals.GameSize.X / 2) - EC And Cevents(i).Pos.Y + loc.Y < (Globals.GameSize.Y / 2) + EC And Cevents(i).Pos.Y + loc.Y + tcsize > (Globals.GameSize.Y / 2) - EC Then
                     Select Case Cevents(i).Type
                         Case 0
                             PCInfo.StarName = "Gas Cloud*"
@@ -962,15 +962,15 @@ Public Class Galaxy_Map
             ' While a "Save your game!" quest exists, the trade centre blinks yellow for half of
             ' each aminate cycle.
             If SQ And aminate < 3 Then
-                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(TradeCentre.X - 1 * zoom + (loc.X * zoom), TradeCentre.Y - 1 * zoom + (loc.Y * zoom), tcsiz3e * zoom, tcsiz3e * zoom), New Rectangle(240, 823, 25, 25), Color.Yellow)
+                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(TradeCentre.X - 1 * zoom + (loc.X * zoom), TradeCentre.Y - 1 * zoom + (loc.Y * zoom), tcsize * zoom, tcsize * zoom), New Rectangle(240, 823, 25, 25), Color.Yellow)
             Else
-                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(TradeCentre.X - 1 * zoom + (loc.X * zoom), TradeCentre.Y - 1 * zoom + (loc.Y * zoom), tcsiz3e * zoom, tcsiz3e * zoom), New Rectangle(240, 823, 25, 25), Color.Silver)
+                Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(TradeCentre.X - 1 * zoom + (loc.X * zoom), TradeCentre.Y - 1 * zoom + (loc.Y * zoom), tcsize * zoom, tcsize * zoom), New Rectangle(240, 823, 25, 25), Color.Silver)
             End If
         End If
         If PCInfo.Galaxy = 0 Then
             ' The 25 unit frame sits one unit up and left of this 23 unit icon, leaving a one-unit
             ' border.
-            Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(TradeCentre.X * zoom + (loc.X * zoom), TradeCentre.Y * zoom + (loc.Y * zoom), tcsiz3e - 2 * zoom, tcsiz3e - 2 * zoom), New Rectangle(193, 396, 23, 23), Color.White)
+            Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(TradeCentre.X * zoom + (loc.X * zoom), TradeCentre.Y * zoom + (loc.Y * zoom), tcsize - 2 * zoom, tcsize - 2 * zoom), New Rectangle(193, 396, 23, 23), Color.White)
         End If
 
         'Draw Wrecked Ship

@@ -8,8 +8,8 @@ Imports Stellaxy2.LanguageGen
 Imports Stellaxy2.ScreenManager
 Namespace Stellaxy2
 ''' <summary>
-''' Popup offering Use and Toss for the shared invtiem, placed from the shared Pos grid cell.
-''' invtiem must be set before construction because the constructor reads its Name.
+''' Popup offering Use and Toss for the shared invitem, placed from the shared Pos grid cell.
+''' invitem must be set before construction because the constructor reads its Name.
 ''' </summary>
 Public Class Inventory_Menu
     Inherits BaseScreen
@@ -17,7 +17,7 @@ Public Class Inventory_Menu
     Public Shared Pos As Vector2
     Dim AniTime As Double = 0
     Private Options As Texture2D
-    Public Shared invtiem As InventoryItem
+    Public Shared invitem As InventoryItem
     Private optsel As Integer = 0
     Private opts As Integer
     Sub New()
@@ -26,9 +26,9 @@ Public Class Inventory_Menu
         Options = DrawLang("Use                                                                           Toss", 0, Color.White)
         ' opts gains 10 when Use is allowed, then 1 more only if Toss is also allowed. Toss is
         ' never checked when Use returns "NO".
-        If GrabInvData(invtiem.Name, "Use") <> "NO" Then
+        If GrabInvData(invitem.Name, "Use") <> "NO" Then
             opts += 10
-            If GrabInvData(invtiem.Name, "Toss") <> "NO" Then
+            If GrabInvData(invitem.Name, "Toss") <> "NO" Then
                 opts += 1
             End If
         End If

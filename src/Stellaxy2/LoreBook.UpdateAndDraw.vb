@@ -10,7 +10,7 @@ Partial Public Class LoreBook
     ''' Rebuilds Objectives from scratch with one "0" or "1" per objective block, in the order
     ''' below, and returns the weighted score.
     ''' </summary>
-    Public Shared Function FindPorgress() As Integer
+    Public Shared Function FindProgress() As Integer
         Objectives = ""
         Dim z As Integer = 0
         'Core Unlocked
@@ -460,7 +460,7 @@ Partial Public Class LoreBook
                     sb.DrawString(Fonts.Arial_14, sel.Name & " x" & sel.value, New Vector2(210, 575), Color.Gold)
                     sb.DrawString(Fonts.Arial_8, Inventory_Database.GrabInvInfo(sel.Name), New Vector2(210, 595), Color.LightGray)
                 End If
-            Case 4 'Guide: overall progress and one box per objective FindPorgress counted
+            Case 4 'Guide: overall progress and one box per objective FindProgress counted
                 sb.DrawString(Fonts.OCRAEXT, progrs & "%", New Vector2(210, 130), Color.White)
                 sb.Draw(Textures.Null, New Rectangle(210, 170, 860, 20), Color.Gray)
                 sb.Draw(Textures.Null, New Rectangle(210, 170, 860 * Math.Min(progrs, 100) / 100, 20), Color.Lime)

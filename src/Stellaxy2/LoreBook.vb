@@ -589,7 +589,7 @@ Partial Public Class LoreBook
                     ' recomputes progress.
                     GuideSel = New Point(0, 0) 'Return Guide Menu
                     invsel = New Point(0, 0)
-                    progrs = FindPorgress()
+                    progrs = FindProgress()
                 Case 1
                     ' An entry opens only for an alien already met, and it starts on page 0.
                     If lbsel.Y = -1 And DataBase.Aliens(lbsel.X).Interacted Then

@@ -16,10 +16,10 @@ Public Class Station
     ''' </summary>
     Public Shared DiologueTree As Integer
     Public Shared aminate As Integer = 0
-    Public Shared Transaltion As Texture2D
-    Public Shared Transaltion2 As Texture2D
-    Public Shared Transaltion3 As Texture2D
-    Public Shared Transaltion4 As Texture2D
+    Public Shared Translation As Texture2D
+    Public Shared Translation2 As Texture2D
+    Public Shared Translation3 As Texture2D
+    Public Shared Translation4 As Texture2D
     Public Shared Diogue As Texture2D
     Public Shared talkstate As Integer = 0
     ''' <summary>
@@ -40,13 +40,13 @@ Public Class Station
     Public Sub New()
         Name = "Station"
         State = ScreenState.Active
-        ' Diogue is text id 6 put through LangProcedural and drawn with Species. The Transaltion
+        ' Diogue is text id 6 put through LangProcedural and drawn with Species. The Translation
         ' textures hold the same text passed to DrawLang with 0 instead, and are drawn above it.
         Diogue = LanguageGen.DrawLang(LanguageGen.LangProcedural(Dialogue.GrabText(DataBase.Aliens(Species).Name, 6, Species), Species), Species, Color.White)
-        Transaltion = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 6, Species), 0, Color.White)
-        Transaltion2 = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 6, Species), 0, Color.White)
-        Transaltion3 = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 6, Species), 0, Color.White)
-        Transaltion4 = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 6, Species), 0, Color.White)
+        Translation = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 6, Species), 0, Color.White)
+        Translation2 = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 6, Species), 0, Color.White)
+        Translation3 = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 6, Species), 0, Color.White)
+        Translation4 = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 6, Species), 0, Color.White)
     End Sub
     Dim AniTime As Double = 0
     ''' <summary>
@@ -57,7 +57,7 @@ Public Class Station
     Dim TalkCD As Integer = 0
     Public Shared Sub ReleaseDialogue()
         Diogue.Dispose()
-        Transaltion.Dispose()
+        Translation.Dispose()
     End Sub
     Public Overrides Sub HandleInput()
         ' While a TradeView screen exists, all keys are left to it. Enter is handled here again
@@ -86,18 +86,18 @@ Public Class Station
                                 talkstate = RNG.Free(2, 3)
                                 ReleaseDialogue()
                                 Diogue = LanguageGen.DrawLang(LanguageGen.LangProcedural(Dialogue.GrabText(DataBase.Aliens(Species).Name, 7, Species), Species), Species, Color.White)
-                                Transaltion = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 7, Species), 0, Color.White)
+                                Translation = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 7, Species), 0, Color.White)
                             Case 1
                                 DiologueTree = 4
                                 ReleaseDialogue()
                                 Diogue = LanguageGen.DrawLang(LanguageGen.LangProcedural(Dialogue.GrabText(DataBase.Aliens(Species).Name, 15, Species), Species), Species, Color.White)
-                                Transaltion = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 15, Species), 0, Color.White)
+                                Translation = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 15, Species), 0, Color.White)
                                 talkstate = RNG.Free(2, 3)
                             Case 2
                                 DiologueTree = 5
                                 ReleaseDialogue()
                                 Diogue = LanguageGen.DrawLang(LanguageGen.LangProcedural(Dialogue.GrabText(DataBase.Aliens(Species).Name, 8, Species), Species), Species, Color.White)
-                                Transaltion = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 8, Species), 0, Color.White)
+                                Translation = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 8, Species), 0, Color.White)
                                 talkstate = RNG.Free(2, 3)
                                 ' TradeView goes on top. HandleInput ignores keys until it is
                                 ' gone, and Update follows TradeView.statei for the portrait.
@@ -129,13 +129,13 @@ Public Class Station
                         ' hold the main labels.
                         ReleaseDialogue()
                         Diogue = LanguageGen.DrawLang(LanguageGen.LangProcedural(Dialogue.GrabText(DataBase.Aliens(Species).Name, 6, Species), Species), Species, Color.White)
-                        Transaltion = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 6, Species), 0, Color.White)
+                        Translation = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 6, Species), 0, Color.White)
                     Case 5
                         DiologueTree = 2
                         talkstate = RNG.Free(0, 1)
                         ReleaseDialogue()
                         Diogue = LanguageGen.DrawLang(LanguageGen.LangProcedural(Dialogue.GrabText(DataBase.Aliens(Species).Name, 6, Species), Species), Species, Color.White)
-                        Transaltion = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 6, Species), 0, Color.White)
+                        Translation = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 6, Species), 0, Color.White)
                     Case 6
                         ' Options 0, 1 and 2 give the economy, religion and government answers
                         ' (text ids 9, 10, 11). Option 3 returns to the main menu.
@@ -144,25 +144,25 @@ Public Class Station
                                 DiologueTree = 7
                                 ReleaseDialogue()
                                 Diogue = LanguageGen.DrawLang(LanguageGen.LangProcedural(Dialogue.GrabText(DataBase.Aliens(Species).Name, 9, Species), Species), Species, Color.White)
-                                Transaltion = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 9, Species), 0, Color.White)
+                                Translation = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 9, Species), 0, Color.White)
                                 talkstate = RNG.Free(2, 3)
                             Case 1
                                 DiologueTree = 8
                                 ReleaseDialogue()
                                 Diogue = LanguageGen.DrawLang(LanguageGen.LangProcedural(Dialogue.GrabText(DataBase.Aliens(Species).Name, 10, Species), Species), Species, Color.White)
-                                Transaltion = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 10, Species), 0, Color.White)
+                                Translation = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 10, Species), 0, Color.White)
                                 talkstate = RNG.Free(2, 3)
                             Case 2
                                 DiologueTree = 9
                                 ReleaseDialogue()
                                 Diogue = LanguageGen.DrawLang(LanguageGen.LangProcedural(Dialogue.GrabText(DataBase.Aliens(Species).Name, 11, Species), Species), Species, Color.White)
-                                Transaltion = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 11, Species), 0, Color.White)
+                                Translation = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 11, Species), 0, Color.White)
                                 talkstate = RNG.Free(2, 3)
                             Case 3
                                 DiologueTree = 2
                                 ReleaseDialogue()
                                 Diogue = LanguageGen.DrawLang(LanguageGen.LangProcedural(Dialogue.GrabText(DataBase.Aliens(Species).Name, 6, Species), Species), Species, Color.White)
-                                Transaltion = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 6, Species), 0, Color.White)
+                                Translation = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Species).Name, 6, Species), 0, Color.White)
                                 MenuDraw = LanguageGen.DrawLang("Ask about species", 0, Color.White)
                                 MenuDraw2 = LanguageGen.DrawLang("Ask for quest", 0, Color.White)
                                 MenuDraw3 = LanguageGen.DrawLang("Ask to trade", 0, Color.White)
@@ -300,9 +300,9 @@ Public Class Station
             Select Case DiologueTree
                 Case 1
                     ' The alien text sits under the translation, 4 px below where its height ends.
-                    Globals.SpriteBatch.Draw(Transaltion, New Rectangle(255, 596, Transaltion.Width, Transaltion.Height), Color.Black)
-                    Globals.SpriteBatch.Draw(Transaltion2, New Rectangle(255, 626, Transaltion.Width, Transaltion.Height), Color.Black)
-                    Globals.SpriteBatch.Draw(Diogue, New Rectangle(255, 600 + Transaltion.Height, Diogue.Width, Diogue.Height), Color.Black)
+                    Globals.SpriteBatch.Draw(Translation, New Rectangle(255, 596, Translation.Width, Translation.Height), Color.Black)
+                    Globals.SpriteBatch.Draw(Translation2, New Rectangle(255, 626, Translation.Width, Translation.Height), Color.Black)
+                    Globals.SpriteBatch.Draw(Diogue, New Rectangle(255, 600 + Translation.Height, Diogue.Width, Diogue.Height), Color.Black)
                 Case 2
                     ' Rows start at y 596 and are 20 px apart. The highlights below sit 1 px up
                     ' and to the left on the same rows.
@@ -323,9 +323,9 @@ Public Class Station
                             Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(254, 655, 91, 20), Color.Yellow * 0.4)
                     End Select
                 Case 3, 4, 5
-                    Globals.SpriteBatch.Draw(Transaltion, New Rectangle(255, 596, Transaltion.Width, Transaltion.Height), Color.Black)
+                    Globals.SpriteBatch.Draw(Translation, New Rectangle(255, 596, Translation.Width, Translation.Height), Color.Black)
 
-                    Globals.SpriteBatch.Draw(Diogue, New Rectangle(255, 600 + Transaltion.Height, Diogue.Width, Diogue.Height), Color.Black)
+                    Globals.SpriteBatch.Draw(Diogue, New Rectangle(255, 600 + Translation.Height, Diogue.Width, Diogue.Height), Color.Black)
                 Case 6
 
                     Globals.SpriteBatch.Draw(MenuDraw, New Rectangle(255, 596, MenuDraw.Width, MenuDraw.Height), Color.Black)
@@ -343,9 +343,9 @@ Public Class Station
                             Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(254, 655, 91, 20), Color.Yellow * 0.4)
                     End Select
                 Case 7, 8, 9
-                    Globals.SpriteBatch.Draw(Transaltion, New Rectangle(255, 596, Transaltion.Width, Transaltion.Height), Color.Black)
+                    Globals.SpriteBatch.Draw(Translation, New Rectangle(255, 596, Translation.Width, Translation.Height), Color.Black)
 
-                    Globals.SpriteBatch.Draw(Diogue, New Rectangle(255, 600 + Transaltion.Height, Diogue.Width, Diogue.Height), Color.Black)
+                    Globals.SpriteBatch.Draw(Diogue, New Rectangle(255, 600 + Translation.Height, Diogue.Width, Diogue.Height), Color.Black)
             End Select
 
         End If

@@ -114,7 +114,7 @@ Public Class TradeView : Inherits BaseScreen
             Station.DiologueTree = 2
             Station.ReleaseDialogue()
             Station.Diogue = LanguageGen.DrawLang(LanguageGen.LangProcedural(Dialogue.GrabText(DataBase.Aliens(Station.Species).Name, 6, Station.Species), Station.Species), Station.Species, Color.White)
-            Station.Transaltion = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Station.Species).Name, 6, Station.Species), 0, Color.White)
+            Station.Translation = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Station.Species).Name, 6, Station.Species), 0, Color.White)
             ScreenManager.UnloadScreen("TradeView")
         End If
         If Input.KeyPressed(Keys.Enter) Then
@@ -122,10 +122,10 @@ Public Class TradeView : Inherits BaseScreen
                 Case 0
                     statei = 1
                     Station.ReleaseDialogue()
-                    Station.Transaltion2.Dispose()
+                    Station.Translation2.Dispose()
                     Station.Diogue = LanguageGen.DrawLang("", 0, Color.White)
-                    Station.Transaltion = LanguageGen.DrawLang("Use W and S to scroll through your inventory. Use A and D to add or remove", 0, Color.White)
-                    Station.Transaltion2 = LanguageGen.DrawLang("items.", 0, Color.White)
+                    Station.Translation = LanguageGen.DrawLang("Use W and S to scroll through your inventory. Use A and D to add or remove", 0, Color.White)
+                    Station.Translation2 = LanguageGen.DrawLang("items.", 0, Color.White)
                 Case 1
                     statei = 2
                     value = 0
@@ -144,12 +144,12 @@ Public Class TradeView : Inherits BaseScreen
                         Station.talkstate = 5
                         Station.ReleaseDialogue()
                         Station.Diogue = LanguageGen.DrawLang(LanguageGen.LangProcedural(Dialogue.GrabText(DataBase.Aliens(Station.Species).Name, 13, Station.Species), Station.Species), Station.Species, Color.White)
-                        Station.Transaltion = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Station.Species).Name, 13, Station.Species), 0, Color.White)
+                        Station.Translation = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Station.Species).Name, 13, Station.Species), 0, Color.White)
                     Else
                         Station.talkstate = 4
                         Station.ReleaseDialogue()
                         Station.Diogue = LanguageGen.DrawLang(LanguageGen.LangProcedural(Dialogue.GrabText(DataBase.Aliens(Station.Species).Name, 12, Station.Species), Station.Species), Station.Species, Color.White)
-                        Station.Transaltion = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Station.Species).Name, 12, Station.Species), 0, Color.White)
+                        Station.Translation = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Station.Species).Name, 12, Station.Species), 0, Color.White)
 
                     End If
                 Case 2
@@ -161,10 +161,10 @@ Public Class TradeView : Inherits BaseScreen
                             If TradeItems(i).Name = "Rover Flotation Device" Or TradeItems(i).Name = "Quest Finder" Then
                                 statei = 1
                                 Station.ReleaseDialogue()
-                                Station.Transaltion2.Dispose()
+                                Station.Translation2.Dispose()
                                 Station.Diogue = LanguageGen.DrawLang("", 0, Color.White)
-                                Station.Transaltion = LanguageGen.DrawLang("You can not sell 'Quest Finder' or 'Rover FLoatation Device' as they are", 0, Color.White)
-                                Station.Transaltion2 = LanguageGen.DrawLang("crucial to your ship.", 0, Color.White)
+                                Station.Translation = LanguageGen.DrawLang("You can not sell 'Quest Finder' or 'Rover FLoatation Device' as they are", 0, Color.White)
+                                Station.Translation2 = LanguageGen.DrawLang("crucial to your ship.", 0, Color.White)
                                 TempEXIT = True
                                 Exit For
                             End If
@@ -184,16 +184,16 @@ Public Class TradeView : Inherits BaseScreen
                             Station.DiologueTree = 2
                             Station.ReleaseDialogue()
                             Station.Diogue = LanguageGen.DrawLang(LanguageGen.LangProcedural(Dialogue.GrabText(DataBase.Aliens(Station.Species).Name, 6, Station.Species), Station.Species), Station.Species, Color.White)
-                            Station.Transaltion = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Station.Species).Name, 6, Station.Species), 0, Color.White)
+                            Station.Translation = LanguageGen.DrawLang(Dialogue.GrabText(DataBase.Aliens(Station.Species).Name, 6, Station.Species), 0, Color.White)
                             ScreenManager.UnloadScreen("TradeView")
                         End If
                     ElseIf Station.talkstate = 4 Then
                         statei = 1
                         Station.ReleaseDialogue()
-                        Station.Transaltion2.Dispose()
+                        Station.Translation2.Dispose()
                         Station.Diogue = LanguageGen.DrawLang("", 0, Color.White)
-                        Station.Transaltion = LanguageGen.DrawLang("Use W and S to scroll through your inventory. Use A and D to add or remove", 0, Color.White)
-                        Station.Transaltion2 = LanguageGen.DrawLang("items.", 0, Color.White)
+                        Station.Translation = LanguageGen.DrawLang("Use W and S to scroll through your inventory. Use A and D to add or remove", 0, Color.White)
+                        Station.Translation2 = LanguageGen.DrawLang("items.", 0, Color.White)
                     End If
 
 

@@ -157,8 +157,8 @@ Namespace Stellaxy2
                 If alive >= 0 Then alive = 0
                 OffsetRest -= vel.X
                 Dim wholeOffset As Double = Math.Truncate(OffsetRest)
-                Offset += CInt(wholeOffset)
-                OffsetRest -= CSng(wholeOffset)
+                Offset += wholeOffset
+                OffsetRest -= wholeOffset
                 For i = 0 To Drones.Length - 1
                     If Not Drones(i).Dead Then
 

@@ -354,10 +354,14 @@ Public Class PlanetTests
     <Fact>
     Public Sub EnterOnACityChunkOpensTheCityWhereAResidentGivesAQuest()
         LandAndRelease(3)
-        ' Drive right until the rover is over a city chunk (Enter is ignored next to the probe).
-        For i = 0 To 400
+        ' Drive until the rover is over a city chunk (Enter is ignored next to the probe). New
+        ' chunks come in on the side it drives to; a slope it cannot climb turns it round.
+        Dim way = Keys.D
+        For i = 0 To 800
             If GameHost.Run(Function() MPS2.Chunks(MPS2.CurrChunk).HasCity And Math.Abs(Rover.xhi + 14) >= 40) Then Exit For
-            GameHost.Hold(Keys.D, 5)
+            Dim was = GameHost.Run(Function() Rover.xhi)
+            GameHost.Hold(way, 5)
+            If GameHost.Run(Function() Rover.xhi) = was Then way = If(way = Keys.D, Keys.A, Keys.D)
         Next
         GameHost.Press(Keys.Enter)
         Assert.Contains("CityView", GameHost.Screens())

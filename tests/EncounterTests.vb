@@ -262,6 +262,7 @@ Public Class EncounterTests
                       "FS_PhaseII", "FlyingThroughFS", "FSboom", "Galaxy View"}, seen)
         Assert.Equal(999, GameHost.Run(Function() PlayerSettings.StoryProg))
     End Sub
+
     <Fact>
     Public Sub EscapeRunDoorsHitOnlyWhereTheyAreDrawn()
         GalaxyTests.NewGame()

@@ -44,7 +44,7 @@ Public Class NewGenerateTerrain
             If camera.X > 0 Then
 
 
-                If (320 + 1 > (320 - (camera.X / 2))) >= 0 Then
+                If (320 - (camera.X / 2)) >= 0 Then
 
                     camera.Y = (0 + 300) - world(1).Values(320 - (camera.X / 2)) + world(1).offset
                 ElseIf ((640 - Math.Abs(camera.X / 2)) + 320) > 320 Then

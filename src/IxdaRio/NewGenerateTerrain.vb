@@ -48,7 +48,7 @@ Public Class NewGenerateTerrain
 
                     camera.Y = (0 + 300) - world(1).Values(320 - (camera.X / 2)) + world(1).offset
                 ElseIf ((640 - Math.Abs(camera.X / 2)) + 320) > 320 Then
-                    camera.Y = (0 + 300) + world(0).offset - world(0).Values(640 - Math.Abs(camera.X / 2) + 320) + world(0).offset
+                    camera.Y = (0 + 300) - world(0).Values(640 - Math.Abs(camera.X / 2) + 320) - world(0).offset
                 End If
             Else
 

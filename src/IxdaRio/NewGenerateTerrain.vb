@@ -64,7 +64,7 @@ Public Class NewGenerateTerrain
             camera.X -= 2
             'move right
             If 320 + Math.Abs(camera.X / 2) <= 640 Then
-                camera.Y = (0 + 300) - world(2).Values(320 - (camera.X / 2)) + world(2).offset
+                camera.Y = (0 + 300) - world(1).Values(320 - (camera.X / 2)) + world(1).offset
             Else
                 If ((640 - Math.Abs(camera.X / 2)) + 320) < 320 = True Then
                     camera.Y = (0 + 400) - world(1).Values((640 - Math.Abs(camera.X / 2)) + 320) + world(1).offset

@@ -53,7 +53,7 @@ Public Class NewGenerateTerrain
             Else
 
 
-                If (320 + Math.Abs(camera.X / 2)) > 320 Then
+                If (320 + Math.Abs(camera.X / 2)) <= 640 Then
                     camera.Y = (0 + 300) - world(1).Values(320 + Math.Abs(camera.X / 2)) + world(1).offset
 
                 End If

@@ -5,7 +5,7 @@ Namespace IxdaRio
 Public Class LanguageGen
 
     Public Shared Djelv_Alphabet As String = ""
-    Public Shared Djelv_ConstA As String = ""
+    Public Shared Djelv_ConstA As String = "3[Γο|щфlH9ΨΔçnтΞ6"
     Public Shared Djelv_ConstB As String = "лдχZ&i"
     Public Shared Djelv_Vowels As String = "SF?ε"
     Public Shared Djelv_Special As String = "Λ~/\°"

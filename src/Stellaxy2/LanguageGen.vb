@@ -496,8 +496,8 @@ Public Class LanguageGen
         Dim Vert As Integer = 0
         Dim Hort As Integer
         For j = 0 To ltr.Length - 1
-            Vert = 0
-            Hort = j * 10
+            Vert = CInt(Math.Floor(j / lngth))
+            Hort = (j Mod lngth) * 10
             Select Case lang
                 Case 0
                     Select Case ltr.Substring(j, 1)

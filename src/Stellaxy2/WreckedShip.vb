@@ -68,6 +68,12 @@ Public Class WreckedShip
         DrawLive.Modify(Textures.SS, New Rectangle(0, 0, 11, 28), New Rectangle(311, 279, 11, 28), Color.White)
         playertex = DrawLive.Retrieve
         playertex = DrawLive.Transparancy(playertex, Color.Lime)
+        playertexb = New Texture2D(Globals.Graphics.GraphicsDevice, 11, 29)
+        DrawLive.Send(playertexb)
+        DrawLive.Modify(Textures.Null, New Rectangle(0, 0, 11, 29), New Rectangle(0, 0, 1, 1), Color.Lime)
+        DrawLive.Modify(Textures.SS, New Rectangle(0, 0, 11, 29), New Rectangle(323, 279, 11, 29), Color.White)
+        playertexb = DrawLive.Retrieve
+        playertexb = DrawLive.Transparancy(playertexb, Color.Lime)
         ' Sets the trigger width used by the door tests in HandleInput. For types 2 to 5 it equals
         ' the width Draw gives the hall doors, and type 6 and up keep the default of 150.
         Select Case alientype

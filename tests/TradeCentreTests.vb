@@ -247,6 +247,23 @@ Public Class TradeCentreTests
     End Sub
 
     <Fact>
+    Public Sub GuideCountsTheFourCardsAndTheSixteenStickers()
+        NewPlayer()
+        For Each c In {"Heart", "Diamond", "Spade", "Clover"}
+            PlayerSettings.AddToInv("'" & c & "' Playing Card", 1)
+        Next
+        For Each k In {"Brruuh", "Eerrt", "Kkrrgh", "Kukuku", "Kisshh", "Vvrrmm", "Chhnnk", "Bububm", "knnuhh", "Wooshh", "Mmeeep", "Boough", "Shhuhh", "Eeerrr", "ckicck", "Eeeeee"}
+            PlayerSettings.AddToInv("'" & k & "' Sticker", 1)
+        Next
+        GameHost.Start(Function() {New TC_Main})
+        Keys_(Keys.L, Keys.S, Keys.S, Keys.S, Keys.Enter)
+        Assert.Equal(4, LoreBook.menu)
+        ' The two 3-point blocks just before the last one: cards, then stickers.
+        Assert.Equal("11", LoreBook.Objectives.Substring(LoreBook.Objectives.Length - 3, 2))
+        Keys_(Keys.Escape, Keys.Escape)
+    End Sub
+
+    <Fact>
     Public Sub QuestLogPinsTheChosenQuest()
         NewPlayer()
         Quest_Menu.ingame = True : Tutorial.TaskStep = 13 : Tutorial.cscd = 0

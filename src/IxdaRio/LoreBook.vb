@@ -433,9 +433,9 @@ Partial Public Class LoreBook
         Dim ShipCount As Integer = 0
         For f2 = 0 To PlayerSettings.Inventory.Length - 1
             If Inventory_Database.GrabInvInfo(PlayerSettings.Inventory(f2).Name) <> "" Then WeapCount += 1
-            ' Playing cards and stickers add to the same count, which must be exactly 4.
-            If Inventory_Database.GrabInvInfo(PlayerSettings.Inventory(f2).Name).Contains("Playing Card") Then StickerCount += 1
-            If Inventory_Database.GrabInvInfo(PlayerSettings.Inventory(f2).Name).Contains(" Sticker") Then StickerCount += 1
+            ' The four playing cards and the sixteen ship stickers are counted by item name.
+            If PlayerSettings.Inventory(f2).Name.Contains("Playing Card") Then StickerCount += 1
+            If PlayerSettings.Inventory(f2).Name.Contains(" Sticker") Then ShipCount += 1
         Next
         ' This is an equality test, so more than 88 items with catalogue info do not score.
         If WeapCount = 88 Then

@@ -107,16 +107,16 @@ Partial Public Class LoreBook
         Dim DCa = 0
         'items
         For i As Integer = 0 To PlayerSettings.Inventory.Length - 1
-            ' A slot counts when its info text is non-empty. Cards and stickers are counted by
-            ' substring match on that same text.
+            ' A slot counts when its info text is non-empty. The four cards and the sixteen
+            ' stickers are counted by substring match on the item name.
             If Inventory_Database.GrabInvInfo(PlayerSettings.Inventory(i).Name) <> "" Then
                 DSt += 1
             End If
-            If Inventory_Database.GrabInvInfo(PlayerSettings.Inventory(i).Name).Contains("Playing Card") Then
-                DCa += 1
-            End If
-            If Inventory_Database.GrabInvInfo(PlayerSettings.Inventory(i).Name).Contains(" Sticker") Then
+            If PlayerSettings.Inventory(i).Name.Contains("Playing Card") Then
                 DSp += 1
+            End If
+            If PlayerSettings.Inventory(i).Name.Contains(" Sticker") Then
+                DCa += 1
             End If
         Next
         ' These counts must match exactly. A higher count does not score.

@@ -162,6 +162,25 @@ Public Class FlightTests
     End Sub
 
     <Fact>
+    Public Sub AMagentaCometGivesLithium()
+        FlySun()
+        Dim ores = PlayerSettings.Ores(10)
+        GameHost.Run(Sub()
+                         SunSS.offset = New Point(30000, 30000)
+                         Dim c = CType(ScreenManager.FindSc("SunSS"), SunSS).cmts(0)
+                         c.Pos = New Vector2(640 - 30000, 360 - 30000)
+                         c.Vel = Vector2.Zero
+                         c.Config = New Point(5, 5) : c.Sizeme()
+                         ' Red and blue tie above green, as in Lithium's own colour.
+                         c.tail = New Color(250, 0, 250, 128)
+                     End Sub)
+        GameHost.Frames(3)
+        Assert.Equal("Comet*", PCInfo.BodyName)
+        GameHost.Press(Keys.Enter)
+        Assert.True(PlayerSettings.Ores(10) > ores)
+    End Sub
+
+    <Fact>
     Public Sub TheEdgeOffersToLeave()
         FlySun()
         GameHost.Run(Sub() SunSS.offset = New Point(49900, 0))

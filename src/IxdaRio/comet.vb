@@ -84,7 +84,7 @@ Public Class comet
                 Exit For
             End If
         Next
-        ' Branches run in order and at most one pays out; a colour matching none gives nothing.
+        ' Branches run in order and at most one pays out.
         If tx.B > tx.R And tx.B > tx.G Then
             'light blue
             PlayerSettings.AddToInv("Comet Ice", Am)
@@ -123,6 +123,10 @@ Public Class comet
         ElseIf tx.B = tx.G And tx.G > tx.R Then
             PlayerSettings.AddToInv("Comet Ice", Am)
             GUI.Itemsz(fff).name = "Comet Ice"
+            GUI.Itemsz(fff).amt = Am
+        ElseIf tx.R = tx.B And tx.R > tx.G Then
+            PlayerSettings.Ores(10) += Am
+            GUI.Itemsz(fff).name = DataBase.OresINDEX(10).Name
             GUI.Itemsz(fff).amt = Am
         End If
     End Sub

@@ -118,6 +118,10 @@ Public Class comet
             PlayerSettings.AddToInv("Comet Ice", am)
             GUI.Itemsz(ind).name = "Comet Ice"
             GUI.Itemsz(ind).amt = am
+        ElseIf aaa.R = aaa.B And aaa.R > aaa.G Then
+            PlayerSettings.Ores(10) += am
+            GUI.Itemsz(ind).name = DataBase.OresINDEX(10).Name
+            GUI.Itemsz(ind).amt = am
         End If
     End Sub
 

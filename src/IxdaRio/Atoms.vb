@@ -176,10 +176,9 @@ Public Class Atoms
 
                 Else
                     ' The first matching Case wins, so shared bounds (20, 40, 60, 80, 195) fall to
-                    ' the earlier range. Sizes strictly between 1 and 5, and sizes above 500,
-                    ' match nothing and are not drawn.
+                    ' the earlier range. Sizes above 500 match nothing and are not drawn.
                     Select Case Bodies(i).Size
-                        Case 1
+                        Case 1 To 4
                             Globals.SpriteBatch.Draw(Textures.Null, New Rectangle(Bodies(i).Location.X - Bodies(i).Size / 2, Bodies(i).Location.Y - Bodies(i).Size / 2, Bodies(i).Size, Bodies(i).Size), Bodies(i).Colour)
                         Case 5 To 20
                             Globals.SpriteBatch.Draw(Textures.SS, New Rectangle(Bodies(i).Location.X - Bodies(i).Size / 2, Bodies(i).Location.Y - Bodies(i).Size / 2, Bodies(i).Size, Bodies(i).Size), New Rectangle(95, 123, 31, 31), Color.White)

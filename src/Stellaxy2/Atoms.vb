@@ -207,15 +207,14 @@ Public Class Atoms
         SpriteBatch.Begin(SpriteSortMode.Immediate, BlendState.AlphaBlend, SamplerState.PointClamp, DepthStencilState.Default, RasterizerState.CullNone)
 
         ' Select Case takes the first match, so 20, 40, 60 and 80 fall into the lower band and 195
-        ' into the 195–209 case. Sizes 2–4 and above 500 match no case and are drawn only in
-        ' literal mode.
+        ' into the 195–209 case. Sizes above 500 match no case and are drawn only in literal mode.
         For I = 0 To Bodies.Count - 1
             If Bodies(I).Dead = False Then
                 If literal = True Then
                     SpriteBatch.Draw(Textures.Null, New Rectangle(Bodies(I).Location.X - Bodies(I).Size / 2, Bodies(I).Location.Y - Bodies(I).Size / 2, Bodies(I).Size, Bodies(I).Size), Bodies(I).Colour)
                 Else
                     Select Case Bodies(I).Size
-                        Case 1
+                        Case 1 To 4
                             SpriteBatch.Draw(Textures.Null, New Rectangle(Bodies(I).Location.X - Bodies(I).Size / 2, Bodies(I).Location.Y - Bodies(I).Size / 2, Bodies(I).Size, Bodies(I).Size), Bodies(I).Colour)
                         Case 5 To 20
 

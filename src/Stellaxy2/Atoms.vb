@@ -100,6 +100,7 @@ Public Class Atoms
     ''' </summary>
     Public Sub Regen()
         Dim NewPluxar As New Pluxars
+        NewPluxar.qq = Bodies.Count
         NewPluxar.Size = Randomz.GetRandom(1, 10)
         NewPluxar.Location = New Point(Randomz.GetRandom(0, GameSize.X), Randomz.GetRandom(0, GameSize.Y))
         NewPluxar.LouX = NewPluxar.Location.X
@@ -130,6 +131,7 @@ Public Class Atoms
                     If Info.Mode = 0 Then
                         Regen()
                         Bodies(I) = Bodies(Bodies.Count - 1)
+                        Bodies(I).qq = I
                         Bodies.RemoveAt(Bodies.Count - 1)
                     End If
                 End If

@@ -47,8 +47,8 @@ Public Class Dortero_AI
 
         location.X += velocity.X
         location.Y += velocity.Y
-        velocity.X -= 0.1
-        velocity.Y -= 0.1
+        velocity.X *= 0.9
+        velocity.Y *= 0.9
         rotre = Math.Atan2(velocity.X, -velocity.Y)
         ' Once the summed X and Y distance to the goal is under 200, a new random goal is picked
         ' within 30000 either way.

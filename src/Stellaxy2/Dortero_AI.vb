@@ -52,8 +52,8 @@ Public Class Dortero_AI
         location.X += velocity.X
         location.Y += velocity.Y
 
-        velocity.X -= 0.1
-        velocity.Y -= 0.1
+        velocity.X *= 0.9
+        velocity.Y *= 0.9
 
         ' Heading is 0 when velocity points toward negative Y.
         rotre = Math.Atan2(velocity.X, -velocity.Y)

@@ -142,42 +142,26 @@ Public Class FlightTests
         Assert.Equal("None", PCInfo.BodyName)
     End Sub
 
-    <Fact>
-    Public Sub AGreyCometOnABandEdgeGivesItsOre()
+    ' A grey tail scales to 50 / 25 = 2 in each channel, where two grey bands meet; a magenta
+    ' tail ties red and blue above green, as in Lithium's own colour.
+    <Theory>
+    <InlineData(50, 50, 50, 3)>
+    <InlineData(250, 0, 250, 10)>
+    Public Sub ACometOnAnEdgeOfTheColourRulesGivesItsOre(r As Integer, g As Integer, b As Integer, ore As Integer)
         FlySun()
-        Dim ores = PlayerSettings.Ores(3)
+        Dim ores = PlayerSettings.Ores(ore)
         GameHost.Run(Sub()
                          SunSS.offset = New Point(30000, 30000)
                          Dim c = CType(ScreenManager.FindSc("SunSS"), SunSS).cmts(0)
                          c.Pos = New Vector2(640 - 30000, 360 - 30000)
                          c.Vel = Vector2.Zero
                          c.Config = New Point(5, 5) : c.Sizeme()
-                         ' Each channel scales to 50 / 25 = 2, where two grey bands meet.
-                         c.tail = New Color(50, 50, 50, 128)
+                         c.tail = New Color(r, g, b, 128)
                      End Sub)
         GameHost.Frames(3)
         Assert.Equal("Comet*", PCInfo.BodyName)
         GameHost.Press(Keys.Enter)
-        Assert.True(PlayerSettings.Ores(3) > ores)
-    End Sub
-
-    <Fact>
-    Public Sub AMagentaCometGivesLithium()
-        FlySun()
-        Dim ores = PlayerSettings.Ores(10)
-        GameHost.Run(Sub()
-                         SunSS.offset = New Point(30000, 30000)
-                         Dim c = CType(ScreenManager.FindSc("SunSS"), SunSS).cmts(0)
-                         c.Pos = New Vector2(640 - 30000, 360 - 30000)
-                         c.Vel = Vector2.Zero
-                         c.Config = New Point(5, 5) : c.Sizeme()
-                         ' Red and blue tie above green, as in Lithium's own colour.
-                         c.tail = New Color(250, 0, 250, 128)
-                     End Sub)
-        GameHost.Frames(3)
-        Assert.Equal("Comet*", PCInfo.BodyName)
-        GameHost.Press(Keys.Enter)
-        Assert.True(PlayerSettings.Ores(10) > ores)
+        Assert.True(PlayerSettings.Ores(ore) > ores)
     End Sub
 
     <Fact>
